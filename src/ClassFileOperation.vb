@@ -166,11 +166,11 @@ Public Class ClassFileOperation
                             Dim emptyCache As New ClassImageCompare.CompCacheRecord
                             fMain.cImageCompare.NearImageGetCache(thumb.ID, emptyCache, True)
 
-                            fMain.cCommon.LogWrite("手動によりファイル削除 " & FullPath, CEnum.LogType.INFORMATION)
+                            fMain.cCommon.LogWrite("手動によりファイル削除 " & FullPath, CEnum.LogLvl.Outline)
 
                         Else
                             ' 削除されなかった
-                            fMain.PlaySound(CEnum.SoundType.OOPS)
+                            fMain.PlaySound(CEnum.SoundEffect.Error)
                             fMain.MessageDisplay(FullPath & " の削除に失敗しました。", False)
                         End If
 
@@ -355,7 +355,7 @@ Public Class ClassFileOperation
         Try
 
             File.Move(SourceFile, DestinationFile)
-            fMain.cCommon.LogWrite("ファイル移動 " & SourceFile & " → " & DestinationFile, CEnum.LogType.INFORMATION)
+            fMain.cCommon.LogWrite("ファイル移動 " & SourceFile & " → " & DestinationFile, CEnum.LogLvl.Outline)
 
             'IOの終了を待つ
             Dim cnt As Integer = 0
@@ -403,7 +403,7 @@ Public Class ClassFileOperation
             ' ドロップされた物はファイル
             If IsNothing(fMain.cThbnail.DropFiles) = True Then
                 fMain.MessageDisplay("ドロップされた画像ファイルを受け取れません。", False)
-                fMain.PlaySound(CEnum.SoundType.LongBeep)
+                fMain.PlaySound(CEnum.SoundEffect.Warning)
                 Exit Sub
             Else
                 fMain.MessageDisplay("ドロップされたファイルを移動中", False)
@@ -416,7 +416,7 @@ Public Class ClassFileOperation
                     '同一フォルダへのドラッグアンドドロップは許さない
                     If (fMain.cCommon.PathForming(Path.GetDirectoryName(Str))).ToUpper = S.ToUpper Then
                         fMain.MessageDisplay("同一フォルダでのドラッグアンドドロップは、処理できません。", False)
-                        fMain.PlaySound(CEnum.SoundType.LongBeep)
+                        fMain.PlaySound(CEnum.SoundEffect.Warning)
                         Exit Sub
                     End If
 
@@ -516,7 +516,7 @@ Public Class ClassFileOperation
         Next
 
         If extOK = False Then
-            fMain.PlaySound(CEnum.SoundType.WARNING)
+            fMain.PlaySound(CEnum.SoundEffect.Warning)
             fMain.MessageDisplay("未対応ファイルです。 " & URL, True)
             Exit Sub
         End If
@@ -580,7 +580,7 @@ Public Class ClassFileOperation
 
         Catch ex As Exception
             fMain.MessageDisplay("ドロップされたファイルを読み込めません。", False)
-            fMain.PlaySound(CEnum.SoundType.OOPS)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             Exit Sub
         End Try
 
@@ -588,7 +588,7 @@ Public Class ClassFileOperation
             ' ファイルの移動(DBは直に更新される)
             Dim f As String = fMain.cCommon.PathForming(fMain.CurrentPath)
             If FileMove(worn, f) = False Then
-                fMain.PlaySound(CEnum.SoundType.LongBeep)
+                fMain.PlaySound(CEnum.SoundEffect.Warning)
                 fMain.MessageDisplay("ファイルの取込に失敗しました。", True)
                 Exit Sub
             End If
@@ -597,7 +597,7 @@ Public Class ClassFileOperation
                 fMain.cCommon.Sleep(10)
             Loop
 
-            fMain.cCommon.LogWrite("" & URL & "から " & f & " へ画像ファイルを取り込みました。", CEnum.LogType.INFORMATION)
+            fMain.cCommon.LogWrite("" & URL & "から " & f & " へ画像ファイルを取り込みました。", CEnum.LogLvl.Outline)
 
             fMain.MessageDisplay("" & URL & "から 画像ファイルを取り込み完了", False)
 
@@ -788,7 +788,7 @@ Public Class ClassFileOperation
             File.Delete(tSQL)
             Return True
         Catch ex As Exception
-            fMain.cCommon.LogWrite("PSQLで類似画像比較のための一時キャッシュファイル作成に失敗しました。" & ex.ToString(), CEnum.LogType.INFORMATION)
+            fMain.cCommon.LogWrite("PSQLで類似画像比較のための一時キャッシュファイル作成に失敗しました。" & ex.ToString(), CEnum.LogLvl.Outline)
             Return False
         End Try
 
@@ -907,7 +907,7 @@ Public Class ClassFileOperation
             MakeCacheFile = True
 
         Catch ex As Exception
-            fMain.cCommon.LogWrite("キャッシュファイル作成でエラー発生 " & ex.ToString, CEnum.LogType.INFORMATION)
+            fMain.cCommon.LogWrite("キャッシュファイル作成でエラー発生 " & ex.ToString, CEnum.LogLvl.Outline)
             Throw
         End Try
 
@@ -997,7 +997,7 @@ Public Class ClassFileOperation
             End Using
 
         Catch ex As Exception
-            fMain.cCommon.LogWrite("GetCompareDataでエラー発生 " & ex.ToString(), CEnum.LogType.INFORMATION)
+            fMain.cCommon.LogWrite("GetCompareDataでエラー発生 " & ex.ToString(), CEnum.LogLvl.Outline)
             Throw
         End Try
 

@@ -21,7 +21,7 @@ Public Class ClassSetting
     Dim _FunctionDisplay As Boolean                                             'ファンクション画面を表示してるか
     Dim _SplitSpace As Int32                                                    'スプリットの位置
     Dim _PicBoxSize As Int32                                                    '表示をどのように表示してるかを保存
-    Dim _Style As Int32                                                         'フォームスタイル(1:計測 2:カレンダー 3:環境設定)
+    Dim _Style As Int32                                                         'フォームスタイル(1:Explorer 2:シンプル 3:クラシック)
     Dim _BeforePath As String
     Dim _DragingImage As Boolean                                                'Dragingイメージ
     ''' <summary>
@@ -219,7 +219,7 @@ Public Class ClassSetting
         _MenuDisplay = True                                         'メニューの表示してるか
         _FunctionDisplay = True                                     'ファンクション画面を表示してるか
         _SplitSpace = 170                                           'スプリットの位置
-        _Style = FrmMain.ConstDisplayStyle.ConstDisplayStyle_Measure
+        _Style = emPStyle.Explorer
         _BeforePath = ""
 
         'イメージを表示する場合にドラッグできるか
@@ -545,4 +545,9 @@ Public Class ClassSetting
 
         Return True
     End Function
+    Public Enum emPStyle
+        Explorer = 1
+        Simple = 2
+        Classic = 3
+    End Enum
 End Class

@@ -549,7 +549,7 @@ Public Class ClassThumbnail
         fFullScreen.Show(fMain)
         fFullScreen.ShowImage()                                                         'Formを開き画像を表示
         DisplayImage.Dispose()
-        fMain.cCommon.LogWrite(SelectedID.ToString & "番目のイメージをフルスクリーン表示", ClassCommon.LogDebugLevel.Info)
+        fMain.cCommon.LogWrite(SelectedID.ToString & "番目のイメージをフルスクリーン表示", CEnum.LogLvl.Outline)
     End Sub
 
     Private Sub Drag_Start(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)   'ドラッグ開始
@@ -936,7 +936,7 @@ Public Class ClassThumbnail
                 Else
                     fMain.PasteMenu = False
                 End If
-                fMain.cCommon.LogWrite("コンテキストメニュー表示", ClassCommon.LogDebugLevel.Info)
+                fMain.cCommon.LogWrite("コンテキストメニュー表示", CEnum.LogLvl.Outline)
                 fMain.ContMenuStrip.Show(Cursor.Position)                                   'コンテキスト・メニュー
 
             End If
@@ -1165,7 +1165,7 @@ Public Class ClassThumbnail
                 ReanameOK = False
             End Try
             If Not ReanameOK Then
-                fMain.cCommon.LogWrite("ファイルの改名に失敗 Old=" & OldPath & " New=" & NewPath & vbCrLf & ErrMsg, ClassCommon.LogDebugLevel.Info)
+                fMain.cCommon.LogWrite("ファイルの改名に失敗 Old=" & OldPath & " New=" & NewPath & vbCrLf & ErrMsg, CEnum.LogLvl.Outline)
                 fMain.MessageDisplay("ファイル名の改名に失敗しました。", True)
                 fMain.PlaySound(3)
                 InputBox_Normal()
@@ -1308,10 +1308,10 @@ Public Class ClassThumbnail
         ' during the load don't run TView_AfterSelect. It is attached again afterwards.
         RemoveHandler FM.TView.AfterSelect, AddressOf FM.TView_AfterSelect
         Dim logtxt As String = "画像取込処理"
-        FM.cCommon.LogWrite(logtxt & "開始", ClassCommon.LogDebugLevel.Info)
+        FM.cCommon.LogWrite(logtxt & "開始", CEnum.LogLvl.Outline)
         FM.stsSearchMode.Text = "Single"
         FM.cDiscover.Start(FM.CurrentPath)
-        FM.cCommon.LogWrite(logtxt & "終了", ClassCommon.LogDebugLevel.Info)
+        FM.cCommon.LogWrite(logtxt & "終了", CEnum.LogLvl.Outline)
         AddHandler FM.TView.AfterSelect, AddressOf FM.TView_AfterSelect
         FM.pnlRight.Focus()
         Cursor.Current = Cursors.Default
@@ -1328,6 +1328,6 @@ Public Class ClassThumbnail
             ThumbnailList(i) = Thum
         Next
         Display()
-        fMain.cCommon.LogWrite("全件選択", ClassCommon.LogDebugLevel.Info)
+        fMain.cCommon.LogWrite("全件選択", CEnum.LogLvl.Outline)
     End Sub
 End Class

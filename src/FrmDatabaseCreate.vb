@@ -271,7 +271,7 @@ TestPoint:
         fMain.cLicense.UserInfo.UserNo = fMain.cLicense.MakeUserNumber()
         ' A new installation always starts with a trial licence, an error count of "0" and a fresh
         ' user number and token.
-        fMain.cLicense.UserInfo.LicenseCD = CType(LICENSECODE.TRIAL_LICENSE, String)        '体験版
+        fMain.cLicense.UserInfo.LicenseCD = CType(CEnum.License.Trial, String)        '体験版
         fMain.cLicense.UserInfo.MACAddr = fMain.cCommon.Get_MACAddress()
         fMain.cLicense.UserInfo.Token = fMain.cCommon.GET_UUID()
         fMain.cLicense.UserInfo.Error_count = CType(0, String)

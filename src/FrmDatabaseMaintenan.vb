@@ -145,7 +145,7 @@ Public Class FrmDatabaseMaintenan
         fMain.cCommon.LogWrite(LogPrefixs & "全ての保守の終了", 0)
         lblMessage.Text = "全ての保守の終了"
 
-        fMain.PlaySound(PlayMode.Information)
+        fMain.PlaySound(CEnum.SoundEffect.Fanfare)
         AllButtonEnable()
         ' Only full maintenance, full vacuum and reinitialization clear this flag.
         fMain.DatabaseMaintenanceAtEnd = False
@@ -163,7 +163,7 @@ Public Class FrmDatabaseMaintenan
         End If
         AllButtonEnable()
         lblMessage.Text = "断片化解消の終了"
-        fMain.PlaySound(PlayMode.Information)
+        fMain.PlaySound(CEnum.SoundEffect.Fanfare)
 
     End Sub
 
@@ -188,7 +188,7 @@ Public Class FrmDatabaseMaintenan
 
         lblDiskUsage.Text = "データベースのサイズ：" & fMain.cCommon.ChangeAuxUnit(newDiskUsage)
         lblMessage.Text = "断片化解消(使用量削減)の終了 ディスク使用量 " & deleteDiskUsage & "削減"
-        fMain.PlaySound(PlayMode.Information)
+        fMain.PlaySound(CEnum.SoundEffect.Fanfare)
         fMain.DatabaseMaintenanceAtEnd = False
 
     End Sub
@@ -204,7 +204,7 @@ Public Class FrmDatabaseMaintenan
 
         AllButtonEnable()
         lblMessage.Text = "分析の終了"
-        fMain.PlaySound(PlayMode.Information)
+        fMain.PlaySound(CEnum.SoundEffect.Fanfare)
     End Sub
 
 
@@ -218,7 +218,7 @@ Public Class FrmDatabaseMaintenan
         End If
         AllButtonEnable()
         lblMessage.Text = "インデックス再作成の終了"
-        fMain.PlaySound(PlayMode.Information)
+        fMain.PlaySound(CEnum.SoundEffect.Fanfare)
 
     End Sub
 
@@ -238,7 +238,7 @@ Public Class FrmDatabaseMaintenan
         AllButtonDisable()
         If fMain.cDB.ReInitial = False Then
             lblMessage.Text = "データベースの再初期化に失敗しました。"
-            fMain.PlaySound(PlayMode.Alart)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
         Else
             ' After reinitialization, the folder count and volume totals on the main form are read
             ' again.
@@ -247,7 +247,7 @@ Public Class FrmDatabaseMaintenan
             fMain.GetVolume()
 
             lblMessage.Text = "データベースの再初期化が終了しました。"
-            fMain.PlaySound(PlayMode.Information)
+            fMain.PlaySound(CEnum.SoundEffect.Fanfare)
         End If
         AllButtonEnable()
         fMain.DatabaseMaintenanceAtEnd = False
@@ -279,7 +279,7 @@ Public Class FrmDatabaseMaintenan
             If fMain.cDB.Vacuum(FullFlag, TargetTable) = False Then
                 fMain.cCommon.LogWrite(LogPrefixs & TargetTable & "でVACUUM ANALYZEに失敗", 0)
                 lblMessage.Text = "断片化解消に失敗しました。(" & TargetTable & ")"
-                fMain.PlaySound(PlayMode.Alart)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 ' Processing stops at the first table that fails. The tables after it are not
                 ' processed, and the bar stays at the failed position.
                 Return False

@@ -438,8 +438,8 @@ Partial Public Class FrmMain
 
 
     Private Sub FrmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        cCommon.LogWrite("=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=--=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-", LogLevel.Information)
-        cCommon.LogWrite("プログラム起動 " & cCommon.GetVersion(), LogLevel.Information)
+        cCommon.LogWrite("=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=--=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-=-", CEnum.LogLvl.Outline)
+        cCommon.LogWrite("プログラム起動 " & cCommon.GetVersion(), CEnum.LogLvl.Outline)
         Act.StartTime = Now
 
         'フォームのちらつき防止'
@@ -449,7 +449,7 @@ Partial Public Class FrmMain
         SetStyle(ControlStyles.AllPaintingInWmPaint, True)
 
         If cSetting.Load() Then
-            cCommon.LogWrite("設定ファイルを読み込みました。", LogLevel.Information)
+            cCommon.LogWrite("設定ファイルを読み込みました。", CEnum.LogLvl.Outline)
         Else
             Throw New Exception("設定ファイルの読み込みに失敗しました。")
         End If
@@ -500,7 +500,7 @@ Partial Public Class FrmMain
         If cSetting.FunctionDisplay = True Then
             cFunDisp.FunctionDisplayFlag = True
             cFunDisp.Display()
-            cFunDisp.FunctionValueDisplay(LogLevel.Undefined)
+            cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
         Else
             cFunDisp.FunctionDisplayFlag = False
         End If
@@ -594,7 +594,7 @@ Partial Public Class FrmMain
 
             Me.cTView.Resized()
             cFunDisp.Display()
-            cFunDisp.FunctionValueDisplay(LogLevel.Undefined)
+            cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
             SetLocationInfo()
             cThbnail.ReDisplay()
             pnlImage.Visible = True
@@ -678,7 +678,7 @@ Partial Public Class FrmMain
         ' is no timeout.
         If cDiscover.isRun Then
             cDiscover.FourceCancel = True
-            cCommon.LogWrite("画像発見に強制終了指示を送出しました。", LogLevel.Information)
+            cCommon.LogWrite("画像発見に強制終了指示を送出しました。", CEnum.LogLvl.Outline)
             Do
 
                 System.Threading.Thread.Sleep(50)
@@ -729,7 +729,7 @@ Partial Public Class FrmMain
             If cSetting.Save = False Then
                 Throw New ApplicationException("設定ファイルを書き込めません。")
             Else
-                cCommon.LogWrite("設定値を保存しました。", LogLevel.Information)
+                cCommon.LogWrite("設定値を保存しました。", CEnum.LogLvl.Outline)
             End If
         End If
         If OverLapImg Is Nothing Then
@@ -747,7 +747,7 @@ Partial Public Class FrmMain
             Act.HitRate = (cImageCompare.CacheHitCount * 100) / cImageCompare.CacheAccessCount
         End If
         If cDB.SaveAct = True Then
-            cCommon.LogWrite("統計情報の保存成功", LogLevel.Information)
+            cCommon.LogWrite("統計情報の保存成功", CEnum.LogLvl.Outline)
         End If
 
         ' Set again without checking isRun, then wait in 100 ms steps until the cleaner stops.
@@ -758,7 +758,7 @@ Partial Public Class FrmMain
             Loop
         End If
 
-        cCommon.LogWrite("データベースの接続切断開始", LogLevel.Information)
+        cCommon.LogWrite("データベースの接続切断開始", CEnum.LogLvl.Outline)
 
         ' Waits with no timeout until the database class reports it is no longer in use.
         Do While cDB.isUseDatabae()
@@ -766,28 +766,28 @@ Partial Public Class FrmMain
             System.Threading.Thread.Sleep(50)
 
         Loop
-        cCommon.LogWrite("データベースの接続終了", LogLevel.Information)
+        cCommon.LogWrite("データベースの接続終了", CEnum.LogLvl.Outline)
         Select Case e.CloseReason
             Case CloseReason.ApplicationExitCall
-                cCommon.LogWrite("プログラムコードによる終了", LogLevel.Information)
+                cCommon.LogWrite("プログラムコードによる終了", CEnum.LogLvl.Outline)
             Case CloseReason.FormOwnerClosing
-                cCommon.LogWrite("フォームが閉じらることによる終了", LogLevel.Information)
+                cCommon.LogWrite("フォームが閉じらることによる終了", CEnum.LogLvl.Outline)
             Case CloseReason.MdiFormClosing
-                cCommon.LogWrite("MDIの親フォームが閉じらることによる終了", LogLevel.Information)
+                cCommon.LogWrite("MDIの親フォームが閉じらることによる終了", CEnum.LogLvl.Outline)
             Case CloseReason.TaskManagerClosing
-                cCommon.LogWrite("タスクマネージャからプロセスが終了させられた", LogLevel.Information)
+                cCommon.LogWrite("タスクマネージャからプロセスが終了させられた", CEnum.LogLvl.Outline)
             Case CloseReason.UserClosing
-                cCommon.LogWrite("ユーザー操作による終了", LogLevel.Information)
+                cCommon.LogWrite("ユーザー操作による終了", CEnum.LogLvl.Outline)
             Case CloseReason.WindowsShutDown
-                cCommon.LogWrite("OSのシャットダウンによる終了", LogLevel.Information)
+                cCommon.LogWrite("OSのシャットダウンによる終了", CEnum.LogLvl.Outline)
             Case CloseReason.None
-                cCommon.LogWrite("未知の理由による終了", LogLevel.Information)
+                cCommon.LogWrite("未知の理由による終了", CEnum.LogLvl.Outline)
             Case Else
-                cCommon.LogWrite("不明な理由による終了", LogLevel.Information)
+                cCommon.LogWrite("不明な理由による終了", CEnum.LogLvl.Outline)
         End Select
 
 
-        cCommon.LogWrite("終了しました。", LogLevel.Information)
+        cCommon.LogWrite("終了しました。", CEnum.LogLvl.Outline)
     End Sub
 
 
@@ -892,7 +892,7 @@ Partial Public Class FrmMain
         ' discover is not running, CancelRequestErase is set as well.
         DiscoverAfterDisposal = 0
         cDiscover.CancelAction = True
-        cCommon.LogWrite("画像取込みキャンセルボタンが押された", LogLevel.Information)
+        cCommon.LogWrite("画像取込みキャンセルボタンが押された", CEnum.LogLvl.Outline)
 
         stsCancel.BackColor = SystemColors.Control
         If cDiscover.isRun = False Then
@@ -970,7 +970,7 @@ Partial Public Class FrmMain
         Me.Cursor = Cursors.Default
     End Sub
     Private Sub btnExpand_Click(sender As Object, e As EventArgs) Handles btnExpand.Click
-        cCommon.LogWrite("TView展開ボタンが押された", LogLevel.Information)
+        cCommon.LogWrite("TView展開ボタンが押された", CEnum.LogLvl.Outline)
         If TView.SelectedNode Is Nothing Then
             Return
         End If
@@ -982,7 +982,7 @@ Partial Public Class FrmMain
 
     End Sub
     Private Sub btnNegative_Click(sender As Object, e As EventArgs) Handles btnNegative.Click
-        cCommon.LogWrite("TView折畳ボタンが押された", LogLevel.Information)
+        cCommon.LogWrite("TView折畳ボタンが押された", CEnum.LogLvl.Outline)
         If TView.SelectedNode Is Nothing OrElse TView.SelectedNode.Parent Is Nothing Then
             Return
         End If

@@ -295,7 +295,7 @@ Partial Public Class FrmMain
         If (Not Me Is Nothing) Then
             Try
                 Invoke(Sub()
-                           stsDBAccess.Value = AccessFlag
+                           stsDBAccess.Enabled = AccessFlag
                        End Sub)
             Catch ex As Exception
 
@@ -363,7 +363,7 @@ Partial Public Class FrmMain
             If (Not Me Is Nothing) Then
                 Dim MemString As String = cCommon.ChangeAuxUnit(MemoryUsage)
                 Invoke(Sub()
-                           appMemory.Text = MemString
+                           stsMemory.Text = MemString
                        End Sub)
             End If
         Catch ex As Exception
@@ -522,9 +522,9 @@ Partial Public Class FrmMain
         menuEnableChange = True
 
         If cThbnail.URLFlag = False Then
-            cCommon.LogWrite("外部プログラムからのドラッグアンドドロップ処理終了", LogKind.INFO)
+            cCommon.LogWrite("外部プログラムからのドラッグアンドドロップ処理終了", CEnum.LogLvl.Outline)
         Else
-            cCommon.LogWrite("Webブラウザからhtmlのドラッグアンドドロップ処理終了", LogKind.INFO)
+            cCommon.LogWrite("Webブラウザからhtmlのドラッグアンドドロップ処理終了", CEnum.LogLvl.Outline)
         End If
 
         Cursor.Current = Cursors.Default
@@ -573,7 +573,7 @@ Partial Public Class FrmMain
         Dim LicenseServerAuth As Boolean
 
         cLicense.Load()
-        Dim LicenseJson As LicenseInfo = cLicense.UserInfo
+        Dim LicenseJson As ClassLicense.User_Info = cLicense.UserInfo
 
         ' The primary server is tried first and the fallback only when it fails. Only a failure of
         ' both counts against Error_count.
