@@ -2,14 +2,87 @@ Imports System.Threading
 Imports Npgsql
 
 ''' <summary>
-''' PostgreSQL access for the whole program.
+''' PostgreSQL access for the whole program. Connection settings are read from fMain.cSetting each
+''' time a connection opens. Sessions opened by DB_Open are kept by number; 255 means "no session",
+''' and members then use a short-lived connection.
 ''' </summary>
-Public Class ClassDataBase
+Partial Public Class ClassDataBase
     Private fMain As FrmMain
+    Private ReadOnly Sessions(254) As NpgsqlConnection
+    Private ReadOnly SessionLock As New Object
+    Private UseCount As Integer
 
     Public Sub New(ByVal f As FrmMain)
         fMain = f
     End Sub
+
+    '------------------------------------------------------------------------
+    '   接続文字列の作成 (ユーザは常に postgres、"NULL" はパスワード無し)
+    '------------------------------------------------------------------------
+    Private Function ConnectionString(ServerName As String, Port As Integer, Password As String, KeepAlive As Integer, DBName As String) As String
+        Dim sb As New NpgsqlConnectionStringBuilder
+        sb.Host = ServerName
+        sb.Port = Port
+        sb.Username = "postgres"
+        sb.Database = DBName
+        If Password <> "NULL" Then sb.Password = Password
+        If KeepAlive > 0 Then sb.KeepAlive = KeepAlive
+        Return sb.ConnectionString
+    End Function
+
+    '------------------------------------------------------------------------
+    '   設定の接続先へ接続する
+    '------------------------------------------------------------------------
+    Private Function OpenConnection(Optional DBName As String = "zalvero") As NpgsqlConnection
+        Dim conn As New NpgsqlConnection(ConnectionString(fMain.cSetting.DatabaseServerName, fMain.cSetting.DatabaseListenPort,
+                                                          fMain.cSetting.PostgresPassword, fMain.cSetting.KeepAliveTime, DBName))
+        conn.Open()
+        Return conn
+    End Function
+
+    '------------------------------------------------------------------------
+    '   セッション SessNo (開いていなければ一時的な接続) で Work を実行する
+    '   例外はログに書き、ErrorValue を返す
+    '------------------------------------------------------------------------
+    Private Function Run(Of T)(SessNo As Byte, Work As Func(Of NpgsqlConnection, T), ErrorValue As T) As T
+        Interlocked.Increment(UseCount)
+        Try
+            Dim conn As NpgsqlConnection = Nothing
+            SyncLock SessionLock
+                If SessNo < 255 Then conn = Sessions(SessNo)
+            End SyncLock
+            If conn IsNot Nothing Then
+                SyncLock conn
+                    Return Work(conn)
+                End SyncLock
+            End If
+            Using c As NpgsqlConnection = OpenConnection()
+                Return Work(c)
+            End Using
+        Catch ex As Exception
+            fMain.cCommon.LogWrite("データベースエラー:" & ex.Message, 0)
+            Return ErrorValue
+        Finally
+            Interlocked.Decrement(UseCount)
+        End Try
+    End Function
+
+    Private Function Run(Of T)(Work As Func(Of NpgsqlConnection, T), ErrorValue As T) As T
+        Return Run(255, Work, ErrorValue)
+    End Function
+
+    '------------------------------------------------------------------------
+    '   パラメータ付きコマンドの作成
+    '------------------------------------------------------------------------
+    Private Function Command(SQL As String, Conn As NpgsqlConnection, ParamArray Values() As Object) As NpgsqlCommand
+        Dim cmd As New NpgsqlCommand(SQL, Conn)
+        For i As Integer = 0 To Values.Length - 1
+            cmd.Parameters.AddWithValue("p" & i.ToString, If(Values(i), DBNull.Value))
+        Next
+        Return cmd
+    End Function
+
+
 
     Public Function ConnectTest(ServerName As String, Port As Integer, Password As String, KeepAlive As Integer, Form As FrmDatabaseCreate) As Boolean
         Throw New NotImplementedException()
@@ -28,15 +101,43 @@ Public Class ClassDataBase
     End Function
 
     Public Function DB_Open(DBName As String) As Byte
-        Throw New NotImplementedException()
+        ' 空いている番号に新しい接続を置く。接続できないか空きが無ければ 255
+        Dim conn As NpgsqlConnection
+        Try
+            conn = OpenConnection(DBName)
+        Catch ex As Exception
+            fMain.cCommon.LogWrite("データベースに接続できません:" & ex.Message, 0)
+            Return 255
+        End Try
+        SyncLock SessionLock
+            For i As Integer = 0 To Sessions.Length - 1
+                If Sessions(i) Is Nothing Then
+                    Sessions(i) = conn
+                    Return CByte(i)
+                End If
+            Next
+        End SyncLock
+        conn.Dispose()
+        Return 255
     End Function
 
     Public Sub DB_Close(SessNo As Byte)
-        Throw New NotImplementedException()
+        Dim conn As NpgsqlConnection = Nothing
+        SyncLock SessionLock
+            If SessNo < 255 Then
+                conn = Sessions(SessNo)
+                Sessions(SessNo) = Nothing
+            End If
+        End SyncLock
+        If conn IsNot Nothing Then
+            SyncLock conn
+                conn.Dispose()
+            End SyncLock
+        End If
     End Sub
 
     Public Function isUseDatabae() As Boolean
-        Throw New NotImplementedException()
+        Return Interlocked.CompareExchange(UseCount, 0, 0) > 0
     End Function
 
     Public Function GetVersion() As Single
@@ -115,118 +216,6 @@ Public Class ClassDataBase
         Throw New NotImplementedException()
     End Sub
 
-    Public Function GetFilderNumberByPath(SessNo As Byte, FolderPath As String) As Integer
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function GetFilderNameByNumber(FolderNo As Integer) As String
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function GetFilderVolume() As Integer
-        Throw New NotImplementedException()
-    End Function
-
-    Public Sub GetFolderList(FList As List(Of String), SessNo As Byte, token As CancellationToken)
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Sub GetFolderLike(Folder As String, ByRef List As List(Of Integer))
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Sub GetFolderLike(Folder As String, ByRef List As List(Of ClassTreeView.FolderRecoed))
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Function UpdateFolderName(List As List(Of ClassTreeView.FolderRecoed)) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function ChangSortOrder(UserOrder As Boolean, FolderNo As Integer) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Sub GetFileCompareData(SessNo As Byte, FolderNo As Integer, DB_List As List(Of ClassDiscover.FileList))
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Function DeleteFileRecordDelete(SessNo As Byte, token As CancellationToken) As Task
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function SaveImageMother(SessNo As Byte, token As CancellationToken) As Task
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function UpdateImageRecord(Rec As ClassThumbnail.ThumbnailRecord) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function ImageMoveFile(ID As Long, FolderNumber As Integer, FileName As String) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function ChangeNameByImage(FolderNo As Integer) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function GetImageFullPathByID(ID As Long, SessNo As Byte) As String
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function GetImageDataByID(ID As Long) As FrmCompare.Image_data
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function ImageDeleteByID(ID As Long, SessNo As Byte) As Integer
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function ImageDeleteByFullPath(FullPath As String) As Integer
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function GetImageFileVolume() As Long
-        Throw New NotImplementedException()
-    End Function
-
-    Public Sub GetSlidShowImage(RandomOrder As Boolean, CurrentFolder As Boolean, token As CancellationToken)
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Function Get_NearImageCacheData(ID As Long, SessNo As Byte) As ClassImageCompare.CompCacheRecord
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function GetCompareCache() As Task
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function Update_Cache(List As List(Of ClassImageCompare.CompCacheRecord), Form As frmSaveCompareCache) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Sub GetHashByFolderNo(FolderNo As Integer, HASHDic As SortedDictionary(Of Long, ClassImageCompare.HASH))
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Sub GetUnmatchDataByFilderNo(FolderNo As Integer, List As List(Of ClassImageCompare.UnMatchRecord))
-        Throw New NotImplementedException()
-    End Sub
-
-    Public Function UnmatchInsert(S_ID As Long, S_FolderNo As Integer, T_ID As Long, T_FolderNo As Integer) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function GetPerfectMatchInfo(AHASH As Byte(), FileSize As Integer, Width As Integer, Height As Integer) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
-    Public Function MakeTempChche(SQL As String) As Boolean
-        Throw New NotImplementedException()
-    End Function
-
     Public Function GetLastNotify() As Integer
         Throw New NotImplementedException()
     End Function
@@ -286,9 +275,4 @@ Public Class ClassDataBase
     Public Function ReInitial() As Boolean
         Throw New NotImplementedException()
     End Function
-
-    Public WriteOnly Property Set_FrmQuick As FrmQuickSearch
-        Set(ByVal value As FrmQuickSearch)
-        End Set
-    End Property
 End Class
