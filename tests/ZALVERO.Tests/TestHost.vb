@@ -1,0 +1,50 @@
+Imports Npgsql
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Shared test fixture: one FrmMain built as the program builds it (not shown), pointed at the
+''' PostgreSQL server on 127.0.0.1 (port ZALVERO_PGPORT or 5432, postgres password zalvero-pg),
+''' and a fresh zalvero database made from the program's own templates.
+''' </summary>
+Public Module TestHost
+    Public ReadOnly Port As Integer = CInt(If(Environment.GetEnvironmentVariable("ZALVERO_PGPORT"), "5432"))
+    Public Const Password As String = "zalvero-pg"
+    Private _Main As FrmMain
+
+    Public Function Main() As FrmMain
+        If _Main Is Nothing Then
+            _Main = New FrmMain
+            _Main.cSetting.DatabaseServerName = "127.0.0.1"
+            _Main.cSetting.DatabaseListenPort = Port
+            _Main.cSetting.PostgresPassword = Password
+        End If
+        Return _Main
+    End Function
+
+    ''' <summary>
+    ''' Drops the zalvero database and role, then runs every template folder in order, each file
+    ''' as one command, as postgres on the database that FrmDatabaseCreate uses for that step.
+    ''' </summary>
+    Public Sub ResetDatabase()
+        Dim f As FrmMain = Main()
+        Exec("postgres", "DROP DATABASE IF EXISTS zalvero WITH (FORCE)")
+        Exec("postgres", "DROP ROLE IF EXISTS zalvero")
+        Dim root As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Template", "SQL3.0.0")
+        For Each dir As String In Directory.GetDirectories(root).OrderBy(Function(d) d)
+            Dim db As String = If(Path.GetFileName(dir) < "03", "postgres", "zalvero")
+            For Each file As String In Directory.GetFiles(dir)
+                Exec(db, IO.File.ReadAllText(file))
+            Next
+        Next
+    End Sub
+
+    Public Sub Exec(DBName As String, SQL As String)
+        Using conn As New NpgsqlConnection($"Host=127.0.0.1;Port={Port};Username=postgres;Password={Password};Database={DBName};Pooling=false")
+            conn.Open()
+            Using cmd As New NpgsqlCommand(SQL, conn)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+End Module
