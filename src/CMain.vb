@@ -1,5 +1,7 @@
 Imports System.Threading
 Public Class CMain
+    ' 動いているフォーム。例外の通知はこのフォームのログに書く(FrmMain の既定のインスタンスはスレッドごとに別のフォームになる)
+    Private Shared fMain As FrmMain
 
     <STAThread>
     Public Shared Sub Main()
@@ -28,7 +30,8 @@ Public Class CMain
             'UnhandledExceptionイベントハンドラを追加
             AddHandler Thread.GetDomain().UnhandledException, AddressOf Application_UnhandledException
 
-            Application.Run(New FrmMain)
+            fMain = New FrmMain
+            Application.Run(fMain)
         Finally
             ' Only the owner may release the mutex, and ReleaseMutex throws otherwise.
             If hasHandle Then
@@ -75,20 +78,20 @@ Public Class CMain
         ' The message and stack are split so that each line becomes its own indented log entry.
         cos = Split(ex.Message, vbNewLine)
         ss = Split(ex.StackTrace, vbNewLine)
-        FrmMain.cCommon.LogWrite(extraMessage, 0)
-        FrmMain.cCommon.LogWrite("エラーが発生しました。", 0)
-        FrmMain.cCommon.LogWrite("【エラー内容】", 0)
+        fMain.cCommon.LogWrite(extraMessage, 0)
+        fMain.cCommon.LogWrite("エラーが発生しました。", 0)
+        fMain.cCommon.LogWrite("【エラー内容】", 0)
         For Each s As String In cos
-            FrmMain.cCommon.LogWrite("   " & s, 0)
+            fMain.cCommon.LogWrite("   " & s, 0)
         Next
-        FrmMain.cCommon.LogWrite("【スタックトレース】", 0)
+        fMain.cCommon.LogWrite("【スタックトレース】", 0)
         For Each s As String In ss
-            FrmMain.cCommon.LogWrite("   " & s, 0)
+            fMain.cCommon.LogWrite("   " & s, 0)
         Next
         'MessageBoxを表示する
         MessageBox.Show(mes, "エラーが発生しました", MessageBoxButtons.OK, MessageBoxIcon.Error)
-        FrmMain.FourceEndFlag = True
-        FrmMain.cCommon.LogWrite("異常終了しました。", 0)
+        fMain.FourceEndFlag = True
+        fMain.cCommon.LogWrite("異常終了しました。", 0)
         End
     End Sub
 End Class

@@ -8,11 +8,31 @@ Public Class ClassDirectoryIO
         fMain = f
     End Sub
 
+    ''' <summary>
+    ''' 親フォルダも含めて作成する。既にある場合も True
+    ''' </summary>
     Public Function CreateDirectory(ByVal Path As String, ByRef ErrorMessage As String) As Boolean
-        Throw New NotImplementedException()
+        Try
+            System.IO.Directory.CreateDirectory(Path)
+            Return True
+        Catch ex As Exception
+            ErrorMessage = Path & vbCrLf & "のフォルダを作成できませんでした。" & vbCrLf & ex.Message
+            fMain.cCommon.LogWrite("フォルダの作成に失敗しました。" & Path & " " & ex.Message, 0)
+            Return False
+        End Try
     End Function
 
+    ''' <summary>
+    ''' フォルダを中身ごとごみ箱へ移す
+    ''' </summary>
     Public Function DeleteDirectory(ByVal Path As String, ByRef ErrorMessage As String) As Boolean
-        Throw New NotImplementedException()
+        Try
+            FileIO.FileSystem.DeleteDirectory(fMain.cCommon.PathDeForming(Path), FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+            Return True
+        Catch ex As Exception
+            ErrorMessage = Path & vbCrLf & "のフォルダを削除できませんでした。" & vbCrLf & ex.Message
+            fMain.cCommon.LogWrite("フォルダの削除に失敗しました。" & Path & " " & ex.Message, 0)
+            Return False
+        End Try
     End Function
 End Class

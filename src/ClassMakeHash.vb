@@ -73,7 +73,7 @@ Public Class ClassMakeHash
         Try
             grayImage = gray.Apply(img)
         Catch ex As System.Runtime.InteropServices.ExternalException
-            img = FrmMain.cCommon.ConvertJPG(Path)
+            img = fMain.cCommon.ConvertJPG(Path)
             grayImage = gray.Apply(img)
         Catch ex As AForge.Imaging.UnsupportedImageFormatException
             ' Grayscale rejects input that is already 8bpp, so such an image is used as it is.

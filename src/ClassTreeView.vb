@@ -113,10 +113,11 @@ Public Class ClassTreeView
             End Try
 
 
-            ' Only fixed and network drives are added. Text is "label (X:)", e.g. "Data (C:)".
+            ' Only fixed and network drives are added. Text is "label (X:)", e.g. "Data (C:)", or
+            ' "/ (/)" for the root under Mono on Linux.
             ' BeforeExpand reads the drive back from inside the parentheses.
             If tDrv.DriveType = DriveType.Fixed Or tDrv.DriveType = DriveType.Network Then
-                rootNode.Nodes.Add(tDrv.Name, DrvLabel & " (" & tDrv.ToString.Substring(0, 2) + ")",
+                rootNode.Nodes.Add(tDrv.Name, DrvLabel & " (" & tDrv.Name.TrimEnd("\"c) + ")",
                                        ImageIndex, ImageIndex)
             End If
         Next
@@ -171,7 +172,9 @@ Public Class ClassTreeView
                 End If
 
                 ' Expanding the root lists one level under every child and replaces what each
-                ' held. These nodes get no "dummy" child.
+                ' held. These nodes get no "dummy" child. A special folder that does not exist
+                ' (e.g. Desktop on Linux) is left empty.
+                If Not Directory.Exists(targetFolder) Then Continue For
                 Dim subDirectoryList As String() = Directory.GetDirectories(targetFolder, "*", SearchOption.TopDirectoryOnly)
                 If subDirectoryList Is Nothing Then Exit Sub
                 If Not IsNothing(subDirectoryList) Then
@@ -198,9 +201,8 @@ Public Class ClassTreeView
                         End If
 
                         If (createFlag) Then
-                            Dim nodeNames() As String = Split(subDirectory, "\")
                             pcNode.Nodes.Add(subDirectory,
-                                            nodeNames(UBound(nodeNames)),
+                                            Path.GetFileName(subDirectory),
                                             CInt(TreeViewIcon.Folder),
                                             CInt(TreeViewIcon.SelectedFolder))
                         End If
@@ -219,7 +221,7 @@ Public Class ClassTreeView
         ' tmpPath2 is compared with FullPath minus its leading "PC\". When it still starts with
         ' "PC\", the first two segments are dropped: "PC\X\Y\Z" gives "\Y\Z".
         If tmpPath2 <> currentPath.Substring(3, Len(currentPath) - 3).Replace("\\", "\") Then
-            If tmpPath2.Substring(0, 3) = "PC\" Then
+            If tmpPath2.StartsWith("PC\") Then
                 Dim tmpList As String() = Split(tmpPath2, "\")
                 Dim i As Integer
                 For i = 2 To UBound(tmpList)
@@ -274,9 +276,8 @@ Public Class ClassTreeView
 
 
             If (createFlag) Then
-                Dim node() As String = Split(subDirectory, "\")
                 Dim newNode = currentNode.Nodes.Add(subDirectory,
-                                                    node(UBound(node)),
+                                                    Path.GetFileName(subDirectory),
                                                     CInt(TreeViewIcon.Folder),
                                                     CInt(TreeViewIcon.SelectedFolder))
                 errMsg = ""

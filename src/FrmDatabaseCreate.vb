@@ -74,7 +74,7 @@ Public Class FrmDatabaseCreate
         MessageBox.Show("データベースの作成が終わっていません。" & vbCrLf &
                         "プログラムを終了します。", "ZALVERO プログラム終了", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         ' ログ出力
-        FrmMain.cCommon.LogWrite("データベースの未作成でプログラム終了", 0)
+        fMain.cCommon.LogWrite("データベースの未作成でプログラム終了", 0)
         End
     End Sub
 

@@ -61,8 +61,9 @@ Public Class FrmEviroment
         fMain.cCommon.LogWrite("FrmEviromentが開いた", 0)
         If InitialFlag Then
             ' Takes the drive root of the Windows folder, so "C:\Windows" gives "C:\" and the
-            ' default folder is "C:\ZALVERO_Moved_File".
-            Dim S As String = Environment.GetFolderPath(Environment.SpecialFolder.Windows).Substring(0, 3)
+            ' default folder is "C:\ZALVERO_Moved_File". Under Mono on Linux the Windows folder is
+            ' empty and the root is "/".
+            Dim S As String = Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows) & "\")
             ' Setting the unreadable-file path fires its TextChanged, which copies it to the other
             ' four while chkUseEqualFolder is checked. The other four are still set explicitly
             ' here.

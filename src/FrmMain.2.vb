@@ -268,9 +268,10 @@ Partial Public Class FrmMain
         End Set
     End Property
     Private Sub MenuEditEnable()
-        ' CurrentPath must not be Nothing here. A path of exactly three characters disables folder
-        ' delete, folder rename and FileRenameMenu; any other length enables them.
-        If CurrentPath.Length = 3 Then
+        ' CurrentPath must not be Nothing here. A path of up to three characters ("PC\", "C:\", the
+        ' root "/" under Mono on Linux) disables folder delete, folder rename and FileRenameMenu;
+        ' any longer one enables them.
+        If CurrentPath.Length <= 3 Then
             DeleteFolderMenu = False
             RenameFolderMenu = False
             FileRenameMenu = False
@@ -1004,15 +1005,9 @@ Partial Public Class FrmMain
 
             Dim TreeFullPath As String = String.Empty
             If Not node Is Nothing Then
-                TreeFullPath = node.FullPath
-                ' Node paths are expected to hold the drive in brackets inside a label, e.g. "Data
-                ' (D:)\Photos". The text after "(" gives "D:" and the text after ")" gives
-                ' "\Photos", so TreeFullPath becomes "D:\Photos". A node path without "(" and ")"
-                ' makes the index 1 lookups throw.
-                Dim _trPath() = Split(TreeFullPath, "(")
-                Dim _Drv As String = _trPath(1).Substring(0, 2)
-                _trPath = Split(TreeFullPath, ")")
-                TreeFullPath = _Drv & _trPath(1)
+                ' The node's folder as GetPathWithTreeView gives it, e.g. "PC\Data (D:)\Photos"
+                ' becomes "D:\Photos".
+                TreeFullPath = cCommon.PathDeForming(cCommon.GetPathWithTreeView(node.FullPath))
             End If
 
 

@@ -122,9 +122,9 @@ Partial Public Class FrmMain
         ' For example, "D:\Photos\Trip" splits into {"D:", "Photos", "Trip"}. Element 0 is the
         ' drive, and the rest are matched one by one against node texts.
         SubStrings = Split(TargetPath, "\")
-        Dim dri As New DriveInfo(SubStrings(0))
+        Dim dri As New DriveInfo(Path.GetPathRoot(TargetPath))
         'で、コンピュータを選択した時、第1段階かつドライブ選択位置がわかる
-        DriveLabel = dri.VolumeLabel & " (" & SubStrings(0) & ")"
+        DriveLabel = dri.VolumeLabel & " (" & dri.Name.TrimEnd("\"c) & ")"
 
 
         For Each cNode In GetAllNodes(TView.Nodes)
