@@ -174,13 +174,12 @@ Public Class ClassFilesystemWatcher
                             '一致した場合
                             aThumbnail.FileName = IO.Path.GetFileName(d.FilePath)
                             fMain.cThbnail.ThumbnailList(ii) = aThumbnail
-                            Disped = True
-                            Exit For
-                        Else
                             If Not fMain.cDB.UpdateImageRecord(aThumbnail) Then
                                 MessageBox.Show("データベースの更新に失敗しました。", "ZALVERO", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                 Exit Sub
                             End If
+                            Disped = True
+                            Exit For
                         End If
                     Next
                 Case 3

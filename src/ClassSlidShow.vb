@@ -99,9 +99,9 @@ Public Class ClassSlidshow
         Else
             SlidShowInterbal = fMain.cSSConfig.SingleDisplayInterval * 1000
         End If
-        ' A bounded queue, so adding blocks once it holds (monitors - 1) * 4 images. With 3
-        ' monitors that is 8.
-        ImageQ = New Concurrent.BlockingCollection(Of Image)(New Concurrent.ConcurrentQueue(Of Image), (MultiMonitor.Count - 1) * 4)
+        ' A bounded queue, so adding blocks once it holds monitors * 4 images. With one monitor
+        ' that is 4.
+        ImageQ = New Concurrent.BlockingCollection(Of Image)(New Concurrent.ConcurrentQueue(Of Image), MultiMonitor.Count * 4)
 
         f0 = New FrmFullScreen(fMain)
         f1 = New FrmFullScreen(fMain)
