@@ -131,7 +131,7 @@ Public Class CommonTests
     End Sub
 
     <Fact>
-    Public Sub FolderMakeAndDelete()
+    Public Sub FolderMakeAndDeleteAndNames()
         Dim d As String = TempDir()
         Dim err As String = Nothing
         Dim p As String = f.cCommon.PathForming(d) & "new\sub"
@@ -143,6 +143,10 @@ Public Class CommonTests
         Assert.False(String.IsNullOrEmpty(err))
         Assert.True(f.cDirectoryIO.DeleteDirectory(f.cCommon.PathForming(d), err))
         Assert.False(Directory.Exists(d))
+        ' Names for a new folder or a renamed image: forbidden characters, Shift_JIS byte length.
+        Assert.False(f.cCommon.FileNameValidtion("a" & Path.GetInvalidFileNameChars()(0) & "b"))
+        Assert.True(f.cCommon.FileNameValidtion("写真 2020"))
+        Assert.Equal(5, f.cCommon.LenB("写真a"))
     End Sub
 
     <Fact>
