@@ -1,0 +1,1 @@
+CREATE ROLE zalvero WITH NOLOGIN;

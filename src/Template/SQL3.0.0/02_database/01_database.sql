@@ -1,0 +1,1 @@
+CREATE DATABASE zalvero WITH OWNER = zalvero ENCODING = 'UTF8' TEMPLATE = template0;
