@@ -4,16 +4,17 @@ Imports Npgsql
 ''' <summary>
 ''' Folders, images, comparison data and the slideshow source.
 ''' Folder names are stored without a trailing separator; a full path is folder, separator, file
-''' name. Under Mono "\" is read as "/" (as MONO_IOMAP does), so the paths match FileInfo.FullName.
+''' name. Under Mono a folder is stored as FileInfo.FullName gives it ("\" read as "/", as
+''' MONO_IOMAP does), so the import's comparison with FullName holds there too.
 ''' </summary>
 Partial Public Class ClassDataBase
     Private fQuick As FrmQuickSearch
 
     '------------------------------------------------------------------------
-    '   フォルダ名の正規形 (末尾の区切りを一つ除く) とフルパス
+    '   フォルダ名の正規形 (末尾の \ を一つ除く。Mono では FullName と同じ形) とフルパス
     '------------------------------------------------------------------------
     Private Shared Function FolderKey(Folder As String) As String
-        Folder = Folder.Replace("\"c, IO.Path.DirectorySeparatorChar)
+        If IO.Path.DirectorySeparatorChar = "/"c Then Folder = IO.Path.GetFullPath(Folder.Replace("\"c, "/"c))
         If Folder.EndsWith(IO.Path.DirectorySeparatorChar) Then Folder = Folder.Substring(0, Folder.Length - 1)
         Return Folder
     End Function
