@@ -16,7 +16,7 @@ Public Class ClassBitmapHandeling
         _bmp = original
         ' The offset math below assumes 3 bytes per pixel, which this format guarantees. The
         ' bitmap stays locked until Terminate.
-        _img = _bmp.LockBits(New Rectangle(0, 0, _bmp.Width, _bmp.Height), ImageLockMode.ReadWrite, PixelFormat.Format24bppRgb)
+        _img = _bmp.LockBits(New Rectangle(0, 0, _bmp.Width, _bmp.Height), ImageLockMode.ReadOnly, PixelFormat.Format24bppRgb)
     End Sub
 
     Public Sub Terminate()
