@@ -18,7 +18,7 @@ Namespace AForge.Imaging.Filters
             If Array.IndexOf(formats, image.PixelFormat) < 0 Then
                 Throw New UnsupportedImageFormatException("Source pixel format is not supported by the filter.")
             End If
-            Return Image.GetPixelFormatSize(image.PixelFormat) \ 8
+            Return System.Drawing.Image.GetPixelFormatSize(image.PixelFormat) \ 8
         End Function
 
         Public Function Read(ByVal image As Bitmap, ByVal ps As Integer) As Byte()
