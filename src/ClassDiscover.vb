@@ -355,7 +355,7 @@ Public Class ClassDiscover
             End If
             Dim InvalidFile As Boolean = True
             '不完全な画像シグネチャやヘッダのファイル
-            Dim ValidImage = fMain.cCommon.ValidImageFile(fMain.cCommon.PathForming(FolderName) & FileItem.ToString, InvalidFile)
+            Dim ValidImage = fMain.cCommon.ValidImageFile(fMain.cCommon.PathForming(FolderName) & FileItem.Name, InvalidFile)
             ' With move folder 1 in use, an image that fails validation is moved unless
             ' InvalidFile comes back True. Files smaller than SmallFileSize go to folder 2. The
             ' rest are listed only if valid.

@@ -414,7 +414,7 @@ Partial Public Class FrmMain
                 OrElse Not Directory.Exists(WatchePath) Then Exit Sub
 
         Try
-            FSWatcher.Path = WatchePath
+            FSWatcher.Path = Path.GetFullPath(WatchePath)                  'Mono は \ 区切りのパスでは通知しない
             FSWatcher.EnableRaisingEvents = True
         Catch ex As IOException
             PlaySound(5)
