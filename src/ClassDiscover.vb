@@ -67,7 +67,9 @@ Public Class ClassDiscover
     Public WriteOnly Property CancelRequestErase As Boolean
         Set(value As Boolean)
 
-            ' The assigned value is ignored; any assignment creates a new token source.
+            ' The assigned value is ignored; any assignment creates a new token source and clears
+            ' the cancel request.
+            CancelRequestFlag = False
             cts = Nothing
             cts = New CancellationTokenSource
         End Set

@@ -414,7 +414,7 @@ Public Class ClassFileOperation
                     Dim fExt As String = Path.GetExtension(Str).ToUpper
 
                     '同一フォルダへのドラッグアンドドロップは許さない
-                    If (fMain.cCommon.PathForming(Path.GetDirectoryName(Str))).ToUpper = S.ToUpper Then
+                    If Path.GetFullPath(fMain.cCommon.PathForming(Path.GetDirectoryName(Str))).ToUpper = Path.GetFullPath(S).ToUpper Then   'Mono では区切りが / と \ で異なる
                         fMain.MessageDisplay("同一フォルダでのドラッグアンドドロップは、処理できません。", False)
                         fMain.PlaySound(CEnum.SoundEffect.Warning)
                         Exit Sub
