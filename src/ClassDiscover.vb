@@ -216,29 +216,29 @@ Public Class ClassDiscover
 
             ' A folder is skipped when its upper-cased path occurs anywhere inside one of the
             ' configured move-destination paths.
-            Dim UpperPath = dir.ToUpper
+            Dim UpperPath = Path.GetFullPath(dir).ToUpper                                 'Mono では / と \ が混ざるので両方を正規形にする
             If Not IsNothing(fMain.cMoveFolder.NotReadFolder) Then
-                If InStr(fMain.cMoveFolder.NotReadFolder.ToUpper, UpperPath) > 0 Then
+                If InStr(Path.GetFullPath(fMain.cMoveFolder.NotReadFolder).ToUpper, UpperPath) > 0 Then
                     DeleteFolderFlag = True
                 End If
             End If
             If Not IsNothing(fMain.cMoveFolder.NotImageFolder) Then
-                If InStr(fMain.cMoveFolder.NotImageFolder.ToUpper, UpperPath) > 0 Then
+                If InStr(Path.GetFullPath(fMain.cMoveFolder.NotImageFolder).ToUpper, UpperPath) > 0 Then
                     DeleteFolderFlag = True
                 End If
             End If
             If Not IsNothing(fMain.cMoveFolder.SmallFileFolder) Then
-                If InStr(fMain.cMoveFolder.SmallFileFolder.ToUpper, UpperPath) > 0 Then
+                If InStr(Path.GetFullPath(fMain.cMoveFolder.SmallFileFolder).ToUpper, UpperPath) > 0 Then
                     DeleteFolderFlag = True
                 End If
             End If
             If Not IsNothing(fMain.cMoveFolder.DeleteFileFolder) Then
-                If InStr(fMain.cMoveFolder.DeleteFileFolder.ToUpper, UpperPath) > 0 Then
+                If InStr(Path.GetFullPath(fMain.cMoveFolder.DeleteFileFolder).ToUpper, UpperPath) > 0 Then
                     DeleteFolderFlag = True
                 End If
             End If
             If Not IsNothing(fMain.cMoveFolder.DuplexImageFolder) Then
-                If InStr(fMain.cMoveFolder.DuplexImageFolder.ToUpper, UpperPath) > 0 Then
+                If InStr(Path.GetFullPath(fMain.cMoveFolder.DuplexImageFolder).ToUpper, UpperPath) > 0 Then
                     DeleteFolderFlag = True
                 End If
             End If

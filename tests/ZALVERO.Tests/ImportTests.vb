@@ -1,0 +1,136 @@
+Imports System.Drawing.Imaging
+Imports System.Reflection
+Imports Npgsql
+
+''' <summary>
+''' The image import through the program's own ClassDiscover, started as TView_AfterSelect starts
+''' it with the folder in the tree's form ("\a\b\" on Linux, where the file system answers with
+''' "/"), on a fresh database, with generated images. The form's messages are pumped while
+''' waiting, since the import tasks Invoke the form.
+''' </summary>
+Public Class ImportTests
+    Private ReadOnly f As FrmMain = TestHost.Main()
+    Private ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "zalvero-import")
+    Private ReadOnly Pics As String = Path.Combine(Root, "pics")
+    Private ReadOnly Moved As String = Path.Combine(Root, "moved")
+
+    Public Sub New()
+        TestHost.ResetDatabase()
+        If Directory.Exists(Root) Then Directory.Delete(Root, True)
+        Directory.CreateDirectory(Pics)
+        ' as FrmMain_Load after the first start: settings from the database, the move folders
+        ' (non-images moved), a trial licence, the thumbnail boxes and the folder watcher
+        f.cSysConfig.Load()
+        f.cMoveFolder.Load()
+        f.cFMExc.Load()
+        f.cMoveFolder._Set(0, True, "640,480,0")
+        For k = 1 To 5
+            f.cMoveFolder._Set(k, k = 1, Moved)
+        Next
+        f.LicenseVolume = 20000
+        Assert.NotEqual(IntPtr.Zero, f.Handle)                  ' the window exists (the tasks Invoke it)
+        f.cThbnail.Initialize()
+        Dim w = GetType(FrmMain).GetField("FSWatcher", BindingFlags.Instance Or BindingFlags.NonPublic)
+        If w.GetValue(f) Is Nothing Then GetType(FrmMain).GetMethod("FileSystemWatcher_Init", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, Nothing)
+        f.cThbnail.ThumbnailList.Clear()
+    End Sub
+
+    Private Sub MakeImage(FilePath As String, Seed As Integer)
+        Dim r As New Random(Seed)
+        Using bm As New Bitmap(320, 240), g As Graphics = Graphics.FromImage(bm)
+            For y = 0 To 239 Step 16
+                For x = 0 To 319 Step 16
+                    Using b As New SolidBrush(Color.FromArgb(r.Next(256), r.Next(256), r.Next(256)))
+                        g.FillRectangle(b, x, y, 16, 16)
+                    End Using
+                Next
+            Next
+            bm.Save(FilePath, ImageFormat.Jpeg)
+        End Using
+    End Sub
+
+    Private Function Names() As String()
+        Dim l As New List(Of String)
+        Using conn As New NpgsqlConnection($"Host=127.0.0.1;Port={TestHost.Port};Username=postgres;Password={TestHost.Password};Database=zalvero;Pooling=false")
+            conn.Open()
+            Using cmd As New NpgsqlCommand("SELECT file_name FROM zalvero.image ORDER BY file_name", conn), r = cmd.ExecuteReader()
+                While r.Read()
+                    l.Add(r.GetString(0))
+                End While
+            End Using
+        End Using
+        Return l.ToArray()
+    End Function
+
+    Private Sub WaitFor(Done As Func(Of Boolean))
+        Dim sw = Stopwatch.StartNew()
+        Do Until Done() OrElse sw.ElapsedMilliseconds > 60000
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+        Assert.True(Done())
+    End Sub
+
+    ''' <summary>TView_AfterSelect: the tree's path, its folder number, a new ClassDiscover, Start.</summary>
+    Private Sub SelectFolder(Folder As String, Optional SingleFolder As Boolean = True)
+        SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        f.CurrentPath = f.cCommon.GetPathWithTreeView(Folder.Replace("/", "\"))
+        f.CurrentPathNumber = f.GetFolderNumber(f.cCommon.PathDeForming(f.CurrentPath))
+        f.DiscoverAfterDisposal = 1                             ' Multi: no statistics box
+        f.cDiscover = New ClassDiscover(f) With {.SingleFolderFlag = SingleFolder}
+        f.cDiscover.Start(f.CurrentPath)
+        WaitFor(Function() Not f.cDiscover.isRun)
+    End Sub
+
+    <Fact>
+    Public Sub OpeningAFolderImportsItsImagesOnceAndFollowsTheDisk()
+        For i = 1 To 3
+            MakeImage(Path.Combine(Pics, "p" & i & ".jpg"), i)
+        Next
+        File.Copy(Path.Combine(Pics, "p1.jpg"), Path.Combine(Pics, "dup.jpg"))
+        File.WriteAllText(Path.Combine(Pics, "notes.txt"), "not an image")
+        SelectFolder(Pics)
+        Assert.Equal({"dup.jpg", "p1.jpg", "p2.jpg", "p3.jpg"}, Names())
+        Assert.Equal(4L, f.cDiscover.ReadFileCount)
+        Assert.Equal({"dup.jpg", "p1.jpg", "p2.jpg", "p3.jpg"}, f.cThbnail.ThumbnailList.Select(Function(t) t.FileName).ToArray())
+        Assert.True(f.cThbnail.ThumbnailList.All(Function(t) t.Thumbnail.Length > 0 AndAlso t.Width = 320))
+        ' the non-image went to <move folder>\NotImage\<its folder>
+        Assert.False(File.Exists(Path.Combine(Pics, "notes.txt")))
+        Assert.Single(Directory.GetFiles(Path.Combine(Moved, "NotImage"), "notes.txt", SearchOption.AllDirectories))
+        ' opened again: nothing new, the thumbnails come from the database
+        SelectFolder(Pics)
+        Assert.Equal(0L, f.cDiscover.ReadFileCount)
+        Assert.Equal(4, f.cThbnail.ThumbnailList.Count)
+        ' a file deleted outside: its record and thumbnail go
+        File.Delete(Path.Combine(Pics, "p2.jpg"))
+        SelectFolder(Pics)
+        Assert.Equal({"dup.jpg", "p1.jpg", "p3.jpg"}, Names())
+        Assert.Equal(3, f.cThbnail.ThumbnailList.Count)
+    End Sub
+
+    ''' <summary>
+    ''' Paths from the file system ("/" under Mono) and from the tree or settings ("\") must meet:
+    ''' the move folders are skipped in a recursive import, the watcher on the tree's path reports
+    ''' a new file, and a drop from the folder shown is refused.
+    ''' </summary>
+    <Fact>
+    Public Sub FileSystemPathsMeetTheTreesAndTheSettingsPaths()
+        MakeImage(Path.Combine(Pics, "a.jpg"), 1)
+        Directory.CreateDirectory(Path.Combine(Moved, "TrashBox"))
+        MakeImage(Path.Combine(Moved, "TrashBox", "trash.jpg"), 2)
+        SelectFolder(Root, False)
+        Assert.Equal({"a.jpg"}, Names())
+
+        SelectFolder(Pics)
+        MakeImage(Path.Combine(Root, "new.jpg"), 3)
+        File.Move(Path.Combine(Root, "new.jpg"), Path.Combine(Pics, "new.jpg"))
+        WaitFor(Function() Names().Length = 2 AndAlso Not f.cDiscover.isRun)
+        Assert.Equal({"a.jpg", "new.jpg"}, Names())
+
+        f.cThbnail.URLFlag = False
+        f.cThbnail.DropFiles = {Path.Combine(Pics, "a.jpg")}
+        f.cFileOpe.FileMoveWithDrop()
+        Assert.Equal({"a.jpg", "new.jpg"}, Directory.GetFiles(Pics).Select(Function(p) Path.GetFileName(p)).OrderBy(Function(n) n).ToArray())
+        f.FileSystemWatcher_Stop()
+    End Sub
+End Class
