@@ -29,6 +29,8 @@ Partial Public Class FrmMain
             ' comparison.
             If frmCS.NotSelectNode = True Then
                 FileSystemWatcher_Start(CurrentPath)
+                VScrollBar.Visible = True
+                ImageSearch_isRun = False
                 Exit Sub
             End If
         End Using
