@@ -1,3 +1,4 @@
+Imports Npgsql
 Public Class CleanerTests
 
     ''' <summary>
@@ -8,6 +9,7 @@ Public Class CleanerTests
     Public Sub RemovesTheRecordWhoseFileIsGoneAndKeepsTheOther()
         Dim f As FrmMain = TestHost.Main()
         TestHost.ResetDatabase()
+        NpgsqlConnection.ClearAllPools()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "zalvero-cleaner")
         Directory.CreateDirectory(dir)
         File.WriteAllBytes(Path.Combine(dir, "keep.jpg"), {1, 2, 3})
@@ -27,7 +29,7 @@ Public Class CleanerTests
         Loop
 
         Assert.False(f.cBackCleaner.isRun)
-        Assert.Equal(Path.Combine(dir, "keep.jpg"), f.cDB.GetImageFullPathByID(1, 255).Replace("\", "/"))
+        Assert.Equal(Path.Combine(dir, "keep.jpg"), f.cDB.GetImageFullPathByID(1, 255))
         Assert.Null(f.cDB.GetImageFullPathByID(2, 255))
         Assert.Equal(1L, f.TotalFiles)
         Assert.True(f.DatabaseMaintenanceAtEnd)
@@ -41,6 +43,7 @@ Public Class CleanerTests
     Public Sub CancelStopsTheCleanUpPromptly()
         Dim f As FrmMain = TestHost.Main()
         TestHost.ResetDatabase()
+        NpgsqlConnection.ClearAllPools()
         TestHost.Exec("zalvero", "INSERT INTO zalvero.folder (folder_number, folder_name) VALUES (1, '" & Path.Combine(Path.GetTempPath(), "zalvero-none") & "');" &
                       "INSERT INTO zalvero.image (folder_number, file_name, file_size, width, height, create_date, update_date) " &
                       "SELECT 1, 'x' || g || '.jpg', 1, 1, 1, now(), now() FROM generate_series(1, 20000) g")
@@ -57,6 +60,6 @@ Public Class CleanerTests
         Loop
 
         Assert.False(f.cBackCleaner.isRun)
-        Assert.True(f.cDB.GetImageFileVolume() > 15000)
+        Assert.Equal(20000L, f.cDB.GetImageFileVolume())
     End Sub
 End Class
