@@ -5,8 +5,8 @@ Imports System.Reflection
 Public Class CompareSettingTests
 
     ''' <summary>
-    ''' Answers every message box with Answer and every FrmCompare with Close while the test thread
-    ''' is inside ShowDialog; records "caption:text" of the boxes and the title of FrmCompare.
+    ''' Answers every message box with Answer and closes FrmCompare once its comparison has ended, while
+    ''' the test thread is inside ShowDialog; records "caption:text" of the boxes and the title of FrmCompare.
     ''' </summary>
     Private Class Answerer
         Implements IDisposable
@@ -18,7 +18,7 @@ Public Class CompareSettingTests
                                        If fm.GetType().Name = "MessageBoxForm" Then
                                            Seen.Add(fm.Text & ":" & CStr(fm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fm)))
                                            fm.DialogResult = Answer
-                                       ElseIf TypeOf fm Is FrmCompare AndAlso fm.Visible Then
+                                       ElseIf TypeOf fm Is FrmCompare AndAlso fm.Controls.Find("lblMessage", True)(0).Text <> "" AndAlso Not TestHost.Main().cImageCompare.IsRun Then
                                            Seen.Add(fm.Text)
                                            fm.Close()
                                        End If
