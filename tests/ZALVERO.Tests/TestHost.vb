@@ -30,6 +30,8 @@ Public Module TestHost
         Dim f As FrmMain = Main()
         Exec("postgres", "DROP DATABASE IF EXISTS zalvero WITH (FORCE)")
         Exec("postgres", "DROP ROLE IF EXISTS zalvero")
+        ' 削除されたデータベースへのプール済み接続を使わせない
+        NpgsqlConnection.ClearAllPools()
         Dim root As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Template", "SQL3.0.0")
         For Each dir As String In Directory.GetDirectories(root).OrderBy(Function(d) d)
             Dim db As String = If(Path.GetFileName(dir) < "03", "postgres", "zalvero")
