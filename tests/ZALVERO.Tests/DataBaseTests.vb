@@ -32,6 +32,29 @@ Public Class DataBaseTests
         For Each d In {"06_function", "07_Trigger", "08_View"}
             Directory.CreateDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Template", "SQL3.0.0", d))
         Next
+        ' テストでは Application.StartupPath がテストホストのフォルダなので、テンプレートのある出力フォルダを ExecPath にする
+        Dim execPathField = GetType(FrmMain).GetField("_ExecPath", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim execPath = execPathField.GetValue(f)
+        execPathField.SetValue(f, AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c, "\"c) & "\")
+        Try
+            RunSetupSteps()
+        Finally
+            execPathField.SetValue(f, execPath)
+        End Try
+
+        Assert.Equal(1L, CLng(Scalar("SELECT count(*) FROM zalvero.license")))
+        Assert.NotEqual(CType(CEnum.License.Trial, String), Scalar("SELECT license_cd FROM zalvero.license").ToString)
+
+        Dim cDB As New ClassDataBase(f)
+        Assert.True(cDB.GetVersion >= 12.0F)
+        Assert.Equal(1.0F, cDB.GetZALVEROVersion)
+        f.cLicense.UserInfo = Nothing
+        f.cLicense.Load()
+        Assert.Equal(CType(CEnum.License.Trial, String), f.cLicense.UserInfo.LicenseCD)
+        Assert.Equal("0", f.cLicense.UserInfo.Error_count)
+    End Sub
+
+    Private Sub RunSetupSteps()
         Using frm As New FrmDatabaseCreate(f)
             Control(frm, "radOtherComputer").Checked = True
             Control(frm, "txtServerName").Text = "127.0.0.1"
@@ -47,16 +70,6 @@ Public Class DataBaseTests
                 Assert.True(r Is Nothing OrElse CBool(r), stepName)
             Next
         End Using
-        Assert.Equal(1L, CLng(Scalar("SELECT count(*) FROM zalvero.license")))
-        Assert.NotEqual(CType(CEnum.License.Trial, String), Scalar("SELECT license_cd FROM zalvero.license").ToString)
-
-        Dim cDB As New ClassDataBase(f)
-        Assert.True(cDB.GetVersion >= 12.0F)
-        Assert.Equal(1.0F, cDB.GetZALVEROVersion)
-        f.cLicense.UserInfo = Nothing
-        f.cLicense.Load()
-        Assert.Equal(CType(CEnum.License.Trial, String), f.cLicense.UserInfo.LicenseCD)
-        Assert.Equal("0", f.cLicense.UserInfo.Error_count)
     End Sub
 
     ' J05: a missing schema version reads as 0 and VersionUpMother brings it to 1.0
