@@ -186,6 +186,18 @@ Public Class ClassCommon
         Return bm
     End Function
 
+    ''' <summary>
+    ''' Opens a URL or file with the desktop's program, as Process.Start(Target) does on Windows.
+    ''' Mono's shell execute never hands it to xdg-open here, so on Unix xdg-open is started directly.
+    ''' </summary>
+    Public Sub ShellOpen(ByVal Target As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", Target)
+        Else
+            Process.Start(Target)
+        End If
+    End Sub
+
     Public Sub InitImage()
     End Sub
 #End Region

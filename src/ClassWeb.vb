@@ -119,10 +119,7 @@ Public Class ClassWeb
         Dim Param As String = fMain.NewsServer & "cgi/read_news.php?no=" & NewsID
 
         'IE起動/URL表示
-        Dim p As New System.Diagnostics.Process
-        p.StartInfo.FileName = Param
-
-        p.Start()
+        fMain.cCommon.ShellOpen(Param)
 
     End Sub
 
@@ -167,10 +164,7 @@ Public Class ClassWeb
             Param = Param & "&tok=" & fMain.cLicense.UserInfo.Token
 
             'IE起動/PAGE表示
-            Dim p As New System.Diagnostics.Process
-            p.StartInfo.FileName = Param
-
-            p.Start()
+            fMain.cCommon.ShellOpen(Param)
 
         End If
 
@@ -358,7 +352,7 @@ Public Class ClassWeb
         Else
             Param = fMain.NewsServer & "setsumeisho/"
         End If
-        Process.Start(Param)
+        fMain.cCommon.ShellOpen(Param)
 
     End Sub
 

@@ -803,7 +803,7 @@ Partial Public Class FrmMain
         If InStr(Argument, " ") > 0 Then Argument = """" & Argument & """"
 
         ' Kinds 0 and 100 start the program directly with no window. Every other kind hands only
-        ' Argument to Process.Start, and kinds 1 to 24 set no file name.
+        ' Argument to the shell (ShellOpen), and kinds 1 to 24 set no file name.
         If Kind = 0 Or Kind = 100 Then
             Dim ps As New ProcessStartInfo With {
             .FileName = Filename,
@@ -813,7 +813,7 @@ Partial Public Class FrmMain
             }
             Process.Start(ps)
         Else
-            Process.Start(Argument)
+            cCommon.ShellOpen(Argument)
         End If
 
     End Sub

@@ -46,6 +46,6 @@ Public Class FrmVersion
 
     Private Sub lblHomePage_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lblHomePage.LinkClicked
         ' NewsServer must end with a slash for this path to join correctly.
-        Process.Start(fMain.NewsServer & "wordpress/")
+        fMain.cCommon.ShellOpen(fMain.NewsServer & "wordpress/")
     End Sub
 End Class
