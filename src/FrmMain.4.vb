@@ -454,7 +454,8 @@ Partial Public Class FrmMain
     Private Sub TimerDisplay(ByVal state As Object)
         If EndFlag = True Then Exit Sub
 
-        MemoryUsage = My.Application.Info.WorkingSet
+        ' My.Application.Info.WorkingSet is always 0 under Mono; the process reports its own.
+        MemoryUsage = Process.GetCurrentProcess().WorkingSet64
         ' PeekMemory keeps the highest working set seen so far.
         If MemoryUsage > Act.PeekMemory Then Act.PeekMemory = MemoryUsage
 
