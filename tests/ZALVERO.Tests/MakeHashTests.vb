@@ -34,16 +34,13 @@ Public Class MakeHashTests
         Return p
     End Function
 
-    ' AHASH, PHASH, RHASH, GHASH, BHASH, CHASH of the file, in ClassDiscover's order of calls.
-    Private Function Hashes(p As String) As Byte()()
-        Dim img As Image = Image.FromFile(p)
-        Dim ab As New ClassMakeHash(Nothing)
+    ' AHASH, PHASH, RHASH, GHASH, BHASH, CHASH of the file through ClassDiscover.MakeThumbnalAndHash.
+    Private Function Hashes(p As String, Optional img As Image = Nothing) As Byte()()
+        Dim d As New ClassDiscover(TestHost.Main())
         Dim rec As New ClassDiscover.AddFileList
-        Dim aq = ab.TryGlayScale(img, p, rec, False)
-        Dim ac = ab.TryGlayScale(img, p, rec, True)
-        Dim cc = ab.CompactImage(img, False)
-        Return {ab.MakeAverageHash(aq, "GS"), ab.MakePerceptualHash(ac), ab.MakeAverageHash(cc, "R"),
-                ab.MakeAverageHash(cc, "G"), ab.MakeAverageHash(cc, "B"), ab.MakeContour(img, p)}
+        Dim h(5)() As Byte, thumb As Image = Nothing, tb As Byte() = Nothing
+        Assert.True(d.MakeThumbnalAndHash(If(img, Image.FromFile(p)), p, rec, thumb, tb, h(0), h(1), h(2), h(3), h(4), h(5)))
+        Return h
     End Function
 
     <Fact>
@@ -68,11 +65,8 @@ Public Class MakeHashTests
         Assert.Equal(h(2), h(3))
     End Sub
 
-    ' An 8bpp image makes GlayScale give Nothing (TryGlayScale then rewrites the file as JPEG), and
-    ' MakeContour uses it as it is: same contour as the same gray picture in 24bpp.
-    <Fact>
-    Public Sub EightBppImageIsRejectedByGlayScaleAndContouredAsItIs()
-        Dim src = Blocks(1, 4, True)
+    ' The same gray picture as an 8bpp indexed bitmap (how a gray JPEG loads under Mono).
+    Private Function Gray8(src As Bitmap) As Bitmap
         Dim b8 As New Bitmap(src.Width, src.Height, PixelFormat.Format8bppIndexed)
         Dim pal = b8.Palette
         For i = 0 To 255
@@ -86,11 +80,32 @@ Public Class MakeHashTests
             Next
         Next
         b8.UnlockBits(d)
+        Return b8
+    End Function
+
+    ' An 8bpp image makes GlayScale give Nothing (TryGlayScale then rewrites the file as JPEG), and
+    ' MakeContour uses it as it is: same contour as the same gray picture in 24bpp.
+    <Fact>
+    Public Sub EightBppImageIsRejectedByGlayScaleAndContouredAsItIs()
+        Dim src = Blocks(1, 4, True)
+        Dim b8 = Gray8(src)
         Dim ab As New ClassMakeHash(Nothing)
         Assert.Null(ab.GlayScale(b8))
         Assert.NotNull(ab.GlayScale(src))
         Dim c = ab.MakeContour(b8, "")
         Assert.Equal(ab.MakeContour(src, ""), c)
         Assert.Contains(c, Function(v) v <> 0)
+    End Sub
+
+    ' An 8bpp file is rewritten as a JPEG keeping its write time, and its hashes still come.
+    <Fact(Skip:="Under Mono WorkDir is ""/tmp/\"" (PathForming adds \); libgdiplus saves ReWrite's JPEG to a literal ""/tmp/\x.jpg"" that File.Move (MONO_IOMAP) does not find, so ReWrite gives Nothing")>
+    Public Sub EightBppFileIsRewrittenAsJpegAndStillHashed()
+        Dim p = Save(Gray8(Blocks(1, 5, True)), "gray8.jpg", ImageFormat.Png)
+        Dim t As New DateTime(2020, 1, 2, 3, 4, 5)
+        File.SetLastWriteTime(p, t)
+        Dim h = Hashes(p)
+        Assert.Equal(&HFF, File.ReadAllBytes(p)(0))
+        Assert.Equal(t, File.GetLastWriteTime(p))
+        Assert.Equal(32, h(0).Length)
     End Sub
 End Class
