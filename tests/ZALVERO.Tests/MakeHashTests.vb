@@ -35,11 +35,11 @@ Public Class MakeHashTests
     End Function
 
     ' AHASH, PHASH, RHASH, GHASH, BHASH, CHASH of the file through ClassDiscover.MakeThumbnalAndHash.
-    Private Function Hashes(p As String, Optional img As Image = Nothing) As Byte()()
+    Private Function Hashes(p As String) As Byte()()
         Dim d As New ClassDiscover(TestHost.Main())
         Dim rec As New ClassDiscover.AddFileList
         Dim h(5)() As Byte, thumb As Image = Nothing, tb As Byte() = Nothing
-        Assert.True(d.MakeThumbnalAndHash(If(img, Image.FromFile(p)), p, rec, thumb, tb, h(0), h(1), h(2), h(3), h(4), h(5)))
+        Assert.True(d.MakeThumbnalAndHash(Image.FromFile(p), p, rec, thumb, tb, h(0), h(1), h(2), h(3), h(4), h(5)))
         Return h
     End Function
 
