@@ -54,7 +54,7 @@ Public Class ClassCommon
     ''' 末尾に \ を付ける。Linux のルート "/" はそのまま(後ろに \ を付けると UNC と見なされる)
     ''' </summary>
     Public Function PathForming(ByVal Path As String) As String
-        If Path Is Nothing OrElse Path = "" OrElse Path.EndsWith("\") OrElse Path = "/" Then Return Path
+        If Path Is Nothing OrElse Path = "" OrElse Path.EndsWith("\") OrElse Path.EndsWith("/") Then Return Path
         Return Path & "\"
     End Function
 

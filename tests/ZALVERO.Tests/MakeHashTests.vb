@@ -98,7 +98,7 @@ Public Class MakeHashTests
     End Sub
 
     ' An 8bpp file is rewritten as a JPEG keeping its write time, and its hashes still come.
-    <Fact(Skip:="Under Mono WorkDir is ""/tmp/\"" (PathForming adds \); libgdiplus saves ReWrite's JPEG to a literal ""/tmp/\x.jpg"" that File.Move (MONO_IOMAP) does not find, so ReWrite gives Nothing")>
+    <Fact>
     Public Sub EightBppFileIsRewrittenAsJpegAndStillHashed()
         Dim p = Save(Gray8(Blocks(1, 5, True)), "gray8.jpg", ImageFormat.Png)
         Dim t As New DateTime(2020, 1, 2, 3, 4, 5)
