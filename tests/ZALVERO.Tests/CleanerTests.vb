@@ -1,4 +1,3 @@
-Imports Npgsql
 Public Class CleanerTests
 
     ''' <summary>
@@ -9,7 +8,6 @@ Public Class CleanerTests
     Public Sub RemovesTheRecordWhoseFileIsGoneAndKeepsTheOther()
         Dim f As FrmMain = TestHost.Main()
         TestHost.ResetDatabase()
-        NpgsqlConnection.ClearAllPools()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "zalvero-cleaner")
         Directory.CreateDirectory(dir)
         File.WriteAllBytes(Path.Combine(dir, "keep.jpg"), {1, 2, 3})
@@ -43,7 +41,6 @@ Public Class CleanerTests
     Public Sub CancelStopsTheCleanUpPromptly()
         Dim f As FrmMain = TestHost.Main()
         TestHost.ResetDatabase()
-        NpgsqlConnection.ClearAllPools()
         TestHost.Exec("zalvero", "INSERT INTO zalvero.folder (folder_number, folder_name) VALUES (1, '" & Path.Combine(Path.GetTempPath(), "zalvero-none") & "');" &
                       "INSERT INTO zalvero.image (folder_number, file_name, file_size, width, height, create_date, update_date) " &
                       "SELECT 1, 'x' || g || '.jpg', 1, 1, 1, now(), now() FROM generate_series(1, 20000) g")

@@ -1,4 +1,3 @@
-Imports Npgsql
 Imports System.Net
 Imports System.Reflection
 
@@ -43,7 +42,6 @@ Public Class CompareSettingTests
     Public Sub StartSavesTheSettingsAndRunsTheComparison()
         Dim f As FrmMain = TestHost.Main()
         TestHost.ResetDatabase()
-        NpgsqlConnection.ClearAllPools()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "zalvero-compare")
         Directory.CreateDirectory(dir)
         TestHost.Exec("zalvero", "INSERT INTO zalvero.folder (folder_number, folder_name) VALUES (1, '" & dir & "'), (2, '/other')")
