@@ -28,19 +28,7 @@ Public Class DataBaseTests
         TestHost.Exec("postgres", "DROP DATABASE IF EXISTS zalvero WITH (FORCE)")
         TestHost.Exec("postgres", "DROP ROLE IF EXISTS zalvero")
         NpgsqlConnection.ClearAllPools()
-        ' 空のフォルダはプログラムのビルドだけが作る (git は空のフォルダを持たない)
-        For Each d In {"06_function", "07_Trigger", "08_View"}
-            Directory.CreateDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Template", "SQL3.0.0", d))
-        Next
-        ' テストでは Application.StartupPath がテストホストのフォルダなので、テンプレートのある出力フォルダを ExecPath にする
-        Dim execPathField = GetType(FrmMain).GetField("_ExecPath", BindingFlags.NonPublic Or BindingFlags.Instance)
-        Dim execPath = execPathField.GetValue(f)
-        execPathField.SetValue(f, AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c, "\"c) & "\")
-        Try
-            RunSetupSteps()
-        Finally
-            execPathField.SetValue(f, execPath)
-        End Try
+        RunSetupSteps()
 
         Assert.Equal(1L, CLng(Scalar("SELECT count(*) FROM zalvero.license")))
         Assert.NotEqual(CType(CEnum.License.Trial, String), Scalar("SELECT license_cd FROM zalvero.license").ToString)

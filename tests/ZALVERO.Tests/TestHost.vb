@@ -15,6 +15,14 @@ Public Module TestHost
     Public Function Main() As FrmMain
         If _Main Is Nothing Then
             _Main = New FrmMain
+            ' Under the test host Application.StartupPath is the SDK's folder: the program's folder
+            ' (templates, log, Temp, Cache, settings) is this output folder instead.
+            GetType(FrmMain).GetField("_ExecPath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(_Main, AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c, "\"c) & "\")
+            _Main.cCommon = New ClassCommon(_Main)
+            _Main.cFileOpe = New ClassFileOperation(_Main)
+            For Each d In {"06_function", "07_Trigger", "08_View"}
+                Directory.CreateDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Template", "SQL3.0.0", d))
+            Next
             _Main.cSetting.DatabaseServerName = "127.0.0.1"
             _Main.cSetting.DatabaseListenPort = Port
             _Main.cSetting.PostgresPassword = Password
