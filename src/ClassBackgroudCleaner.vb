@@ -51,8 +51,7 @@ Public Class ClassBackgroudCleaner
                 For Each Rec As KeyValuePair(Of Long, String) In List
                     If StopRequest Then Exit For
                     LastID = Rec.Key
-                    ' ドライブ(ルート)ごと見えないときは、ファイルが無くなったとは言えないので残す
-                    If Not IO.File.Exists(Rec.Value) AndAlso IO.Directory.Exists(IO.Path.GetPathRoot(Rec.Value)) Then
+                    If Not IO.File.Exists(Rec.Value) Then
                         Count += fMain.cDB.ImageDeleteByID(Rec.Key, SessNo)
                     End If
                 Next

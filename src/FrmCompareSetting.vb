@@ -112,9 +112,6 @@ Partial Public Class FrmCompareSetting
         fMain.cCConfig.Save()
         fMain.cImageCompare.DeepMatching = chkDeepMatching.Checked
 
-        ' 比較用キャッシュは作成時の対象フォルダのものなので、指定フォルダ比較では作り直す
-        If Methed = CEnum.CompareMethed.vsFolders Then fMain.cFileOpe.DeleteImageCompareCache()
-
         Using f As New FrmCompare(fMain)
             f.Methed = Methed
             f.Threshold = Percent(Methed)
