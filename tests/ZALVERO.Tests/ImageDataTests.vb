@@ -62,6 +62,56 @@ Public Class ImageDataTests
         f.cDB.DB_Close(s2)
     End Sub
 
+    ''' <summary>
+    ''' J11 as a tree click runs it: folder number, a Single-mode ClassDiscover, Start; waits
+    ''' (pumping messages) until the import has ended.
+    ''' </summary>
+    Private Sub OpenFolder()
+        f.CurrentPath = f.cCommon.PathForming(Root)
+        f.CurrentPathNumber = f.GetFolderNumber(f.cCommon.PathDeForming(f.CurrentPath))
+        f.cDiscover = New ClassDiscover(f) With {.SingleFolderFlag = True}
+        f.cDiscover.Start(f.CurrentPath)
+        Dim Limit As Date = Now.AddSeconds(60)
+        Do While f.cDiscover.isRun AndAlso Now < Limit
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop
+        Assert.False(f.cDiscover.isRun)
+    End Sub
+
+    <Fact>
+    Public Sub OpeningAFolderImportsItsImagesAndAgainOnlyWhatChanged()
+        For i = 0 To 2
+            Using b As New Bitmap(64 + i * 8, 48)
+                Using g = Graphics.FromImage(b)
+                    g.Clear(Color.FromArgb(i * 100, 120, 250 - i * 100))
+                    g.FillEllipse(Brushes.White, i * 10, 5, 30, 30)
+                End Using
+                b.Save(Path.Combine(Root, i & ".jpg"), Imaging.ImageFormat.Jpeg)
+            End Using
+        Next
+        ' what Load reads, and the minimum size the first-run settings store
+        f.cSysConfig.Load()
+        f.cMoveFolder.Load()
+        f.cMoveFolder._Set(0, True, "1,1,0")
+        f.LicenseVolume = 10000                                        ' the trial licence's volume
+        f.cThbnail.Initialize()
+        Assert.NotEqual(IntPtr.Zero, f.Handle)                      ' the counters are shown through Invoke
+        GetType(FrmMain).GetMethod("FileSystemWatcher_Init", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing)
+        OpenFolder()
+        Assert.Equal({"0.jpg", "1.jpg", "2.jpg"}, f.cThbnail.ThumbnailList.Select(Function(t) t.FileName).OrderBy(Function(x) x))
+        Assert.Equal(3L, f.cDB.GetImageFileVolume())
+        Dim Ids = f.cThbnail.ThumbnailList.ToDictionary(Function(t) t.FileName, Function(t) t.ID)
+        ' again after one file was removed and one rewritten: the rest keep their records
+        File.Delete(Path.Combine(Root, "0.jpg"))
+        File.SetLastWriteTime(Path.Combine(Root, "2.jpg"), Now.AddMinutes(-5))
+        OpenFolder()
+        Assert.Equal({"1.jpg", "2.jpg"}, f.cThbnail.ThumbnailList.Select(Function(t) t.FileName).OrderBy(Function(x) x))
+        Assert.Equal(2L, f.cDB.GetImageFileVolume())
+        Assert.Equal(Ids("1.jpg"), f.cThbnail.ThumbnailList.Single(Function(t) t.FileName = "1.jpg").ID)
+        Assert.True(f.cThbnail.ThumbnailList.Single(Function(t) t.FileName = "2.jpg").ID > Ids("2.jpg"))
+    End Sub
+
     <Fact>
     Public Sub FolderNumberIsPositiveOnlyForANewFolderWithOrWithoutTrailingBackslash()
         Dim n As Integer = f.cDB.GetFilderNumberByPath(255, Root & "\")      ' formed (tree, Single import)
