@@ -303,4 +303,29 @@ Public Class ImageDataTests
         Assert.Equal(Path.Combine(Root, "a.jpg"), r.FullPath)
         Assert.Equal(100.0F, r.Percent)
     End Sub
+
+    <Fact>
+    Public Sub SlideshowOfAllImagesGoesOnAfterTheLastShownAndEndsWhenThereIsNone()
+        Dim n As Integer = f.cDB.GetFilderNumberByPath(255, Root)
+        For Each x In {"a", "b", "c"}
+            Using b As New Bitmap(8 + Asc(x) - Asc("a"), 8)                 ' widths 8, 9, 10
+                b.Save(Path.Combine(Root, x & ".png"), Imaging.ImageFormat.Png)
+            End Using
+        Next
+        Import(False, {}, {Rec(n, "a.png"), Rec(n, "gone.png"), Rec(n, "b.png"), Rec(n, "c.png")})
+        f.cSSConfig.FollowedNextImage = True
+        f.cSSConfig.LastID = CLng(Scalar("SELECT id FROM zalvero.image WHERE file_name = 'b.png'"))
+        f.cSlidshow = New ClassSlidshow(f, 1)
+        f.cSlidshow.ImageQ = New BlockingCollection(Of Image)(1)
+        Dim cts As New CancellationTokenSource
+        Dim t = Task.Run(Sub() f.cDB.GetSlidShowImage(False, False, cts.Token))
+        Assert.Equal({10, 8, 9, 10, 8}, Enumerable.Range(0, 5).Select(Function(i) f.cSlidshow.ImageQ.Take().Width))
+        cts.Cancel()
+        Assert.True(t.Wait(5000))
+        ' nothing to show: the queue is completed, so the display does not wait for ever
+        TestHost.Exec("zalvero", "DELETE FROM zalvero.image")
+        f.cSlidshow.ImageQ = New BlockingCollection(Of Image)(1)
+        Assert.True(Task.Run(Sub() f.cDB.GetSlidShowImage(False, False, CancellationToken.None)).Wait(5000))
+        Assert.True(f.cSlidshow.ImageQ.IsCompleted)
+    End Sub
 End Class
