@@ -29,6 +29,8 @@ Partial Public Class FrmMain
             ' comparison.
             If frmCS.NotSelectNode = True Then
                 FileSystemWatcher_Start(CurrentPath)
+                VScrollBar.Visible = True
+                ImageSearch_isRun = False
                 Exit Sub
             End If
         End Using
@@ -454,7 +456,8 @@ Partial Public Class FrmMain
     Private Sub TimerDisplay(ByVal state As Object)
         If EndFlag = True Then Exit Sub
 
-        MemoryUsage = My.Application.Info.WorkingSet
+        ' My.Application.Info.WorkingSet is always 0 under Mono; the process reports its own.
+        MemoryUsage = Process.GetCurrentProcess().WorkingSet64
         ' PeekMemory keeps the highest working set seen so far.
         If MemoryUsage > Act.PeekMemory Then Act.PeekMemory = MemoryUsage
 
