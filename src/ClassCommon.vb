@@ -54,7 +54,7 @@ Public Class ClassCommon
     ''' 末尾に \ を付ける。Linux のルート "/" はそのまま(後ろに \ を付けると UNC と見なされる)
     ''' </summary>
     Public Function PathForming(ByVal Path As String) As String
-        If Path Is Nothing OrElse Path = "" OrElse Path.EndsWith("\") OrElse Path = "/" Then Return Path
+        If Path Is Nothing OrElse Path = "" OrElse Path.EndsWith("\") OrElse Path.EndsWith("/") Then Return Path
         Return Path & "\"
     End Function
 
@@ -185,6 +185,18 @@ Public Class ClassCommon
         Target.DrawToBitmap(bm, New Rectangle(0, 0, bm.Width, bm.Height))
         Return bm
     End Function
+
+    ''' <summary>
+    ''' Opens a URL or file with the desktop's program, as Process.Start(Target) does on Windows.
+    ''' Mono's shell execute never hands it to xdg-open here, so on Unix xdg-open is started directly.
+    ''' </summary>
+    Public Sub ShellOpen(ByVal Target As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", Target)
+        Else
+            Process.Start(Target)
+        End If
+    End Sub
 
     Public Sub InitImage()
     End Sub

@@ -29,6 +29,8 @@ Partial Public Class FrmMain
             ' comparison.
             If frmCS.NotSelectNode = True Then
                 FileSystemWatcher_Start(CurrentPath)
+                VScrollBar.Visible = True
+                ImageSearch_isRun = False
                 Exit Sub
             End If
         End Using
@@ -454,7 +456,8 @@ Partial Public Class FrmMain
     Private Sub TimerDisplay(ByVal state As Object)
         If EndFlag = True Then Exit Sub
 
-        MemoryUsage = My.Application.Info.WorkingSet
+        ' My.Application.Info.WorkingSet is always 0 under Mono; the process reports its own.
+        MemoryUsage = Process.GetCurrentProcess().WorkingSet64
         ' PeekMemory keeps the highest working set seen so far.
         If MemoryUsage > Act.PeekMemory Then Act.PeekMemory = MemoryUsage
 
@@ -803,7 +806,7 @@ Partial Public Class FrmMain
         If InStr(Argument, " ") > 0 Then Argument = """" & Argument & """"
 
         ' Kinds 0 and 100 start the program directly with no window. Every other kind hands only
-        ' Argument to Process.Start, and kinds 1 to 24 set no file name.
+        ' Argument to the shell (ShellOpen), and kinds 1 to 24 set no file name.
         If Kind = 0 Or Kind = 100 Then
             Dim ps As New ProcessStartInfo With {
             .FileName = Filename,
@@ -813,7 +816,7 @@ Partial Public Class FrmMain
             }
             Process.Start(ps)
         Else
-            Process.Start(Argument)
+            cCommon.ShellOpen(Argument)
         End If
 
     End Sub

@@ -15,6 +15,14 @@ Public Module TestHost
     Public Function Main() As FrmMain
         If _Main Is Nothing Then
             _Main = New FrmMain
+            ' Under the test host Application.StartupPath is the SDK's folder: the program's folder
+            ' (templates, log, Temp, Cache, settings) is this output folder instead.
+            GetType(FrmMain).GetField("_ExecPath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(_Main, AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c, "\"c) & "\")
+            _Main.cCommon = New ClassCommon(_Main)
+            _Main.cFileOpe = New ClassFileOperation(_Main)
+            For Each d In {"06_function", "07_Trigger", "08_View"}
+                Directory.CreateDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Template", "SQL3.0.0", d))
+            Next
             _Main.cSetting.DatabaseServerName = "127.0.0.1"
             _Main.cSetting.DatabaseListenPort = Port
             _Main.cSetting.PostgresPassword = Password
@@ -30,7 +38,8 @@ Public Module TestHost
         Dim f As FrmMain = Main()
         Exec("postgres", "DROP DATABASE IF EXISTS zalvero WITH (FORCE)")
         Exec("postgres", "DROP ROLE IF EXISTS zalvero")
-        NpgsqlConnection.ClearAllPools()                    ' pooled connections to the dropped database are dead
+        ' 削除されたデータベースへのプール済み接続を使わせない
+        NpgsqlConnection.ClearAllPools()
         Dim root As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Template", "SQL3.0.0")
         For Each dir As String In Directory.GetDirectories(root).OrderBy(Function(d) d)
             Dim db As String = If(Path.GetFileName(dir) < "03", "postgres", "zalvero")
