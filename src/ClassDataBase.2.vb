@@ -11,10 +11,10 @@ Partial Public Class ClassDataBase
     Private fQuick As FrmQuickSearch
 
     '------------------------------------------------------------------------
-    '   フォルダ名の正規形 (末尾の区切りを一つ除く。/ で始まるパスは FileInfo.FullName と同じ形) とフルパス
+    '   フォルダ名の正規形 (末尾の区切りを一つ除く。/ で始まるパス (Unix ではツリーの \ で始まるパスも) は FileInfo.FullName と同じ形) とフルパス
     '------------------------------------------------------------------------
     Private Shared Function FolderKey(Folder As String) As String
-        If Folder.StartsWith("/") Then Folder = IO.Path.GetFullPath(Folder.Replace("\"c, "/"c))
+        If Folder.StartsWith("/") OrElse Folder.StartsWith("\") AndAlso IO.Path.DirectorySeparatorChar = "/"c Then Folder = IO.Path.GetFullPath(Folder.Replace("\"c, "/"c))
         If Folder.EndsWith("\") OrElse Folder.EndsWith("/") Then Folder = Folder.Substring(0, Folder.Length - 1)
         Return Folder
     End Function
