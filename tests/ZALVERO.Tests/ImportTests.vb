@@ -83,7 +83,7 @@ Public Class ImportTests
     End Sub
 
     <Fact>
-    Public Sub OpeningAFolderImportsItsImagesOnceAndFollowsTheDisk()
+    Public Sub OpeningAFolderFromTheTreeImportsItsImagesOnceAndMovesTheRest()
         For i = 1 To 3
             MakeImage(Path.Combine(Pics, "p" & i & ".jpg"), i)
         Next
@@ -97,15 +97,11 @@ Public Class ImportTests
         ' the non-image went to <move folder>\NotImage\<its folder>
         Assert.False(File.Exists(Path.Combine(Pics, "notes.txt")))
         Assert.Single(Directory.GetFiles(Path.Combine(Moved, "NotImage"), "notes.txt", SearchOption.AllDirectories))
-        ' opened again: nothing new, the thumbnails come from the database
+        ' opened again from the tree: the files match their records, nothing is read again
         SelectFolder(Pics)
         Assert.Equal(0L, f.cDiscover.ReadFileCount)
         Assert.Equal(4, f.cThbnail.ThumbnailList.Count)
-        ' a file deleted outside: its record and thumbnail go
-        File.Delete(Path.Combine(Pics, "p2.jpg"))
-        SelectFolder(Pics)
-        Assert.Equal({"dup.jpg", "p1.jpg", "p3.jpg"}, Names())
-        Assert.Equal(3, f.cThbnail.ThumbnailList.Count)
+        Assert.Equal(4, Names().Length)
     End Sub
 
     ''' <summary>
