@@ -1,4 +1,4 @@
-Imports System.Collections.Concurrent
+﻿Imports System.Collections.Concurrent
 Imports System.Threading
 
 Public Class ClassImageCompare
@@ -766,9 +766,9 @@ Public Class ClassImageCompare
                                                   CompareI.SHASH = Source.AHASH
 
                                                   ' Each task walks TargetL from its own TaskNo with
-                                                  ' stride MaxThreads. With MaxThreads 6, task 1 takes
-                                                  ' indices 1, 7, 13 and so on.
-                                                  For I = TaskNo To TargetL.Count - 1 Step MaxThreads
+                                                  ' stride MaxThreads + 1 (the number of tasks). With
+                                                  ' MaxThreads 6, task 1 takes indices 1, 8, 15 and so on.
+                                                  For I = TaskNo To TargetL.Count - 1 Step MaxThreads + 1
                                                       Dim TAgetHASHRec As HASHRecord = TargetL(I)
                                                       Dim Percent = CompareI.CalcPercent(TAgetHASHRec.ID, TAgetHASHRec.AHASH)
                                                       If Percent >= Threshold Then

@@ -560,7 +560,7 @@ Public Class FrmCompare
                 Next
 
                 If Methed = 0 AndAlso
-                   fMain.cCommon.PathDeForming(fMain.CurrentPath).ToUpper <> System.IO.Path.GetDirectoryName(TRec.FullPath).ToUpper Then
+                   System.IO.Path.GetFullPath(fMain.cCommon.PathDeForming(fMain.CurrentPath)).ToUpper <> System.IO.Path.GetDirectoryName(TRec.FullPath).ToUpper Then   'Mono では区切りが / と \ で異なる
                     h = True
 
                 End If

@@ -64,15 +64,16 @@ Public Class FrmFullScreen
                                    PictureBox1.Image = _Image
                                    PictureBox1.Visible = True
                                End Sub)
-            PictureBox2.Invoke(Sub()
+            Invoke(Sub()   ' 非表示の PictureBox2 はハンドルが無く、Mono ではその Invoke が呼び出し元のスレッドで動く
                                    PictureBox2.Visible = False
                                    Image1Index = True
                                    If PictureBox2.Image IsNot Nothing Then
+                                       PictureBox2.Image.Dispose()
                                        PictureBox2.Image = Nothing
                                    End If
                                End Sub)
         Else
-            PictureBox2.Invoke(Sub()
+            Invoke(Sub()
                                    If px < PictureBox2.Width And py < PictureBox2.Height Then
                                        PictureBox2.SizeMode = PictureBoxSizeMode.CenterImage
                                    Else
@@ -85,6 +86,7 @@ Public Class FrmFullScreen
                                    PictureBox1.Visible = False
                                    Image1Index = False
                                    If PictureBox1.Image IsNot Nothing Then
+                                       PictureBox1.Image.Dispose()
                                        PictureBox1.Image = Nothing
                                    End If
                                End Sub)
@@ -93,11 +95,8 @@ Public Class FrmFullScreen
 
     Public WriteOnly Property Image As System.Drawing.Image
         Set(value As System.Drawing.Image)
-            ' Setting a new image disposes the previous one, so callers must not keep using it.
-            If _Image IsNot Nothing Then
-                _Image.Dispose()
-                _Image = Nothing
-            End If
+            ' The previous image is still on screen until ChangeImage shows this one; ChangeImage
+            ' disposes it when it clears the hidden box (a disposed image on screen fails to paint).
             _Image = value
         End Set
     End Property
