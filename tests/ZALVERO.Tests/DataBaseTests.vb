@@ -103,6 +103,7 @@ Public Class DataBaseTests
         f.cSSConfig.ID = 0
         f.cSSConfig._Set(2, 7, True, False, 1, 9, False, True, True, 12345)
         f.cSSConfig.Save()
+        f.cMoveFolder.Load()
         f.cMoveFolder._Set(0, True, "100,80,2048")
         f.cMoveFolder._Set(3, True, "D:\notread\")
         f.cMoveFolder._Set(6, True, "viewer|C:\v.exe")

@@ -88,17 +88,18 @@ Public Class WebTests
         Environment.SetEnvironmentVariable("ZALVERO_BROWSER_LOG", log)
         Environment.SetEnvironmentVariable("PATH", Path.Combine(Root, "stubs", "bin") & ":" & Environment.GetEnvironmentVariable("PATH"))
 
-        f.cWeb.ReadNews(2)
-        f.cWeb.Help()
-        f.cWeb.Goto_PurchasePage()
-
-        For Each url In {Server & "cgi/read_news.php?no=2", Server & "wordpress/?page_id=67",
-                         Server & "order/order_entry.php?uid=0004200007&lic=1&tok=test-token"}
+        ' One page at a time, so the browser stand-ins do not write the log together.
+        Dim Pages As New List(Of KeyValuePair(Of Action, String)) From {
+            New KeyValuePair(Of Action, String)(Sub() f.cWeb.ReadNews(2), Server & "cgi/read_news.php?no=2"),
+            New KeyValuePair(Of Action, String)(Sub() f.cWeb.Help(), Server & "wordpress/?page_id=67"),
+            New KeyValuePair(Of Action, String)(Sub() f.cWeb.Goto_PurchasePage(), Server & "order/order_entry.php?uid=0004200007&lic=1&tok=test-token")}
+        For Each Page In Pages
+            Page.Key.Invoke()
             Dim sw As Stopwatch = Stopwatch.StartNew()
-            Do Until File.ReadAllLines(log).Any(Function(l) l.Contains(vbTab & url & vbTab & "200 ")) OrElse sw.ElapsedMilliseconds > 20000
+            Do Until File.ReadAllText(log).Contains(vbTab & Page.Value & vbTab & "200 ") OrElse sw.ElapsedMilliseconds > 30000
                 Thread.Sleep(200)
             Loop
-            Assert.Contains(vbTab & url & vbTab & "200 ", File.ReadAllText(log))
+            Assert.Contains(vbTab & Page.Value & vbTab & "200 ", File.ReadAllText(log))
         Next
     End Sub
 
