@@ -248,8 +248,8 @@ Public Class ClassDiscover
                 InStr(dir, "\System Volume Information") = 0 AndAlso     'リストア情報含む
                 InStr(dir, "pagefile.sys") = 0 Then             'ページイングファイルを含むディレクトリ
                     FolderNo = fMain.cDB.GetFilderNumberByPath(SessNo_DirList, dir)
-                    ' A positive number is a folder already in the database. A negative one is
-                    ' made positive and treated as a new folder.
+                    ' A positive number is a folder just added to the database, and counts as a
+                    ' new folder. A negative one is a known folder and is made positive.
                     If FolderNo > 0 Then
                         fMain.FolderAddDeleteCount = 1
                         DirExistFlag = True
