@@ -84,10 +84,15 @@ Partial Public Class ClassDataBase
         Next
     End Sub
 
-    ''' <summary>Replaces the contents (the caller's list is a field it never clears).</summary>
+    ''' <summary>
+    ''' Replaces the contents (the caller's list is a field it never clears). Names come back in the
+    ''' caller's form (the tree's "\srv\x" under Mono), since the caller replaces its own path in them.
+    ''' </summary>
     Public Sub GetFolderLike(Folder As String, ByRef List As List(Of ClassTreeView.FolderRecoed))
         List.Clear()
-        List.AddRange(FolderLike(Folder))
+        For Each Rec In FolderLike(Folder)
+            List.Add(New ClassTreeView.FolderRecoed With {.FolderNo = Rec.FolderNo, .FolderName = Folder & Rec.FolderName.Substring(FolderKey(Folder).Length).Replace(IO.Path.DirectorySeparatorChar, "\"c)})
+        Next
     End Sub
 
     Public Function UpdateFolderName(List As List(Of ClassTreeView.FolderRecoed)) As Boolean
@@ -349,6 +354,8 @@ Partial Public Class ClassDataBase
     Public Function Update_Cache(List As List(Of ClassImageCompare.CompCacheRecord), Form As frmSaveCompareCache) As Boolean
         Return Run(Function(conn)
                        Using tr = conn.BeginTransaction()
+                           ' 追い出した後に読み直してまだ持っている記録を消さないよう、削除を先に行う
+                           Command("DELETE FROM zalvero.compare_cache WHERE id = ANY(@p0)", conn, fMain.cImageCompare.CacheDeleteList.ToArray()).ExecuteNonQuery()
                            For Each Rec In List
                                ' 画像が既に消えていれば書かない
                                Command("INSERT INTO zalvero.compare_cache (id, full_path, a, p, r, g, b, c, cache_date) " &
@@ -357,7 +364,6 @@ Partial Public Class ClassDataBase
                                        conn, Rec.ID, Rec.FullPath, Rec.AHASH, Rec.PHASH, Rec.RHASH, Rec.GHASH, Rec.BHASH, Rec.CHASH, Rec.CacheDate).ExecuteNonQuery()
                                Form.ProgressValueAdd = 1
                            Next
-                           Command("DELETE FROM zalvero.compare_cache WHERE id = ANY(@p0)", conn, fMain.cImageCompare.CacheDeleteList.ToArray()).ExecuteNonQuery()
                            tr.Commit()
                        End Using
                        fMain.cImageCompare.CacheDeleteList.Clear()

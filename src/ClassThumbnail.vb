@@ -257,7 +257,7 @@ Public Class ClassThumbnail
             If No < ThumbnailList.Count Then
                 Parts = ThumbnailList(No)
                 With ImageBox(CurrentBoxNumber)
-                    .BackgroundImage = ic.ConvertFrom(Parts.Thumbnail)
+                    .BackgroundImage = New Bitmap(CType(ic.ConvertFrom(Parts.Thumbnail), Image))   'Mono は 24bit 画像を等倍(大 160x120)で描けないので 32bit にする
                     .Tag = Parts.ID
                     .AllowDrop = True
                 End With
@@ -333,7 +333,7 @@ Public Class ClassThumbnail
         ' is drawn into the same box.
         Try
             ImageBox(CurrentBoxNumber).Invoke(Sub()
-                                                  ImageBox(CurrentBoxNumber).BackgroundImage = Rec.Image
+                                                  ImageBox(CurrentBoxNumber).BackgroundImage = New Bitmap(Rec.Image)   'Display と同じく 32bit にする
                                                   ImageBox(CurrentBoxNumber).Refresh()
                                               End Sub)
             LabelBox(CurrentBoxNumber).Invoke(Sub()

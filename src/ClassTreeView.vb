@@ -433,7 +433,7 @@ Public Class ClassTreeView
         ' NearImageGetCache with True in a separate loop.
         For Each item As KeyValuePair(Of Long, ClassImageCompare.CompCacheRecord) In fMain.cImageCompare.NearImageDic
             Dim image As ClassImageCompare.CompCacheRecord = item.Value
-            If InStr(image.FullPath, OldPath) > 0 Then
+            If InStr(image.FullPath, IO.Path.GetFullPath(OldPath)) > 0 Then   'Mono では区切りが / と \ で異なる
                 idList.Add(image.ID)
             End If
         Next

@@ -793,8 +793,8 @@ Partial Public Class FrmMain
         menuBar.Visible = Not menuBar.Visible
         cSetting.MenuDisplay = menuBar.Visible
         ' The layout is recomputed because showing or hiding the menu bar changes the space left
-        ' for thumbnails.
-        cThbnail.Initialize()
+        ' for thumbnails, and refilled (Initialize alone leaves the grid empty).
+        cThbnail.ReDisplay()
 
     End Sub
 

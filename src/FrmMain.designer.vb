@@ -607,7 +607,6 @@ Partial Class FrmMain
         Me.mneuSettingStyle.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuStyleSimple, Me.menuStyleClassic, Me.menuStyleExplorer})
         Me.mneuSettingStyle.Image = CType(resources.GetObject("mneuSettingStyle.Image"), System.Drawing.Image)
         Me.mneuSettingStyle.Name = "mneuSettingStyle"
-        Me.mneuSettingStyle.ShortcutKeys = System.Windows.Forms.Keys.F6
         Me.mneuSettingStyle.Size = New System.Drawing.Size(290, 22)
         Me.mneuSettingStyle.Text = "表示スタイル(&S)"
         '
@@ -645,7 +644,6 @@ Partial Class FrmMain
         '
         Me.menuCompare.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuImageQuickCompare, Me.menuImageSearch})
         Me.menuCompare.Name = "menuCompare"
-        Me.menuCompare.ShortcutKeys = System.Windows.Forms.Keys.F9
         Me.menuCompare.Size = New System.Drawing.Size(107, 24)
         Me.menuCompare.Text = "画像比較(&C)"
         '

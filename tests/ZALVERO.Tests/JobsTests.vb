@@ -1,0 +1,259 @@
+Imports System.Drawing.Imaging
+Imports System.Reflection
+Imports Npgsql
+
+''' <summary>
+''' Jobs as the user starts them, through the program's own forms and handlers, on a fresh database
+''' with images imported by ClassDiscover as opening the folder in the tree does (the tree's path
+''' form "\a\b\" on Linux). The form's messages are pumped while waiting, since the background
+''' tasks Invoke the forms.
+''' </summary>
+Public Class JobsTests
+    Private ReadOnly f As FrmMain = TestHost.Main()
+    Private ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "zalvero-jobs")
+    Private ReadOnly Pics As String = Path.Combine(Root, "pics")
+    Private ReadOnly Moved As String = Path.Combine(Root, "moved")
+    Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    Public Sub New()
+        TestHost.ResetDatabase()
+        If Directory.Exists(Root) Then Directory.Delete(Root, True)
+        Directory.CreateDirectory(Pics)
+        f.cSysConfig.Load()
+        f.cMoveFolder.Load()
+        f.cFMExc.Load()
+        f.cMoveFolder._Set(0, True, "640,480,0")
+        For k = 1 To 5
+            f.cMoveFolder._Set(k, False, Moved)
+        Next
+        f.LicenseVolume = 20000
+        Assert.NotEqual(IntPtr.Zero, f.Handle)
+        f.cThbnail.Initialize()
+        If GetType(FrmMain).GetField("FSWatcher", Flags).GetValue(f) Is Nothing Then GetType(FrmMain).GetMethod("FileSystemWatcher_Init", Flags).Invoke(f, Nothing)
+        If f.cImageCompare Is Nothing Then f.cImageCompare = New ClassImageCompare(f)
+        f.cThbnail.ThumbnailList.Clear()
+    End Sub
+
+    Private Sub MakeImage(FilePath As String, Seed As Integer, Optional Width As Integer = 320)
+        Dim r As New Random(Seed)
+        Using bm As New Bitmap(320, 240), g As Graphics = Graphics.FromImage(bm)
+            For y = 0 To 239 Step 16
+                For x = 0 To 319 Step 16
+                    Using b As New SolidBrush(Color.FromArgb(r.Next(256), r.Next(256), r.Next(256)))
+                        g.FillRectangle(b, x, y, 16, 16)
+                    End Using
+                Next
+            Next
+            Using s As New Bitmap(bm, Width, Width * 3 \ 4)
+                s.Save(FilePath, ImageFormat.Jpeg)
+            End Using
+        End Using
+    End Sub
+
+    Private Function Scalar(SQL As String) As Object
+        Using conn As New NpgsqlConnection($"Host=127.0.0.1;Port={TestHost.Port};Username=postgres;Password={TestHost.Password};Database=zalvero;Pooling=false")
+            conn.Open()
+            Using cmd As New NpgsqlCommand(SQL, conn)
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    Private Function Names() As String
+        Return CStr(Scalar("SELECT string_agg(file_name, ',' ORDER BY file_name) FROM zalvero.image"))
+    End Function
+
+    Private Sub WaitFor(Done As Func(Of Boolean))
+        Dim sw = Stopwatch.StartNew()
+        Do Until Done() OrElse sw.ElapsedMilliseconds > 60000
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+        Assert.True(Done())
+    End Sub
+
+    ''' <summary>TView_AfterSelect: the tree's path, its folder number, a new ClassDiscover, Start.</summary>
+    Private Sub OpenFolder(Folder As String)
+        SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        f.CurrentPath = f.cCommon.GetPathWithTreeView(Folder.Replace("/", "\"))
+        f.CurrentPathNumber = f.GetFolderNumber(f.cCommon.PathDeForming(f.CurrentPath))
+        f.DiscoverAfterDisposal = 1
+        f.cDiscover = New ClassDiscover(f) With {.SingleFolderFlag = True}
+        f.cDiscover.Start(f.CurrentPath)
+        WaitFor(Function() Not f.cDiscover.isRun)
+    End Sub
+
+    Private Shared Function Find(Of T As Control)(c As Control, Name As String) As T
+        Return CType(c.Controls.Find(Name, True)(0), T)
+    End Function
+
+    ''' <summary>
+    ''' J40 in the folder: an exact copy and a resized copy are found (whatever the CPU count), the
+    ''' source of the first pair is deleted to the Duplex folder, the second pair is marked 不一致.
+    ''' </summary>
+    <Fact>
+    Public Sub CompareInFolderShowsThePairsDeletesAndMarksUnmatched()
+        MakeImage(Path.Combine(Pics, "p1.jpg"), 1)
+        MakeImage(Path.Combine(Pics, "p2.jpg"), 2)
+        File.Copy(Path.Combine(Pics, "p1.jpg"), Path.Combine(Pics, "dup.jpg"))
+        MakeImage(Path.Combine(Pics, "p2s.jpg"), 2, 288)
+        OpenFolder(Pics)
+        Using c As New FrmCompare(f) With {.Methed = 0, .Threshold = 95}
+            c.Show()
+            Dim lv = Find(Of ListView)(c, "lvMatch")
+            WaitFor(Function() lv.Items.Count > 0 AndAlso Not f.cImageCompare.IsRun)
+            Assert.Equal(Path.Combine(Pics, "p1.jpg"), lv.Items(0).Text)
+            Assert.Single(lv.Items)
+            Find(Of Button)(c, "btnLeftDelete").PerformClick()
+            Assert.False(File.Exists(Path.Combine(Pics, "dup.jpg")))
+            Assert.Single(Directory.GetFiles(Path.Combine(Moved, "Duplex"), "dup.jpg", SearchOption.AllDirectories))
+            ' p1's own pair went with dup; next comes p2 with its resized copy
+            WaitFor(Function() lv.Items.Count > 0)
+            Assert.Equal(Path.Combine(Pics, "p2s.jpg"), lv.Items(0).Text)
+            Find(Of Button)(c, "btnUnMatch").PerformClick()
+            c.Close()
+        End Using
+        Assert.Equal("p1.jpg,p2.jpg,p2s.jpg", Names())
+        Assert.Equal("p2.jpg,p2s.jpg", Scalar("SELECT string_agg(i.file_name, ',' ORDER BY i.file_name) FROM zalvero.unmatch u JOIN zalvero.image i ON i.id IN (u.s_id, u.t_id)"))
+    End Sub
+
+    ''' <summary>J41: an image dropped on クイック比較 finds its exact copy among the registered images.</summary>
+    <Fact>
+    Public Sub QuickSearchFindsTheExactCopyOfTheDroppedImage()
+        MakeImage(Path.Combine(Pics, "p1.jpg"), 1)
+        MakeImage(Path.Combine(Pics, "p2.jpg"), 2)
+        OpenFolder(Pics)
+        File.Copy(Path.Combine(Pics, "p2.jpg"), Path.Combine(Root, "drop.jpg"))
+        Dim Server As String = f.cSetting.DatabaseServerName
+        f.cSetting.DatabaseServerName = "localhost"                ' the compare cache through COPY on this host
+        f.cFileOpe.DeleteImageCompareCache()
+        Try
+            Using q As New FrmQuickSearch(f)
+                q.Show()
+                Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, {Path.Combine(Root, "drop.jpg")}), 0, 0, 0, DragDropEffects.All, DragDropEffects.Copy)
+                GetType(FrmQuickSearch).GetMethod("_DragDrop", Flags).Invoke(q, {Find(Of PictureBox)(q, "picDrop"), e})
+                Dim lv = Find(Of ListView)(q, "lvResult")
+                WaitFor(Function() lv.Items.Count > 0 AndAlso Not q.isScarching AndAlso Not f.cImageCompare.IsRun)
+                Assert.Equal(Path.Combine(Pics, "p2.jpg"), lv.Items(0).Text)
+                q.Close()
+            End Using
+        Finally
+            f.cSetting.DatabaseServerName = Server
+        End Try
+        Assert.Equal({"p1.jpg", "p2.jpg"}, f.cThbnail.ThumbnailList.Select(Function(t) t.FileName))
+    End Sub
+
+    ''' <summary>
+    ''' J44 on one monitor: the slideshow opens, the 1 s timer (a pool thread) changes the picture
+    ''' through Invoke without hanging, and a click (CloseRequest) closes it.
+    ''' </summary>
+    <Fact>
+    Public Sub SlideshowOfThisFolderChangesPicturesFromTheTimerAndCloses()
+        For i = 1 To 3
+            MakeImage(Path.Combine(Pics, "p" & i & ".jpg"), i)
+        Next
+        OpenFolder(Pics)
+        f.cSSConfig.Load()
+        f.cSSConfig.SingleDisplayMethod = 1
+        f.cSSConfig.SingleDisplayInterval = 1
+        f.cSSConfig.SingleMultiMonitor = False
+        f.cSlidshow = New ClassSlidshow(f, 0)
+        f.cSlidshow.Init()
+        Dim fs As FrmFullScreen = Application.OpenForms.OfType(Of FrmFullScreen).Single()
+        For i = 1 To 4
+            Dim t = Task.Run(Sub() f.cSlidshow.PlaySlidShow())
+            WaitFor(Function() t.IsCompleted)
+        Next
+        Dim Shown = {"PictureBox1", "PictureBox2"}.Select(Function(n) Find(Of PictureBox)(fs, n)).Single(Function(p) p.Visible)
+        Assert.Equal(320, Shown.Image.Width)
+        f.cSlidshow.FullScreenFormClose(fs, EventArgs.Empty)
+        Assert.False(f.cSlidshow.NowSlidShow)
+        Assert.Empty(Application.OpenForms.OfType(Of FrmFullScreen))
+    End Sub
+
+    ''' <summary>J25: 連番化 renames the folder's files in display order, on disk and in the database.</summary>
+    <Fact>
+    Public Sub RenameInSequenceRenamesFilesAndRecords()
+        For Each n In {"c", "a", "b"}
+            MakeImage(Path.Combine(Pics, n & ".jpg"), Asc(n))
+        Next
+        OpenFolder(Pics)
+        Using r As New FrmRename(f)
+            r.Show()
+            Find(Of TextBox)(r, "txtHeader").Text = "pic"
+            Find(Of Button)(r, "btnPreView").PerformClick()
+            Find(Of Button)(r, "btnGo").PerformClick()
+        End Using
+        Assert.Equal({"pic_1.jpg", "pic_2.jpg", "pic_3.jpg"}, Directory.GetFiles(Pics).Select(Function(p) Path.GetFileName(p)).OrderBy(Function(n) n))
+        Assert.Equal("pic_1.jpg,pic_2.jpg,pic_3.jpg", Names())
+    End Sub
+
+    ''' <summary>
+    ''' J35: renaming a folder in the tree (its path "\tmp\...\pics" while the database holds
+    ''' "/tmp/.../pics") moves it on disk and renames it and its subfolders in the database.
+    ''' </summary>
+    <Fact>
+    Public Sub RenamingAFolderInTheTreeRenamesItAndItsSubfoldersInTheDatabase()
+        Directory.CreateDirectory(Path.Combine(Pics, "sub"))
+        Dim A As Integer = f.cDB.GetFilderNumberByPath(255, Pics)
+        Dim S As Integer = f.cDB.GetFilderNumberByPath(255, Path.Combine(Pics, "sub"))
+        Dim Tree = Find(Of TreeView)(f, "TView")
+        Dim Node As TreeNode = Tree.Nodes.Add("PC").Nodes.Add("/ (/)")
+        For Each Seg In Pics.Trim("/"c).Split("/"c)
+            Node = Node.Nodes.Add(Seg)
+        Next
+        Dim SaveInit As Boolean = f.Init
+        f.Init = True                                               ' no import on select
+        Tree.SelectedNode = Node
+        f.Init = SaveInit
+        f.CurrentPath = f.cCommon.GetPathWithTreeView(Node.FullPath)
+        Try
+            GetType(ClassTreeView).GetMethod("TView_AfterLabelEdit", Flags).Invoke(f.cTView, {Tree, New NodeLabelEditEventArgs(Node, "renamed")})
+        Finally
+            Tree.Nodes.Clear()
+        End Try
+        Dim NewPath As String = Path.Combine(Root, "renamed")
+        Assert.True(Directory.Exists(Path.Combine(NewPath, "sub")))
+        Assert.Equal(NewPath, f.cDB.GetFilderNameByNumber(A))
+        Assert.Equal(Path.Combine(NewPath, "sub"), f.cDB.GetFilderNameByNumber(S))
+    End Sub
+
+    ''' <summary>
+    ''' J43: the cache saved at exit keeps a record that was put out of the memory cache (listed
+    ''' for deletion) and read again since.
+    ''' </summary>
+    <Fact>
+    Public Sub CacheSavedAtExitKeepsARecordEvictedAndReadAgain()
+        MakeImage(Path.Combine(Pics, "p1.jpg"), 1)
+        OpenFolder(Pics)
+        Dim Id As Long = f.cThbnail.ThumbnailList(0).ID
+        Dim Rec As New ClassImageCompare.CompCacheRecord
+        f.cImageCompare.NearImageDic.Clear()
+        f.cImageCompare.GetCacheDataCount = 10
+        f.cImageCompare.CacheDeleteList.Add(Id)
+        f.cImageCompare.NearImageGetCache(Id, Rec)
+        Using s As New frmSaveCompareCache(f)
+            s.ShowDialog()
+        End Using
+        Assert.Equal(Path.Combine(Pics, "p1.jpg"), Scalar("SELECT full_path FROM zalvero.compare_cache"))
+    End Sub
+
+    ''' <summary>
+    ''' J18/J19: F6 is not taken by the 表示スタイル menu but cycles the style (Explorer → Simple),
+    ''' and hiding the menu bar keeps the thumbnails on screen.
+    ''' </summary>
+    <Fact>
+    Public Sub F6CyclesTheStyleAndHidingTheMenuKeepsTheThumbnails()
+        MakeImage(Path.Combine(Pics, "p1.jpg"), 1)
+        OpenFolder(Pics)
+        Dim Item = Function(n As String) CType(GetType(FrmMain).GetProperty(n, Flags).GetValue(f), ToolStripMenuItem)
+        Item("menuStyleExplorer").PerformClick()
+        Dim m As Message = Message.Create(f.Handle, &H100, New IntPtr(Keys.F6), IntPtr.Zero)
+        If Not f.PreProcessMessage(m) Then GetType(Form).GetMethod("OnKeyDown", Flags).Invoke(f, {New KeyEventArgs(Keys.F6)})
+        Assert.True(Item("menuStyleSimple").Checked)
+        Assert.Equal(BorderStyle.FixedSingle, Find(Of PictureBox)(f, "PictureBox000").BorderStyle)
+        Item("menuDisplay_MenuHide").PerformClick()
+        Item("menuDisplay_MenuHide").PerformClick()
+        Assert.NotNull(Find(Of PictureBox)(f, "PictureBox000").BackgroundImage)
+    End Sub
+End Class
