@@ -9,6 +9,7 @@ Imports Npgsql
 ''' tasks Invoke the forms.
 ''' </summary>
 Public Class JobsTests
+    Implements IDisposable
     Private ReadOnly f As FrmMain = TestHost.Main()
     Private ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "zalvero-jobs")
     Private ReadOnly Pics As String = Path.Combine(Root, "pics")
@@ -32,6 +33,11 @@ Public Class JobsTests
         If GetType(FrmMain).GetField("FSWatcher", Flags).GetValue(f) Is Nothing Then GetType(FrmMain).GetMethod("FileSystemWatcher_Init", Flags).Invoke(f, Nothing)
         If f.cImageCompare Is Nothing Then f.cImageCompare = New ClassImageCompare(f)
         f.cThbnail.ThumbnailList.Clear()
+    End Sub
+
+    ''' <summary>The folder watcher the imports restart is stopped, so later tests' file changes start no import.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        f.FileSystemWatcher_Stop()
     End Sub
 
     Private Sub MakeImage(FilePath As String, Seed As Integer, Optional Width As Integer = 320)
@@ -197,20 +203,23 @@ Public Class JobsTests
         Directory.CreateDirectory(Path.Combine(Pics, "sub"))
         Dim A As Integer = f.cDB.GetFilderNumberByPath(255, Pics)
         Dim S As Integer = f.cDB.GetFilderNumberByPath(255, Path.Combine(Pics, "sub"))
-        Dim Tree = Find(Of TreeView)(f, "TView")
+        ' a tree of its own in the form's TView (the shared form's tree is in whatever state other tests left)
+        Dim TView = GetType(FrmMain).GetProperty("TView", Flags), OldTree = TView.GetValue(f), Tree As New TreeView
         Dim Node As TreeNode = Tree.Nodes.Add("PC").Nodes.Add("/ (/)")
         For Each Seg In Pics.Trim("/"c).Split("/"c)
             Node = Node.Nodes.Add(Seg)
         Next
         Dim SaveInit As Boolean = f.Init
-        f.Init = True                                               ' no import on select
-        Tree.SelectedNode = Node
-        f.Init = SaveInit
-        f.CurrentPath = f.cCommon.GetPathWithTreeView(Node.FullPath)
+        TView.SetValue(f, Tree)
         Try
+            f.Init = True                                           ' no import on select
+            Tree.SelectedNode = Node
+            f.Init = SaveInit
+            f.CurrentPath = f.cCommon.GetPathWithTreeView(Node.FullPath)
             GetType(ClassTreeView).GetMethod("TView_AfterLabelEdit", Flags).Invoke(f.cTView, {Tree, New NodeLabelEditEventArgs(Node, "renamed")})
         Finally
-            Tree.Nodes.Clear()
+            f.Init = SaveInit
+            TView.SetValue(f, OldTree)
         End Try
         Dim NewPath As String = Path.Combine(Root, "renamed")
         Assert.True(Directory.Exists(Path.Combine(NewPath, "sub")))
