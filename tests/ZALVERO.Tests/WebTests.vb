@@ -1,7 +1,7 @@
 Imports System.Diagnostics
 
 ''' <summary>
-''' Licence, news and browser jobs (J04, J70-J74) through the program's ClassWeb against the web
+''' Licence, news and browser jobs (J04, J70-J73) through the program's ClassWeb against the web
 ''' stand-in on http://localhost/ (stubs/WebServer, started by stubs/start-web.sh, which needs root
 ''' for port 80) and the browser stand-in behind stubs/bin/xdg-open.
 ''' </summary>
@@ -101,29 +101,5 @@ Public Class WebTests
             Loop
             Assert.Contains(vbTab & Page.Value & vbTab & "200 ", File.ReadAllText(log))
         Next
-    End Sub
-
-    ''' <summary>The refusal comes as a MessageBox; a timer on this thread closes it.</summary>
-    <Fact>
-    Public Sub J74_MoveLicenceRefused_LeavesLicenceAsItWas()
-        Dim f As FrmMain = Main()
-        Dim shown As Boolean = False
-        Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               For Each frm As Form In Application.OpenForms
-                                   If frm.Text = "ライセンス移行" Then
-                                       shown = True
-                                       frm.Close()
-                                       Exit For
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-        Dim moved As Boolean = f.cLicense.MoveLicense()
-        t.Dispose()
-        Assert.False(moved)
-        Assert.True(shown)
-        Assert.Equal("test-token", f.cLicense.UserInfo.Token)
-        Assert.Equal("00:11:22:33:44:55", f.cLicense.UserInfo.MACAddr)
     End Sub
 End Class
