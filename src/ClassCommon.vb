@@ -51,7 +51,7 @@ Public Class ClassCommon
     End Function
 
     ''' <summary>
-    ''' 末尾に \ を付ける。Linux のルート "/" はそのまま(後ろに \ を付けると UNC と見なされる)
+    ''' 末尾に \ を付ける。末尾が / のもの(Linux のルートや一時フォルダ)はそのまま("/\" は UNC と見なされる)
     ''' </summary>
     Public Function PathForming(ByVal Path As String) As String
         If Path Is Nothing OrElse Path = "" OrElse Path.EndsWith("\") OrElse Path.EndsWith("/") Then Return Path

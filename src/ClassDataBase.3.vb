@@ -11,7 +11,7 @@ Partial Public Class ClassDataBase
                         Using cmd As NpgsqlCommand = Command("SELECT i.id, f.folder_name, i.file_name FROM zalvero.image i JOIN zalvero.folder f ON f.folder_number = i.folder_number WHERE i.id > @p0 ORDER BY i.id LIMIT @p1", conn, AfterID, Count)
                             Using r As NpgsqlDataReader = cmd.ExecuteReader()
                                 While r.Read()
-                                    List(r.GetInt64(0)) = r.GetString(1) & IO.Path.DirectorySeparatorChar & r.GetString(2)
+                                    List(r.GetInt64(0)) = FullPath(r.GetString(1), r.GetString(2))
                                 End While
                             End Using
                         End Using
