@@ -129,4 +129,17 @@ Public Class ImportTests
         Assert.Equal({"a.jpg", "new.jpg"}, Directory.GetFiles(Pics).Select(Function(p) Path.GetFileName(p)).OrderBy(Function(n) n).ToArray())
         f.FileSystemWatcher_Stop()
     End Sub
+
+    ''' <summary>J15: a file renamed outside the program renames its own record.</summary>
+    <Fact>
+    Public Sub RenameOutsideUpdatesTheRenamedRecord()
+        MakeImage(Path.Combine(Pics, "a.jpg"), 1)
+        MakeImage(Path.Combine(Pics, "b.jpg"), 2)
+        SelectFolder(Pics)
+        f.FileSystemWatcher_Stop()
+        File.Move(Path.Combine(Pics, "b.jpg"), Path.Combine(Pics, "c.jpg"))
+        f.cFSysWatch.Watcher_Renamed(Nothing, New RenamedEventArgs(WatcherChangeTypes.Renamed, Pics, "c.jpg", "b.jpg"))
+        f.cFSysWatch.InterbalDisp()
+        Assert.Equal({"a.jpg", "c.jpg"}, Names())
+    End Sub
 End Class
