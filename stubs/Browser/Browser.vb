@@ -1,5 +1,5 @@
-' Stand-in for the user's web browser (none runs on this machine). Process.Start(url) under Mono
-' hands the URL to xdg-open on PATH; stubs/bin/xdg-open runs this. It fetches the URL and appends
+' Stand-in for the user's web browser (none runs on this machine). ZALVERO hands a URL to xdg-open
+' on PATH (ClassCommon.ShellOpen); stubs/bin/xdg-open runs this. It fetches the URL and appends
 ' one line to the log: time, URL, HTTP status and the page title (or the error).
 ' Log: $ZALVERO_BROWSER_LOG, default stubs/Browser/bin/browser.log.
 Imports System.Text.RegularExpressions
