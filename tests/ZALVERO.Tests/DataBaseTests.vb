@@ -8,15 +8,6 @@ Imports Npgsql
 Public Class DataBaseTests
     Private ReadOnly f As FrmMain = TestHost.Main()
 
-    Private Shared Function Scalar(SQL As String) As Object
-        Using conn As New NpgsqlConnection($"Host=127.0.0.1;Port={TestHost.Port};Username=postgres;Password={TestHost.Password};Database=zalvero;Pooling=false")
-            conn.Open()
-            Using cmd As New NpgsqlCommand(SQL, conn)
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
-
     Private Shared Function Control(frm As Form, Name As String) As Object
         Return frm.GetType().GetProperty(Name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(frm)
     End Function

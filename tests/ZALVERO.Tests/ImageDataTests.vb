@@ -16,15 +16,6 @@ Public Class ImageDataTests
         Directory.CreateDirectory(Root)
     End Sub
 
-    Private Function Scalar(SQL As String) As Object
-        Using conn As New NpgsqlConnection($"Host=127.0.0.1;Port={TestHost.Port};Username=postgres;Password={TestHost.Password};Database=zalvero;Pooling=false")
-            conn.Open()
-            Using cmd As New NpgsqlCommand(SQL, conn)
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
-
     Private Function Hash(b As Byte) As Byte()
         Return Enumerable.Repeat(b, 32).ToArray()
     End Function

@@ -62,15 +62,6 @@ Public Class ImportTests
         Return l.ToArray()
     End Function
 
-    Private Sub WaitFor(Done As Func(Of Boolean))
-        Dim sw = Stopwatch.StartNew()
-        Do Until Done() OrElse sw.ElapsedMilliseconds > 60000
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Loop
-        Assert.True(Done())
-    End Sub
-
     ''' <summary>TView_AfterSelect: the tree's path, its folder number, a new ClassDiscover, Start.</summary>
     Private Sub SelectFolder(Folder As String, Optional SingleFolder As Boolean = True)
         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())

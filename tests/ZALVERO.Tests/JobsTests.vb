@@ -56,27 +56,9 @@ Public Class JobsTests
         End Using
     End Sub
 
-    Private Function Scalar(SQL As String) As Object
-        Using conn As New NpgsqlConnection($"Host=127.0.0.1;Port={TestHost.Port};Username=postgres;Password={TestHost.Password};Database=zalvero;Pooling=false")
-            conn.Open()
-            Using cmd As New NpgsqlCommand(SQL, conn)
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
-
     Private Function Names() As String
         Return CStr(Scalar("SELECT string_agg(file_name, ',' ORDER BY file_name) FROM zalvero.image"))
     End Function
-
-    Private Sub WaitFor(Done As Func(Of Boolean))
-        Dim sw = Stopwatch.StartNew()
-        Do Until Done() OrElse sw.ElapsedMilliseconds > 60000
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Loop
-        Assert.True(Done())
-    End Sub
 
     ''' <summary>TView_AfterSelect: the tree's path, its folder number, a new ClassDiscover, Start.</summary>
     Private Sub OpenFolder(Folder As String)

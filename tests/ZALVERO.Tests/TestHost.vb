@@ -57,4 +57,24 @@ Public Module TestHost
             End Using
         End Using
     End Sub
+
+    ''' <summary>The first value of a query on the zalvero database.</summary>
+    Public Function Scalar(SQL As String) As Object
+        Using conn As New NpgsqlConnection($"Host=127.0.0.1;Port={Port};Username=postgres;Password={Password};Database=zalvero;Pooling=false")
+            conn.Open()
+            Using cmd As New NpgsqlCommand(SQL, conn)
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>Pumps the form's messages (the program's tasks Invoke it) until Done, at most a minute.</summary>
+    Public Sub WaitFor(Done As Func(Of Boolean))
+        Dim sw = Stopwatch.StartNew()
+        Do Until Done() OrElse sw.ElapsedMilliseconds > 60000
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+        Assert.True(Done())
+    End Sub
 End Module
