@@ -369,6 +369,7 @@ Partial Public Class ClassDataBase
     Public Sub SetMoveFolder()
         With fMain.cMoveFolder
             For i As Integer = 0 To ClassMoveFolder.SystemParaVolume - 1
+                If .Kind(i) = -1 Then Continue For                ' 未設定の種別は書かない
                 ExecSQL("INSERT INTO zalvero.move_folder (kind, in_use, move_folder_name) VALUES (@p0, @p1, @p2) " &
                      "ON CONFLICT (kind) DO UPDATE SET in_use = @p1, move_folder_name = @p2", i, .InUse(i), .MoveFolderName(i))
             Next

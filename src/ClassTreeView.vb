@@ -239,6 +239,7 @@ Public Class ClassTreeView
         If Not Directory.Exists(tmpPath) Then
             fMain.MessageDisplay("既に、このフォルダは存在しません。", True)
             fMain.PlaySound(3)
+            EventArgs.Cancel = True
             Exit Sub
         End If
 

@@ -33,7 +33,7 @@ Partial Public Class FrmMain
 
         ' Dropping onto the folder that is already shown is refused, because the files would stay
         ' where they are.
-        If Not (DropToNode Is Nothing) AndAlso DropToNode.FullPath <> CurrentPath Then
+        If Not (DropToNode Is Nothing) AndAlso cCommon.GetPathWithTreeView(DropToNode.FullPath) <> CurrentPath Then
 
             MessageDisplay("ファイルを移動中", False)
 

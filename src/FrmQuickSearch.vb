@@ -718,6 +718,11 @@ Partial Public Class FrmQuickSearch
 
         Dim record As ClassImageCompare.CompCacheRecord = Nothing
         Call fMain.cImageCompare.NearImageGetCache(-1, record, True)
+        ' The dropped image's own hashes stand in the cache as source ID -1, which the deep
+        ' comparison reads; closing the form removes the entry again.
+        fMain.cImageCompare.NearImageDic(-1) = New ClassImageCompare.CompCacheRecord With {
+            .ID = -1, .FullPath = GetFileFullPath, .AHASH = HashRec.AHASH, .PHASH = HashRec.PHASH, .RHASH = HashRec.RHASH,
+            .GHASH = HashRec.GHASH, .BHASH = HashRec.BHASH, .CHASH = HashRec.CHASH, .CacheDate = HashRec.CacheDate}
         fMain.cImageCompare.fromRefer2 = Me
         fMain.cImageCompare.CompareKind = 2
         fMain.cImageCompare.DeepMatching = chkDeepAnarize.Checked
