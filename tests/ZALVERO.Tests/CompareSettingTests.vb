@@ -3,33 +3,6 @@ Imports System.Reflection
 
 Public Class CompareSettingTests
 
-    ''' <summary>
-    ''' Answers every message box with Answer and closes FrmCompare once its comparison has ended, while
-    ''' the test thread is inside ShowDialog; records "caption:text" of the boxes and the title of FrmCompare.
-    ''' </summary>
-    Private Class Answerer
-        Implements IDisposable
-        Public ReadOnly Seen As New List(Of String)
-        Private ReadOnly T As New Windows.Forms.Timer With {.Interval = 200}
-        Public Sub New(Answer As DialogResult)
-            AddHandler T.Tick, Sub()
-                                   For Each fm As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       If fm.GetType().Name = "MessageBoxForm" Then
-                                           Seen.Add(fm.Text & ":" & CStr(fm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fm)))
-                                           fm.DialogResult = Answer
-                                       ElseIf TypeOf fm Is FrmCompare AndAlso fm.Controls.Find("lblMessage", True)(0).Text <> "" AndAlso Not TestHost.Main().cImageCompare.IsRun Then
-                                           Seen.Add(fm.Text)
-                                           fm.Close()
-                                       End If
-                                   Next
-                               End Sub
-            T.Start()
-        End Sub
-        Public Sub Dispose() Implements IDisposable.Dispose
-            T.Dispose()
-        End Sub
-    End Class
-
     Private Shared Function Find(Of T As Control)(f As Form, Name As String) As T
         Return CType(f.Controls.Find(Name, True)(0), T)
     End Function
