@@ -33,7 +33,9 @@ Public Class CommonTests
                      c.GetPathWithTreeView("PC\ピクチャ\a"))
 
         ' The tree of this machine: PC expands without error, and every node below it maps to a
-        ' real folder, also one level down a drive node.
+        ' real folder, also one level down a drive node; a folder removed since is not expanded.
+        Dim gone As String = TempDir()
+        Directory.CreateDirectory(Path.Combine(gone, "x"))
         f.cTView.TViewCreate()
         Dim pc As TreeNode = CType(f.Controls.Find("TView", True)(0), TreeView).Nodes(0)
         pc.Collapse()
@@ -49,6 +51,7 @@ Public Class CommonTests
         Next
         Assert.NotNull(drive)
         Assert.True(Directory.Exists(c.GetPathWithTreeView(drive.FullPath)))
+        drive.Expand()
         Dim sub1 As TreeNode = drive.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "tmp" OrElse n.Text = "Windows" OrElse n.Text = "Users")
         sub1.Expand()
         For Each s As TreeNode In sub1.Nodes
@@ -56,6 +59,10 @@ Public Class CommonTests
             Assert.True(Directory.Exists(p), s.FullPath & " -> " & p)
             Assert.Equal(s.Text, Split(c.PathDeForming(p), "\").Last)
         Next
+        Dim goneNode As TreeNode = sub1.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = Path.GetFileName(gone))
+        Directory.Delete(gone, True)
+        goneNode.Expand()
+        Assert.False(goneNode.IsExpanded)
     End Sub
 
     <Fact>

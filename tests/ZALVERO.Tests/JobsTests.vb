@@ -105,13 +105,16 @@ Public Class JobsTests
         Assert.Equal("p2.jpg,p2s.jpg", Scalar("SELECT string_agg(i.file_name, ',' ORDER BY i.file_name) FROM zalvero.unmatch u JOIN zalvero.image i ON i.id IN (u.s_id, u.t_id)"))
     End Sub
 
-    ''' <summary>J41: an image dropped on クイック比較 finds its exact copy among the registered images.</summary>
+    ''' <summary>
+    ''' J41: an image dropped on クイック比較 finds its resized copy among the registered images with
+    ''' the default 高精度比較, which compares the dropped image's own hashes (source ID -1).
+    ''' </summary>
     <Fact>
-    Public Sub QuickSearchFindsTheExactCopyOfTheDroppedImage()
+    Public Sub QuickSearchFindsTheResizedCopyOfTheDroppedImage()
         MakeImage(Path.Combine(Pics, "p1.jpg"), 1)
         MakeImage(Path.Combine(Pics, "p2.jpg"), 2)
         OpenFolder(Pics)
-        File.Copy(Path.Combine(Pics, "p2.jpg"), Path.Combine(Root, "drop.jpg"))
+        MakeImage(Path.Combine(Root, "drop.jpg"), 2, 288)
         Dim Server As String = f.cSetting.DatabaseServerName
         f.cSetting.DatabaseServerName = "localhost"                ' the compare cache through COPY on this host
         f.cFileOpe.DeleteImageCompareCache()
@@ -120,6 +123,7 @@ Public Class JobsTests
                 q.Show()
                 Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, {Path.Combine(Root, "drop.jpg")}), 0, 0, 0, DragDropEffects.All, DragDropEffects.Copy)
                 GetType(FrmQuickSearch).GetMethod("_DragDrop", Flags).Invoke(q, {Find(Of PictureBox)(q, "picDrop"), e})
+                Assert.True(Find(Of CheckBox)(q, "chkDeepAnarize").Checked)
                 Dim lv = Find(Of ListView)(q, "lvResult")
                 WaitFor(Function() lv.Items.Count > 0 AndAlso Not q.isScarching AndAlso Not f.cImageCompare.IsRun)
                 Assert.Equal(Path.Combine(Pics, "p2.jpg"), lv.Items(0).Text)
@@ -129,6 +133,30 @@ Public Class JobsTests
             f.cSetting.DatabaseServerName = Server
         End Try
         Assert.Equal({"p1.jpg", "p2.jpg"}, f.cThbnail.ThumbnailList.Select(Function(t) t.FileName))
+    End Sub
+
+    ''' <summary>J28: thumbnails dropped on the tree node of the folder being shown are neither moved nor renamed.</summary>
+    <Fact>
+    Public Sub DropOnTheShownFoldersNodeMovesNothing()
+        MakeImage(Path.Combine(Pics, "a.jpg"), 1)
+        OpenFolder(Pics)
+        Dim Rec = f.cThbnail.ThumbnailList(0)
+        Rec.Selected = True
+        f.cThbnail.ThumbnailList(0) = Rec
+        GetType(ClassThumbnail).GetField("DragList", Flags).SetValue(f.cThbnail, {Path.Combine(Pics, "a.jpg")})
+        Using Tree As New TreeView With {.Size = New Size(400, 400)}
+            Dim Node As TreeNode = Tree.Nodes.Add("PC").Nodes.Add("/ (/)")
+            For Each Seg In Pics.Trim("/"c).Split("/"c)
+                Node = Node.Nodes.Add(Seg)
+            Next
+            Tree.CreateControl()
+            Tree.ExpandAll()
+            GetType(FrmMain).GetField("targetOld", Flags).SetValue(f, Node)
+            Dim p As Point = Tree.PointToScreen(New Point(Node.Bounds.X + 2, Node.Bounds.Y + 2))
+            GetType(FrmMain).GetMethod("TView_DragDrop", Flags).Invoke(f, {Tree, New DragEventArgs(New DataObject(), 0, p.X, p.Y, DragDropEffects.Move, DragDropEffects.Move)})
+        End Using
+        Assert.Equal({"a.jpg"}, Directory.GetFiles(Pics).Select(Function(n) Path.GetFileName(n)))
+        Assert.Equal(Rec.ID, CLng(Scalar("SELECT id FROM zalvero.image")))
     End Sub
 
     ''' <summary>
