@@ -40,12 +40,14 @@ Partial Public Class JobsTests
     ''' <summary>
     ''' J51/J52/J54 in 環境設定: the 削除 tab's 設定 creates the five move folders and stores them, the
     ''' 除外設定 window stores an added extension moved to 除外リスト, and the 外部プログラム tab
-    ''' refuses a program that does not exist (its error mark, no row changed).
+    ''' refuses a program that does not exist (its error mark, no row changed). As on the first
+    ''' start, the move folders have not been loaded: the external program stays |NONE|.
     ''' </summary>
     <Fact>
     Public Sub SettingsStoreMoveFoldersAndAnExclusionAndRefuseAMissingProgram()
         Dim M As String = Path.Combine(Root, "m2")
         f.cSSConfig.Load()
+        f.cMoveFolder = New ClassMoveFolder(f)
         Using a As New Answerer(DialogResult.Yes), s As New FrmEviroment(f), T As New Windows.Forms.Timer With {.Interval = 200}
             s.Show()
             Dim Tabs = Find(Of TabControl)(s, "TabControl1")
