@@ -916,6 +916,7 @@ Public Class ClassThumbnail
                         ThumbnailList(SelectedPoint) = Parts
                         OldSelectImageBoxNo = SelectedPoint
                         SelectFlag = True
+                        MultiSelectFlag = False                                                     '単一選択に戻す
                         CurrentBoxNumber = SelectedBoxNo
                     End If
                 End If
