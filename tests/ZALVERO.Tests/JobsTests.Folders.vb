@@ -100,7 +100,8 @@ Partial Public Class JobsTests
 
     ''' <summary>
     ''' J31/J54: with a program set as the 外部プログラム tab stores it ("name|path" in kind 6),
-    ''' Shift+Enter on a clicked thumbnail starts the program with that image's path.
+    ''' Shift+Enter on a clicked thumbnail starts the program with that image's path; before, with
+    ''' |NONE| as the first start leaves it, Shift+Enter does nothing.
     ''' </summary>
     <Fact>
     Public Sub ShiftEnterOpensTheSelectedImageInTheExternalProgram()
@@ -110,10 +111,15 @@ Partial Public Class JobsTests
         Dim Viewer As String = Path.Combine(Root, "viewer.sh"), Arg As String = Path.Combine(Root, "arg.txt")
         File.WriteAllText(Viewer, "#!/bin/sh" & vbLf & "echo ""$1"" > " & Arg & ".tmp && mv " & Arg & ".tmp " & Arg & vbLf)
         Process.Start("chmod", "+x " & Viewer).WaitForExit()
-        f.cMoveFolder._Set(6, True, "viewer|" & Viewer)
         GetType(ClassThumbnail).GetMethod("Selected", Flags).Invoke(f.cThbnail, {Find(Of PictureBox)(f, "PictureBox001"), New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
-        GetType(Form).GetMethod("OnKeyDown", Flags).Invoke(f, {New KeyEventArgs(Keys.Shift Or Keys.Enter)})
-        GetType(Form).GetMethod("OnKeyUp", Flags).Invoke(f, {New KeyEventArgs(Keys.ShiftKey)})
+        Dim ShiftEnter = Sub()
+                             GetType(Form).GetMethod("OnKeyDown", Flags).Invoke(f, {New KeyEventArgs(Keys.Shift Or Keys.Enter)})
+                             GetType(Form).GetMethod("OnKeyUp", Flags).Invoke(f, {New KeyEventArgs(Keys.ShiftKey)})
+                         End Sub
+        Assert.Equal("|NONE|", f.cMoveFolder.ExternalProgramPath)
+        ShiftEnter()
+        f.cMoveFolder._Set(6, True, "viewer|" & Viewer)
+        ShiftEnter()
         WaitFor(Function() File.Exists(Arg))
         Assert.Equal(Path.Combine(Pics, "p2.jpg"), File.ReadAllText(Arg).Trim())
     End Sub
