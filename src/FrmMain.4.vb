@@ -431,6 +431,9 @@ Partial Public Class FrmMain
 
     Public Sub FileSystemWatcher_Stop()
         FSWatcher.EnableRaisingEvents = False
+        ' The timer that replays queued events stops too; otherwise it starts an import of CurrentPath
+        ' while another import runs (thumbnails and records made twice).
+        TimerFSWatcher.Enabled = False
         FSWatcerEnableFlag = False
     End Sub
 

@@ -1,0 +1,124 @@
+Imports System.Reflection
+
+Partial Public Class JobsTests
+
+    ''' <summary>
+    ''' J21: d is cut (click, Ctrl+X) and pasted before a (click, Ctrl+V): the thumbnails show
+    ''' d a b c and the database holds that display order, with the folder marked user-sorted.
+    ''' </summary>
+    <Fact>
+    Public Sub CutAndPasteStoresAndShowsTheUserOrder()
+        For Each n In {"a", "b", "c", "d"}
+            MakeImage(Path.Combine(Pics, n & ".jpg"), Asc(n))
+        Next
+        OpenFolder(Pics)
+        Dim Click = Sub(Box As Integer) GetType(Control).GetMethod("OnClick", Flags).Invoke(Find(Of PictureBox)(f, "PictureBox" & Box.ToString("D3")), {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+        Dim Key = Sub(k As Keys) f.PreProcessMessage(Message.Create(f.Handle, &H100, New IntPtr(k), IntPtr.Zero))
+        Key(Keys.Shift Or Keys.F1)                                  ' 名前 昇順: a b c d, whatever order the last test left
+        Click(3)
+        Key(Keys.Control Or Keys.X)
+        Click(0)
+        Key(Keys.Control Or Keys.V)
+        Assert.Equal({"d", "a", "b", "c"}, Enumerable.Range(0, 4).Select(Function(i) Find(Of Label)(f, "Label" & i.ToString("D3")).Text))
+        Assert.Equal("0=d.jpg,1=a.jpg,2=b.jpg,3=c.jpg", Scalar("SELECT string_agg(display_no || '=' || file_name, ',' ORDER BY display_no) FROM zalvero.image"))
+        Assert.Equal(True, Scalar("SELECT user_sort FROM zalvero.folder WHERE folder_number = " & f.cDiscover.FolderNo))
+    End Sub
+
+    ''' <summary>J22: 並べ替え → サイズ 降順 shows the thumbnails from the largest file to the smallest.</summary>
+    <Fact>
+    Public Sub SortBySizeDescendingShowsTheLargestFirst()
+        MakeImage(Path.Combine(Pics, "a.jpg"), 1, 160)
+        MakeImage(Path.Combine(Pics, "b.jpg"), 2, 320)
+        MakeImage(Path.Combine(Pics, "c.jpg"), 3, 240)
+        OpenFolder(Pics)
+        CType(GetType(FrmMain).GetProperty("menuDisplay_Sort_Size_DSC", Flags).GetValue(f), ToolStripMenuItem).PerformClick()
+        Dim Expected = Directory.GetFiles(Pics).OrderByDescending(Function(p) New FileInfo(p).Length).Select(Function(p) Path.GetFileNameWithoutExtension(p))
+        Assert.Equal({"c", "a", "b"}, Expected)                     ' not the name order
+        Assert.Equal(Expected, Enumerable.Range(0, 3).Select(Function(i) Find(Of Label)(f, "Label" & i.ToString("D3")).Text))
+    End Sub
+
+    ''' <summary>
+    ''' J26/J27: Ctrl+R on the selected b shows its file size and dimensions; a double-click on
+    ''' it opens the full-screen view of the file with its path, and a click closes it.
+    ''' </summary>
+    <Fact>
+    Public Sub PropertiesShowSizeAndDimensionsAndDoubleClickShowsFullScreen()
+        MakeImage(Path.Combine(Pics, "a.jpg"), 1)
+        MakeImage(Path.Combine(Pics, "b.jpg"), 2, 256)
+        OpenFolder(Pics)
+        f.PreProcessMessage(Message.Create(f.Handle, &H100, New IntPtr(Keys.Shift Or Keys.F1), IntPtr.Zero))     ' 名前 昇順: b in box 1
+        Dim Box = Find(Of PictureBox)(f, "PictureBox001")
+        GetType(Control).GetMethod("OnClick", Flags).Invoke(Box, {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+        Dim Shown As String = Nothing
+        Using T As New Windows.Forms.Timer With {.Interval = 200}
+            AddHandler T.Tick, Sub()
+                                   For Each p In Application.OpenForms.OfType(Of FrmPropaty).ToList()
+                                       Shown = String.Join("|", {"lblFileName", "lblWidth", "lblHeight", "lblFileSize"}.Select(Function(n) Find(Of Label)(p, n).Text))
+                                       Find(Of Button)(p, "btnClose").PerformClick()
+                                   Next
+                               End Sub
+            T.Start()
+            f.PreProcessMessage(Message.Create(f.Handle, &H100, New IntPtr(Keys.Control Or Keys.R), IntPtr.Zero))
+        End Using
+        Dim Size As Long = New FileInfo(Path.Combine(Pics, "b.jpg")).Length
+        Assert.Equal($"ファイル名　　：b.jpg|画像横幅　　　：256 ピクセル|画像高さ　　　：192 ピクセル|ファイルサイズ：{Size:#,##0} バイト ({Size \ 1024:#,##0} キロバイト)", Shown)
+
+        GetType(Control).GetMethod("OnDoubleClick", Flags).Invoke(Box, {New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)})
+        Dim fs As FrmFullScreen = Application.OpenForms.OfType(Of FrmFullScreen).Single()
+        Assert.Equal(Path.Combine(Pics, "b.jpg"), Find(Of Label)(fs, "lblFullPath").Text)
+        Assert.NotNull(Find(Of PictureBox)(fs, "PictureBox1").Image)
+        GetType(Control).GetMethod("OnClick", Flags).Invoke(Find(Of PictureBox)(fs, "PictureBox1"), {EventArgs.Empty})
+        Assert.Empty(Application.OpenForms.OfType(Of FrmFullScreen))
+    End Sub
+
+    ''' <summary>
+    ''' J28: b dragged onto the node of another folder (drag start, drag over and drop on the
+    ''' tree) is moved there on disk, its record gets that folder's number and it leaves the grid.
+    ''' </summary>
+    <Fact>
+    Public Sub DraggingToAnotherFoldersNodeMovesTheFileAndItsRecord()
+        MakeImage(Path.Combine(Pics, "a.jpg"), 1)
+        MakeImage(Path.Combine(Pics, "b.jpg"), 2)
+        Dim Other As String = Path.Combine(Root, "other")
+        Directory.CreateDirectory(Other)
+        OpenFolder(Pics)
+        f.PreProcessMessage(Message.Create(f.Handle, &H100, New IntPtr(Keys.Shift Or Keys.F1), IntPtr.Zero))     ' 名前 昇順: b in box 1
+        Dim Box = Find(Of PictureBox)(f, "PictureBox001")
+        GetType(Control).GetMethod("OnClick", Flags).Invoke(Box, {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+        Dim Tree As New TreeView With {.Size = New Size(400, 400)}
+        Dim Node As TreeNode = Tree.Nodes.Add("PC").Nodes.Add("/ (/)")
+        For Each Seg In Other.Trim("/"c).Split("/"c)
+            Node = Node.Nodes.Add(Seg)
+        Next
+        Tree.ExpandAll()
+        Dim At As Point = Tree.PointToScreen(New Point(Node.Bounds.X + 2, Node.Bounds.Y + 2))
+        Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, {Path.Combine(Pics, "b.jpg")}), 0, At.X, At.Y, DragDropEffects.Move, DragDropEffects.Move)
+        GetType(ClassThumbnail).GetMethod("Drag_Start", Flags).Invoke(f.cThbnail, {Box, New MouseEventArgs(MouseButtons.Left, 0, 0, 0, 0)})
+        GetType(FrmMain).GetMethod("TView_DragOver", Flags).Invoke(f, {Tree, e})
+        GetType(FrmMain).GetMethod("TView_DragDrop", Flags).Invoke(f, {Tree, e})
+        Assert.True(File.Exists(Path.Combine(Other, "b.jpg")))
+        Assert.False(File.Exists(Path.Combine(Pics, "b.jpg")))
+        Assert.Equal(Other, Scalar("SELECT f.folder_name FROM zalvero.image i JOIN zalvero.folder f USING (folder_number) WHERE i.file_name = 'b.jpg'"))
+        Assert.Equal({"a.jpg"}, f.cThbnail.ThumbnailList.Select(Function(t) t.FileName))
+    End Sub
+
+    ''' <summary>
+    ''' J30: an image and a text file dropped from outside on the thumbnail panel: the image is
+    ''' moved into the folder and imported, the text file stays where it was.
+    ''' </summary>
+    <Fact>
+    Public Sub FilesDroppedFromOutsideMoveTheImageInAndLeaveTheTextFile()
+        MakeImage(Path.Combine(Pics, "a.jpg"), 1)
+        OpenFolder(Pics)
+        MakeImage(Path.Combine(Root, "x.jpg"), 2)
+        File.WriteAllText(Path.Combine(Root, "notes.txt"), "not an image")
+        Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, {Path.Combine(Root, "x.jpg"), Path.Combine(Root, "notes.txt")}), 0, 0, 0, DragDropEffects.All, DragDropEffects.Copy)
+        GetType(ClassThumbnail).GetMethod("Drag_Enter", Flags).Invoke(f.cThbnail, {Find(Of Panel)(f, "pnlImage"), e})
+        GetType(ClassThumbnail).GetMethod("Drag_Drop", Flags).Invoke(f.cThbnail, {Find(Of Panel)(f, "pnlImage"), e})
+        WaitFor(Function() Names() = "a.jpg,x.jpg" AndAlso Not f.cDiscover.isRun)
+        Assert.True(File.Exists(Path.Combine(Pics, "x.jpg")))
+        Assert.False(File.Exists(Path.Combine(Root, "x.jpg")))
+        Assert.True(File.Exists(Path.Combine(Root, "notes.txt")))
+        Assert.Equal({"a.jpg", "x.jpg"}, f.cThbnail.ThumbnailList.Select(Function(t) t.FileName))
+    End Sub
+End Class
