@@ -34,8 +34,6 @@ Public Class CommonTests
 
         ' The tree of this machine: PC expands without error, and every node below it maps to a
         ' real folder, also one level down a drive node; a folder removed since is not expanded.
-        Dim gone As String = TempDir()
-        Directory.CreateDirectory(Path.Combine(gone, "x"))
         f.cTView.TViewCreate()
         Dim pc As TreeNode = CType(f.Controls.Find("TView", True)(0), TreeView).Nodes(0)
         pc.Collapse()
@@ -53,14 +51,16 @@ Public Class CommonTests
         Assert.True(Directory.Exists(c.GetPathWithTreeView(drive.FullPath)))
         drive.Expand()
         Dim sub1 As TreeNode = drive.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "tmp" OrElse n.Text = "Windows" OrElse n.Text = "Users")
+        Dim gone As String = "zalvero_gone_" & Guid.NewGuid().ToString("N")
+        Directory.CreateDirectory(c.GetPathWithTreeView(sub1.FullPath) & gone & "\x")
         sub1.Expand()
         For Each s As TreeNode In sub1.Nodes
             Dim p As String = c.GetPathWithTreeView(s.FullPath)
             Assert.True(Directory.Exists(p), s.FullPath & " -> " & p)
             Assert.Equal(s.Text, Split(c.PathDeForming(p), "\").Last)
         Next
-        Dim goneNode As TreeNode = sub1.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = Path.GetFileName(gone))
-        Directory.Delete(gone, True)
+        Dim goneNode As TreeNode = sub1.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = gone)
+        Directory.Delete(c.GetPathWithTreeView(goneNode.FullPath), True)
         goneNode.Expand()
         Assert.False(goneNode.IsExpanded)
     End Sub

@@ -133,6 +133,7 @@ Partial Public Class JobsTests
                                End Sub
             T.Start()
             GetType(Form).GetMethod("OnKeyDown", Flags).Invoke(f, {New KeyEventArgs(Keys.Control Or Keys.H)})
+            GetType(Form).GetMethod("OnKeyUp", Flags).Invoke(f, {New KeyEventArgs(Keys.ControlKey)})
         End Using
         Assert.Equal(2, Rows.Count)
         Assert.Equal("2024/01/02 03:04|2024/01/02 05:06|02:02|1,234|5|1.00MB||6|7|8", Rows(1))

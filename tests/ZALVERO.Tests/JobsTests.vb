@@ -32,6 +32,7 @@ Public Class JobsTests
         f.cThbnail.Initialize()
         If GetType(FrmMain).GetField("FSWatcher", Flags).GetValue(f) Is Nothing Then GetType(FrmMain).GetMethod("FileSystemWatcher_Init", Flags).Invoke(f, Nothing)
         If f.cImageCompare Is Nothing Then f.cImageCompare = New ClassImageCompare(f)
+        f.cImageCompare.NearImageDic.Clear()                        ' the compare cache of an earlier test's database
         f.cThbnail.ThumbnailList.Clear()
     End Sub
 
