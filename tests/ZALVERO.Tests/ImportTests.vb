@@ -1,4 +1,3 @@
-Imports System.Drawing.Imaging
 Imports System.Reflection
 Imports Npgsql
 
@@ -35,20 +34,6 @@ Public Class ImportTests
         f.cThbnail.ThumbnailList.Clear()
     End Sub
 
-    Private Sub MakeImage(FilePath As String, Seed As Integer)
-        Dim r As New Random(Seed)
-        Using bm As New Bitmap(320, 240), g As Graphics = Graphics.FromImage(bm)
-            For y = 0 To 239 Step 16
-                For x = 0 To 319 Step 16
-                    Using b As New SolidBrush(Color.FromArgb(r.Next(256), r.Next(256), r.Next(256)))
-                        g.FillRectangle(b, x, y, 16, 16)
-                    End Using
-                Next
-            Next
-            bm.Save(FilePath, ImageFormat.Jpeg)
-        End Using
-    End Sub
-
     Private Function Names() As String()
         Dim l As New List(Of String)
         Using conn As New NpgsqlConnection($"Host=127.0.0.1;Port={TestHost.Port};Username=postgres;Password={TestHost.Password};Database=zalvero;Pooling=false")
@@ -62,17 +47,6 @@ Public Class ImportTests
         Return l.ToArray()
     End Function
 
-    ''' <summary>TView_AfterSelect: the tree's path, its folder number, a new ClassDiscover, Start.</summary>
-    Private Sub SelectFolder(Folder As String, Optional SingleFolder As Boolean = True)
-        SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-        f.CurrentPath = f.cCommon.GetPathWithTreeView(Folder.Replace("/", "\"))
-        f.CurrentPathNumber = f.GetFolderNumber(f.cCommon.PathDeForming(f.CurrentPath))
-        f.DiscoverAfterDisposal = 1                             ' Multi: no statistics box
-        f.cDiscover = New ClassDiscover(f) With {.SingleFolderFlag = SingleFolder}
-        f.cDiscover.Start(f.CurrentPath)
-        WaitFor(Function() Not f.cDiscover.isRun)
-    End Sub
-
     <Fact>
     Public Sub OpeningAFolderFromTheTreeImportsItsImagesOnceAndMovesTheRest()
         For i = 1 To 3
@@ -80,7 +54,7 @@ Public Class ImportTests
         Next
         File.Copy(Path.Combine(Pics, "p1.jpg"), Path.Combine(Pics, "dup.jpg"))
         File.WriteAllText(Path.Combine(Pics, "notes.txt"), "not an image")
-        SelectFolder(Pics)
+        OpenFolder(Pics)
         Assert.Equal({"dup.jpg", "p1.jpg", "p2.jpg", "p3.jpg"}, Names())
         Assert.Equal(4L, f.cDiscover.ReadFileCount)
         Assert.Equal({"dup.jpg", "p1.jpg", "p2.jpg", "p3.jpg"}, f.cThbnail.ThumbnailList.Select(Function(t) t.FileName).ToArray())
@@ -89,7 +63,7 @@ Public Class ImportTests
         Assert.False(File.Exists(Path.Combine(Pics, "notes.txt")))
         Assert.Single(Directory.GetFiles(Path.Combine(Moved, "NotImage"), "notes.txt", SearchOption.AllDirectories))
         ' opened again from the tree: the files match their records, nothing is read again
-        SelectFolder(Pics)
+        OpenFolder(Pics)
         Assert.Equal(0L, f.cDiscover.ReadFileCount)
         Assert.Equal(4, f.cThbnail.ThumbnailList.Count)
         Assert.Equal(4, Names().Length)
@@ -105,10 +79,10 @@ Public Class ImportTests
         MakeImage(Path.Combine(Pics, "a.jpg"), 1)
         Directory.CreateDirectory(Path.Combine(Moved, "TrashBox"))
         MakeImage(Path.Combine(Moved, "TrashBox", "trash.jpg"), 2)
-        SelectFolder(Root, False)
+        OpenFolder(Root, False)
         Assert.Equal({"a.jpg"}, Names())
 
-        SelectFolder(Pics)
+        OpenFolder(Pics)
         MakeImage(Path.Combine(Root, "new.jpg"), 3)
         File.Move(Path.Combine(Root, "new.jpg"), Path.Combine(Pics, "new.jpg"))
         WaitFor(Function() Names().Length = 2 AndAlso Not f.cDiscover.isRun)
@@ -126,7 +100,7 @@ Public Class ImportTests
     Public Sub RenameOutsideUpdatesTheRenamedRecord()
         MakeImage(Path.Combine(Pics, "a.jpg"), 1)
         MakeImage(Path.Combine(Pics, "b.jpg"), 2)
-        SelectFolder(Pics)
+        OpenFolder(Pics)
         f.FileSystemWatcher_Stop()
         File.Move(Path.Combine(Pics, "b.jpg"), Path.Combine(Pics, "c.jpg"))
         f.cFSysWatch.Watcher_Renamed(Nothing, New RenamedEventArgs(WatcherChangeTypes.Renamed, Pics, "c.jpg", "b.jpg"))

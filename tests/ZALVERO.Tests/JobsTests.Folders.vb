@@ -23,10 +23,7 @@ Partial Public Class JobsTests
         Assert.Equal("Multi", Item("stsSearchMode").Text)
         ' a tree of its own in the form's TView, as in the J35 test
         Dim TView = GetType(FrmMain).GetProperty("TView", Flags), OldTree = TView.GetValue(f), Tree As New TreeView
-        Dim Node As TreeNode = Tree.Nodes.Add("PC").Nodes.Add("/ (/)")
-        For Each Seg In Pics.Trim("/"c).Split("/"c)
-            Node = Node.Nodes.Add(Seg)
-        Next
+        Dim Node As TreeNode = FolderNode(Tree, Pics)
         Tree.ExpandAll()                                            ' before the form's BeforeExpand would list the disk
         Dim Host As New Form
         Host.Controls.Add(Tree)
@@ -135,10 +132,7 @@ Partial Public Class JobsTests
         Dim Item = Function(n As String) CType(GetType(FrmMain).GetProperty(n, Flags).GetValue(f), ToolStripMenuItem)
         ' a tree of its own in the form's TView, as in the J35 test
         Dim TView = GetType(FrmMain).GetProperty("TView", Flags), OldTree = TView.GetValue(f), Tree As New TreeView
-        Dim Node As TreeNode = Tree.Nodes.Add("PC").Nodes.Add("/ (/)")
-        For Each Seg In Pics.Trim("/"c).Split("/"c)
-            Node = Node.Nodes.Add(Seg)
-        Next
+        Dim Node As TreeNode = FolderNode(Tree, Pics)
         Node.Nodes.Add("old")
         Tree.ExpandAll()                                            ' before the form's BeforeExpand would list the disk
         Dim Host As New Form

@@ -86,10 +86,7 @@ Partial Public Class JobsTests
         Dim Box = Find(Of PictureBox)(f, "PictureBox001")
         GetType(Control).GetMethod("OnClick", Flags).Invoke(Box, {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
         Dim Tree As New TreeView With {.Size = New Size(400, 400)}
-        Dim Node As TreeNode = Tree.Nodes.Add("PC").Nodes.Add("/ (/)")
-        For Each Seg In Other.Trim("/"c).Split("/"c)
-            Node = Node.Nodes.Add(Seg)
-        Next
+        Dim Node As TreeNode = FolderNode(Tree, Other)
         Tree.ExpandAll()
         Dim At As Point = Tree.PointToScreen(New Point(Node.Bounds.X + 2, Node.Bounds.Y + 2))
         Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, {Path.Combine(Pics, "b.jpg")}), 0, At.X, At.Y, DragDropEffects.Move, DragDropEffects.Move)

@@ -1,4 +1,3 @@
-Imports System.Drawing.Imaging
 Imports System.Reflection
 Imports Npgsql
 
@@ -41,36 +40,18 @@ Public Class JobsTests
         f.FileSystemWatcher_Stop()
     End Sub
 
-    Private Sub MakeImage(FilePath As String, Seed As Integer, Optional Width As Integer = 320)
-        Dim r As New Random(Seed)
-        Using bm As New Bitmap(320, 240), g As Graphics = Graphics.FromImage(bm)
-            For y = 0 To 239 Step 16
-                For x = 0 To 319 Step 16
-                    Using b As New SolidBrush(Color.FromArgb(r.Next(256), r.Next(256), r.Next(256)))
-                        g.FillRectangle(b, x, y, 16, 16)
-                    End Using
-                Next
-            Next
-            Using s As New Bitmap(bm, Width, Width * 3 \ 4)
-                s.Save(FilePath, ImageFormat.Jpeg)
-            End Using
-        End Using
-    End Sub
-
     Private Function Names() As String
         Return CStr(Scalar("SELECT string_agg(file_name, ',' ORDER BY file_name) FROM zalvero.image"))
     End Function
 
-    ''' <summary>TView_AfterSelect: the tree's path, its folder number, a new ClassDiscover, Start.</summary>
-    Private Sub OpenFolder(Folder As String)
-        SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-        f.CurrentPath = f.cCommon.GetPathWithTreeView(Folder.Replace("/", "\"))
-        f.CurrentPathNumber = f.GetFolderNumber(f.cCommon.PathDeForming(f.CurrentPath))
-        f.DiscoverAfterDisposal = 1
-        f.cDiscover = New ClassDiscover(f) With {.SingleFolderFlag = True}
-        f.cDiscover.Start(f.CurrentPath)
-        WaitFor(Function() Not f.cDiscover.isRun)
-    End Sub
+    ''' <summary>The node of Folder under PC\/ (/) in a tree of the test's own, as the program's tree names it.</summary>
+    Private Shared Function FolderNode(Tree As TreeView, Folder As String) As TreeNode
+        Dim Node As TreeNode = Tree.Nodes.Add("PC").Nodes.Add("/ (/)")
+        For Each Seg In Folder.Trim("/"c).Split("/"c)
+            Node = Node.Nodes.Add(Seg)
+        Next
+        Return Node
+    End Function
 
     Private Shared Function Find(Of T As Control)(c As Control, Name As String) As T
         Return CType(c.Controls.Find(Name, True)(0), T)
@@ -146,10 +127,7 @@ Public Class JobsTests
         f.cThbnail.ThumbnailList(0) = Rec
         GetType(ClassThumbnail).GetField("DragList", Flags).SetValue(f.cThbnail, {Path.Combine(Pics, "a.jpg")})
         Using Tree As New TreeView With {.Size = New Size(400, 400)}
-            Dim Node As TreeNode = Tree.Nodes.Add("PC").Nodes.Add("/ (/)")
-            For Each Seg In Pics.Trim("/"c).Split("/"c)
-                Node = Node.Nodes.Add(Seg)
-            Next
+            Dim Node As TreeNode = FolderNode(Tree, Pics)
             Tree.CreateControl()
             Tree.ExpandAll()
             GetType(FrmMain).GetField("targetOld", Flags).SetValue(f, Node)
@@ -216,10 +194,7 @@ Public Class JobsTests
         Dim S As Integer = f.cDB.GetFilderNumberByPath(255, Path.Combine(Pics, "sub"))
         ' a tree of its own in the form's TView (the shared form's tree is in whatever state other tests left)
         Dim TView = GetType(FrmMain).GetProperty("TView", Flags), OldTree = TView.GetValue(f), Tree As New TreeView
-        Dim Node As TreeNode = Tree.Nodes.Add("PC").Nodes.Add("/ (/)")
-        For Each Seg In Pics.Trim("/"c).Split("/"c)
-            Node = Node.Nodes.Add(Seg)
-        Next
+        Dim Node As TreeNode = FolderNode(Tree, Pics)
         Dim SaveInit As Boolean = f.Init
         TView.SetValue(f, Tree)
         Try

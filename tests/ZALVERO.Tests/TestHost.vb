@@ -1,3 +1,4 @@
+Imports System.Drawing.Imaging
 Imports System.Reflection
 Imports Npgsql
 
@@ -77,6 +78,38 @@ Public Module TestHost
             Thread.Sleep(10)
         Loop
         Assert.True(Done())
+    End Sub
+
+    ''' <summary>A JPEG of coloured 16-pixel squares drawn from Seed, Width wide (4:3).</summary>
+    Public Sub MakeImage(FilePath As String, Seed As Integer, Optional Width As Integer = 320)
+        Dim r As New Random(Seed)
+        Using bm As New Bitmap(320, 240), g As Graphics = Graphics.FromImage(bm)
+            For y = 0 To 239 Step 16
+                For x = 0 To 319 Step 16
+                    Using b As New SolidBrush(Color.FromArgb(r.Next(256), r.Next(256), r.Next(256)))
+                        g.FillRectangle(b, x, y, 16, 16)
+                    End Using
+                Next
+            Next
+            Using s As New Bitmap(bm, Width, Width * 3 \ 4)
+                s.Save(FilePath, ImageFormat.Jpeg)
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' TView_AfterSelect: the tree's path of Folder, its folder number, a new ClassDiscover, Start;
+    ''' waits (pumping messages) until the import has ended.
+    ''' </summary>
+    Public Sub OpenFolder(Folder As String, Optional SingleFolder As Boolean = True)
+        Dim f As FrmMain = Main()
+        SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        f.CurrentPath = f.cCommon.GetPathWithTreeView(Folder.Replace("/", "\"))
+        f.CurrentPathNumber = f.GetFolderNumber(f.cCommon.PathDeForming(f.CurrentPath))
+        f.DiscoverAfterDisposal = 1                             ' Multi: no statistics box
+        f.cDiscover = New ClassDiscover(f) With {.SingleFolderFlag = SingleFolder}
+        f.cDiscover.Start(f.CurrentPath)
+        WaitFor(Function() Not f.cDiscover.isRun)
     End Sub
 
     ''' <summary>
