@@ -62,12 +62,7 @@ Public Class ImageDataTests
         f.CurrentPathNumber = f.GetFolderNumber(f.cCommon.PathDeForming(f.CurrentPath))
         f.cDiscover = New ClassDiscover(f) With {.SingleFolderFlag = True}
         f.cDiscover.Start(f.CurrentPath)
-        Dim Limit As Date = Now.AddSeconds(60)
-        Do While f.cDiscover.isRun AndAlso Now < Limit
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
-        Assert.False(f.cDiscover.isRun)
+        WaitFor(Function() Not f.cDiscover.isRun)
     End Sub
 
     <Fact>
