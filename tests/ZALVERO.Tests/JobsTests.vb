@@ -8,7 +8,6 @@ Imports Npgsql
 ''' tasks Invoke the forms.
 ''' </summary>
 Public Class JobsTests
-    Implements IDisposable
     Private ReadOnly f As FrmMain = TestHost.Main()
     Private ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "zalvero-jobs")
     Private ReadOnly Pics As String = Path.Combine(Root, "pics")
@@ -33,11 +32,6 @@ Public Class JobsTests
         If f.cImageCompare Is Nothing Then f.cImageCompare = New ClassImageCompare(f)
         f.cImageCompare.NearImageDic.Clear()                        ' the compare cache of an earlier test's database
         f.cThbnail.ThumbnailList.Clear()
-    End Sub
-
-    ''' <summary>The folder watcher the imports restart is stopped, so later tests' file changes start no import.</summary>
-    Public Sub Dispose() Implements IDisposable.Dispose
-        f.FileSystemWatcher_Stop()
     End Sub
 
     Private Function Names() As String

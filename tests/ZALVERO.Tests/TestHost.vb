@@ -38,6 +38,9 @@ Public Module TestHost
     ''' </summary>
     Public Sub ResetDatabase()
         Dim f As FrmMain = Main()
+        ' The folder watcher that an earlier test's import left on goes off with its replay timer,
+        ' so this test's file changes start no import of that folder.
+        If GetType(FrmMain).GetField("FSWatcher", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f) IsNot Nothing Then f.FileSystemWatcher_Stop()
         Exec("postgres", "DROP DATABASE IF EXISTS zalvero WITH (FORCE)")
         Exec("postgres", "DROP ROLE IF EXISTS zalvero")
         ' 削除されたデータベースへのプール済み接続を使わせない
