@@ -31,6 +31,11 @@ Partial Public Class FrmMain
             cCommon.LogWrite(cCommon.GetPathWithTreeView(DropToNode.FullPath) & "にドロップが発生", 0)
         End If
 
+        ' The drag picture goes whether the drop is taken or refused.
+        If cSetting.DragImage Then
+            cThbnail.fDragImage.Display = False
+        End If
+
         ' Dropping onto the folder that is already shown is refused, because the files would stay
         ' where they are.
         If Not (DropToNode Is Nothing) AndAlso cCommon.GetPathWithTreeView(DropToNode.FullPath) <> CurrentPath Then
@@ -38,9 +43,6 @@ Partial Public Class FrmMain
             MessageDisplay("ファイルを移動中", False)
 
             targetOld.BackColor = Color.White ' 前回のバックカラー
-            If cSetting.DragImage Then
-                cThbnail.fDragImage.Display = False
-            End If
             TargetPath = cCommon.GetPathWithTreeView(DropToNode.FullPath)
             cThbnail.FileMove2TView(TargetPath)
             ' The position goes back to the top before redrawing, since the moved files have left

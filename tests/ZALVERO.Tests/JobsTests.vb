@@ -111,15 +111,20 @@ Public Class JobsTests
         Assert.Equal({"p1.jpg", "p2.jpg"}, f.cThbnail.ThumbnailList.Select(Function(t) t.FileName))
     End Sub
 
-    ''' <summary>J28: thumbnails dropped on the tree node of the folder being shown are neither moved nor renamed.</summary>
+    ''' <summary>
+    ''' J28: a thumbnail dragged (its drag picture shown) and dropped on the tree node of the folder
+    ''' being shown is neither moved nor renamed, and the drag picture goes.
+    ''' </summary>
     <Fact>
     Public Sub DropOnTheShownFoldersNodeMovesNothing()
         MakeImage(Path.Combine(Pics, "a.jpg"), 1)
         OpenFolder(Pics)
         Dim Rec = f.cThbnail.ThumbnailList(0)
-        Rec.Selected = True
-        f.cThbnail.ThumbnailList(0) = Rec
-        GetType(ClassThumbnail).GetField("DragList", Flags).SetValue(f.cThbnail, {Path.Combine(Pics, "a.jpg")})
+        Dim Box = Find(Of PictureBox)(f, "PictureBox000")
+        GetType(Control).GetMethod("OnClick", Flags).Invoke(Box, {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+        f.cSetting.DragImage = True
+        GetType(ClassThumbnail).GetMethod("Drag_Start", Flags).Invoke(f.cThbnail, {Box, New MouseEventArgs(MouseButtons.Left, 0, 0, 0, 0)})
+        f.cThbnail.fDragImage.Display = True                        ' as Mouse_Move shows it after the first move
         Using Tree As New TreeView With {.Size = New Size(400, 400)}
             Dim Node As TreeNode = FolderNode(Tree, Pics)
             Tree.CreateControl()
@@ -130,6 +135,7 @@ Public Class JobsTests
         End Using
         Assert.Equal({"a.jpg"}, Directory.GetFiles(Pics).Select(Function(n) Path.GetFileName(n)))
         Assert.Equal(Rec.ID, CLng(Scalar("SELECT id FROM zalvero.image")))
+        Assert.False(f.cThbnail.fDragImage.Display)
     End Sub
 
     ''' <summary>
