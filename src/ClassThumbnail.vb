@@ -747,8 +747,11 @@ Public Class ClassThumbnail
             fMain.FileSystemWatcher_Start(fMain.CurrentPath)
             Exit Sub
         End If
-        ' Once the left button is up, the drag is treated as over: drops are disabled, the tree
-        ' view stops accepting drops, and the folder is scanned again with cDiscover.Start.
+        ' Once the left button is up, the drag is treated as over: drops are disabled and the tree
+        ' view stops accepting drops. A release over the tree leaves the end of the drag to
+        ' TView_DragDrop, which moves the files with their records or refuses the drop (under Mono
+        ' the drop can arrive after this tick); anywhere else the folder is scanned again with
+        ' cDiscover.Start.
         If (Control.MouseButtons And System.Windows.Forms.MouseButtons.Left) <> System.Windows.Forms.MouseButtons.Left Then   'ドラッグ中断
             fMain.MouseTimer_Enable(False, 20)
             If fDragImage IsNot Nothing Then
@@ -761,7 +764,7 @@ Public Class ClassThumbnail
             fMain.TView.AllowDrop = False       'FrmMain.Treeviewのドロップをキャンセル
             fMain.FileSystemWatcher_Start(fMain.CurrentPath)
 
-            fMain.cDiscover.Start(fMain.CurrentPath)
+            If Not fMain.TView.RectangleToScreen(fMain.TView.ClientRectangle).Contains(Cursor.Position) Then fMain.cDiscover.Start(fMain.CurrentPath)
             Exit Sub
         End If
         Dim x As Integer = Cursor.Position.X

@@ -72,8 +72,9 @@ Partial Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J28: b dragged onto the node of another folder (drag start, drag over and drop on the
-    ''' tree) is moved there on disk, its record gets that folder's number and it leaves the grid.
+    ''' J28: b dragged onto the node of another folder (drag start, drag over, the mouse timer's
+    ''' tick after the release over the tree, as under Mono, and the drop) is moved there on disk,
+    ''' its record keeps its id and gets that folder's number, and it leaves the grid.
     ''' </summary>
     <Fact>
     Public Sub DraggingToAnotherFoldersNodeMovesTheFileAndItsRecord()
@@ -85,16 +86,27 @@ Partial Public Class JobsTests
         f.PreProcessMessage(Message.Create(f.Handle, &H100, New IntPtr(Keys.Shift Or Keys.F1), IntPtr.Zero))     ' 名前 昇順: b in box 1
         Dim Box = Find(Of PictureBox)(f, "PictureBox001")
         GetType(Control).GetMethod("OnClick", Flags).Invoke(Box, {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
-        Dim Tree As New TreeView With {.Size = New Size(400, 400)}
+        Dim TView = GetType(FrmMain).GetProperty("TView", Flags), OldTree = TView.GetValue(f), Tree As New TreeView With {.Size = New Size(400, 400)}
         Dim Node As TreeNode = FolderNode(Tree, Other)
         Tree.ExpandAll()
         Dim At As Point = Tree.PointToScreen(New Point(Node.Bounds.X + 2, Node.Bounds.Y + 2))
         Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, {Path.Combine(Pics, "b.jpg")}), 0, At.X, At.Y, DragDropEffects.Move, DragDropEffects.Move)
+        Dim ID As Long = CLng(Scalar("SELECT id FROM zalvero.image WHERE file_name = 'b.jpg'"))
         GetType(ClassThumbnail).GetMethod("Drag_Start", Flags).Invoke(f.cThbnail, {Box, New MouseEventArgs(MouseButtons.Left, 0, 0, 0, 0)})
         GetType(FrmMain).GetMethod("TView_DragOver", Flags).Invoke(f, {Tree, e})
-        GetType(FrmMain).GetMethod("TView_DragDrop", Flags).Invoke(f, {Tree, e})
+        ' as under Mono, the mouse timer sees the button released over the form's tree before the drop arrives
+        TView.SetValue(f, Tree)
+        Try
+            Cursor.Position = At
+            f.cThbnail.Mouse_Move()
+            GetType(FrmMain).GetMethod("TView_DragDrop", Flags).Invoke(f, {Tree, e})
+        Finally
+            TView.SetValue(f, OldTree)
+        End Try
+        WaitFor(Function() Not f.cDiscover.isRun)
         Assert.True(File.Exists(Path.Combine(Other, "b.jpg")))
         Assert.False(File.Exists(Path.Combine(Pics, "b.jpg")))
+        Assert.Equal(ID, CLng(Scalar("SELECT id FROM zalvero.image WHERE file_name = 'b.jpg'")))
         Assert.Equal(Other, Scalar("SELECT f.folder_name FROM zalvero.image i JOIN zalvero.folder f USING (folder_number) WHERE i.file_name = 'b.jpg'"))
         Assert.Equal({"a.jpg"}, f.cThbnail.ThumbnailList.Select(Function(t) t.FileName))
     End Sub
