@@ -784,9 +784,11 @@ Public Class ClassFileOperation
 
         Try
             ' 起動して終了を待つ.
-            System.Diagnostics.Process.Start(psi).WaitForExit()
-            File.Delete(tSQL)
-            Return True
+            Using p As System.Diagnostics.Process = System.Diagnostics.Process.Start(psi)
+                p.WaitForExit()
+                File.Delete(tSQL)
+                Return p.ExitCode = 0
+            End Using
         Catch ex As Exception
             fMain.cCommon.LogWrite("PSQLで類似画像比較のための一時キャッシュファイル作成に失敗しました。" & ex.ToString(), CEnum.LogLvl.Outline)
             Return False
@@ -818,8 +820,8 @@ Public Class ClassFileOperation
                 Return False
             End If
 
-            ' Any old cache is removed first because the output stream is opened with CreateNew,
-            ' which throws if the file exists.
+            ' Any old cache is removed first because each work file is appended to the output
+            ' stream.
             If File.Exists(Cache) Then File.Delete(Cache)
 
             For Each fileName As String In cacheList
@@ -830,7 +832,7 @@ Public Class ClassFileOperation
                     WorkCache.Read(Flag, 0, Flag.Length)
                     WorkCache.Read(Extension, 0, Extension.Length)
 
-                    Using OrgCache As New FileStream(Cache, FileMode.CreateNew, FileAccess.Write)
+                    Using OrgCache As New FileStream(Cache, FileMode.Append, FileAccess.Write)
 
                         Do
                             Dim dataLength As Integer
@@ -842,7 +844,7 @@ Public Class ClassFileOperation
                             ' exactly the three selected columns.
                             If TerminalMARKER(0) = 255 AndAlso TerminalMARKER(1) = 255 Then
                                 '終端発見
-                                Exit For
+                                Exit Do
                             End If
 
                             'Id読み込み
@@ -889,7 +891,7 @@ Public Class ClassFileOperation
                                 CacheWriteVolume += ahash.Length
 
                                 If token.IsCancellationRequested Then
-                                    MakeCacheFile = True
+                                    Exit Try
                                 End If
                             End If
                         Loop
@@ -1017,8 +1019,11 @@ Public Class ClassFileOperation
         Using fs As New FileStream(Path, FileMode.Open, FileAccess.Read, FileShare.Read)
             Try
                 ' With validateImageData True, GDI+ checks the data now, so a damaged file fails
-                ' here and Nothing is returned.
-                ReturnImage = Image.FromStream(fs, True, True)
+                ' here and Nothing is returned. The image reads from its own copy of the file, which
+                ' stays open as long as the image lives.
+                Dim ms As New MemoryStream
+                fs.CopyTo(ms)
+                ReturnImage = Image.FromStream(ms, True, True)
                 Application.DoEvents()
 
             Catch ex As IO.IOException

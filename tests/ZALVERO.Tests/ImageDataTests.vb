@@ -276,6 +276,14 @@ Public Class ImageDataTests
             Assert.True(f.cFileOpe.MakeWorkCache(New List(Of Integer) From {-1}))
             Assert.True(f.cFileOpe.MakeCacheFile(CancellationToken.None))
             Assert.Equal(3L, f.cFileOpe.GetRecordVolumeByCache())
+            ' more than 20,000 folder numbers: two dump files, both go into the cache; a cancelled
+            ' build reports failure, leaves no cache and keeps the dump files for the next build
+            f.cFileOpe.DeleteImageCompareCache()
+            Assert.True(f.cFileOpe.MakeWorkCache({n}.Concat(Enumerable.Range(-20000, 19999)).Concat({m}).ToList()))
+            Assert.False(f.cFileOpe.MakeCacheFile(New CancellationToken(True)))
+            Assert.False(File.Exists(f.cFileOpe.Cache))
+            Assert.True(f.cFileOpe.MakeCacheFile(CancellationToken.None))
+            Assert.Equal(3L, f.cFileOpe.GetRecordVolumeByCache())
         Finally
             f.cSetting.DatabaseServerName = Server
         End Try
