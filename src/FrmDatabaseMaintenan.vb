@@ -159,7 +159,9 @@ Public Class FrmDatabaseMaintenan
         If VACUUM(False) Then
             fMain.cCommon.LogWrite(LogPrefixs & "断片化解消の終了", 0)
         Else
+            AllButtonEnable()
             btnVacuum.Enabled = False
+            Exit Sub
         End If
         AllButtonEnable()
         lblMessage.Text = "断片化解消の終了"
@@ -176,7 +178,9 @@ Public Class FrmDatabaseMaintenan
         If VACUUM(True) Then
             fMain.cCommon.LogWrite(LogPrefixs & "断片化解消(使用量削減)の終了", 0)
         Else
+            AllButtonEnable()
             btnVacuumFull.Enabled = False
+            Exit Sub
         End If
         AllButtonEnable()
 
@@ -200,11 +204,11 @@ Public Class FrmDatabaseMaintenan
 
         If Analyze() Then
             fMain.cCommon.LogWrite(LogPrefixs & "分析の終了", 0)
+            lblMessage.Text = "分析の終了"
+            fMain.PlaySound(CEnum.SoundEffect.Fanfare)
         End If
 
         AllButtonEnable()
-        lblMessage.Text = "分析の終了"
-        fMain.PlaySound(CEnum.SoundEffect.Fanfare)
     End Sub
 
 
@@ -215,10 +219,10 @@ Public Class FrmDatabaseMaintenan
 
         If ReIndex() Then
             fMain.cCommon.LogWrite(LogPrefixs & "インデックス再作成の終了", 0)
+            lblMessage.Text = "インデックス再作成の終了"
+            fMain.PlaySound(CEnum.SoundEffect.Fanfare)
         End If
         AllButtonEnable()
-        lblMessage.Text = "インデックス再作成の終了"
-        fMain.PlaySound(CEnum.SoundEffect.Fanfare)
 
     End Sub
 
@@ -348,6 +352,7 @@ Public Class FrmDatabaseMaintenan
         btnVacuum.Enabled = False
         btnVacuumFull.Enabled = False
         btnAnalyze.Enabled = False
+        btnReIndex.Enabled = False
         btnReInit.Enabled = False
         btnClose.Enabled = False
     End Sub
@@ -358,6 +363,7 @@ Public Class FrmDatabaseMaintenan
         btnVacuum.Enabled = True
         btnVacuumFull.Enabled = True
         btnAnalyze.Enabled = True
+        btnReIndex.Enabled = True
         btnReInit.Enabled = True
         btnClose.Enabled = True
     End Sub

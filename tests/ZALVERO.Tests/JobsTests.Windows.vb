@@ -94,10 +94,14 @@ Partial Public Class JobsTests
         Assert.Equal("|NONE|", Scalar("SELECT move_folder_name FROM zalvero.move_folder WHERE kind = 6"))
     End Sub
 
-    ''' <summary>J60: 保守's 分析 analyzes the program's tables and its status says it has ended.</summary>
+    ''' <summary>
+    ''' J60: 保守's 分析 analyzes the program's tables and its status says it has ended; a table that
+    ''' fails keeps its failure shown, with every button (再作成 too) off while a step runs.
+    ''' </summary>
     <Fact>
     Public Sub MaintenanceAnalyzeAnalyzesTheTablesAndSaysSo()
         Dim Status As String = Nothing
+        Dim Failed As New List(Of String)
         f.StartBackgroudCleaner()                                  ' as FrmMain_Load
         Using T As New Windows.Forms.Timer With {.Interval = 200}
             AddHandler T.Tick, Sub()
@@ -106,6 +110,12 @@ Partial Public Class JobsTests
                                    T.Stop()
                                    Find(Of Button)(x, "btnAnalyze").PerformClick()
                                    Status = Find(Of Label)(x, "lblMessage").Text
+                                   GetType(FrmDatabaseMaintenan).GetField("MaintTableList", Flags).SetValue(x, New List(Of String) From {"zalvero.nothing"})
+                                   AddHandler Find(Of Button)(x, "btnClose").EnabledChanged, Sub(b, e) If Not CType(b, Button).Enabled Then Failed.Add("再作成 " & Find(Of Button)(x, "btnReIndex").Enabled)
+                                   For Each n In {"btnVacuum", "btnAnalyze", "btnReIndex"}
+                                       Find(Of Button)(x, n).PerformClick()
+                                       Failed.Add(Find(Of Label)(x, "lblMessage").Text & " " & Find(Of Button)(x, n).Enabled)
+                                   Next
                                    Find(Of Button)(x, "btnClose").PerformClick()
                                End Sub
             T.Start()
@@ -113,6 +123,8 @@ Partial Public Class JobsTests
         End Using
         f.cBackCleaner.Cancel = True
         Assert.Equal("分析の終了", Status)
+        Assert.Equal({"再作成 False", "断片化解消に失敗しました。(zalvero.nothing) False", "再作成 False", "分析に失敗しました。(zalvero.nothing) True",
+                      "再作成 False", "インデックス再作成に失敗しました。(zalvero.nothing) True"}, Failed)
         WaitFor(Function() CLng(Scalar("SELECT count(*) FROM pg_stat_user_tables WHERE schemaname = 'zalvero' AND last_analyze IS NOT NULL")) > 0)
         Assert.Equal(0L, Scalar("SELECT count(*) FROM pg_stat_user_tables WHERE schemaname = 'zalvero' AND last_analyze IS NULL"))
     End Sub
