@@ -58,9 +58,9 @@ Public Class FrmDatabaseCreate
     Private Sub NumericOnlyInput(ByVal sender As System.Object,
                          ByVal e As System.Windows.Forms.KeyPressEventArgs) _
                          Handles txtPortNumber.KeyPress, txtKeepAliveTime.KeyPress
-        ' Only '0' to '9' get through. The later CInt calls on the port and keep-alive boxes rely
-        ' on these boxes holding digits only.
-        If (e.KeyChar < "0"c OrElse "9"c < e.KeyChar) Then
+        ' Only '0' to '9' and Backspace get through. The later CInt calls on the port and keep-alive
+        ' boxes rely on these boxes holding digits only.
+        If (e.KeyChar < "0"c OrElse "9"c < e.KeyChar) AndAlso e.KeyChar <> ControlChars.Back Then
             e.Handled = True
         End If
     End Sub
@@ -229,8 +229,15 @@ TestPoint:
         End If
         ' MaxLength 5 allows up to 99999, so values from 65536 to 99999 are caught here. For
         ' example, 70000 is flagged.
-        If CInt(txtPortNumber.Text) > 65535 Then
+        If txtPortNumber.Text = "" Then
+            ErrorProvider.SetError(txtPortNumber, "未入力")         ' 未入力
+            hasError = True
+        ElseIf CInt(txtPortNumber.Text) > 65535 Then
             ErrorProvider.SetError(txtPortNumber, "範囲外")         ' 範囲外
+            hasError = True
+        End If
+        If radOtherComputer.Checked AndAlso txtKeepAliveTime.Text = "" Then
+            ErrorProvider.SetError(txtKeepAliveTime, "未入力")      ' 未入力
             hasError = True
         End If
 
@@ -240,9 +247,11 @@ TestPoint:
             fMain.PlaySound(1)
             Return False
         Else
-            ' Only the server and password markers are cleared here.
+            ' Only the server, password, port and keep-alive markers are cleared here.
             ErrorProvider.SetError(txtServerName, "")
             ErrorProvider.SetError(txtPassword, "")
+            ErrorProvider.SetError(txtPortNumber, "")
+            ErrorProvider.SetError(txtKeepAliveTime, "")
             Return True
         End If
     End Function
@@ -295,7 +304,7 @@ TestPoint:
         End If
 
         ' postgresqlに接続
-        If fMain.cDB.ConnectTest(ServerName, CInt(txtPortNumber.Text), txtPassword.Text, CInt(txtKeepAliveTime.Text), Me) = True Then
+        If fMain.cDB.ConnectTest(ServerName, CInt(txtPortNumber.Text), txtPassword.Text, If(radThisComputer.Checked, 0, CInt(txtKeepAliveTime.Text)), Me) = True Then
             Return True
         Else
             Return False
@@ -321,7 +330,7 @@ TestPoint:
         End If
 
         ' postgresqlに接続
-        ConnectDB = fMain.cDB.DBConnect(ServerName, CInt(txtPortNumber.Text), txtPassword.Text, CInt(txtKeepAliveTime.Text), UserName, DBName)
+        ConnectDB = fMain.cDB.DBConnect(ServerName, CInt(txtPortNumber.Text), txtPassword.Text, If(radThisComputer.Checked, 0, CInt(txtKeepAliveTime.Text)), UserName, DBName)
 
     End Function
 
@@ -355,6 +364,7 @@ TestPoint:
             ' other's order.
             sqlpaths = Directory.GetFiles(fMain.ExecPath + "Template\SQL3.0.0\01_Role")
         Catch ex As Exception
+            DisConnectDB(conn)
             Return False
         End Try
 
@@ -410,6 +420,7 @@ TestPoint:
         Try
             sqlpaths = Directory.GetFiles(fMain.ExecPath + "Template\SQL3.0.0\02_database")
         Catch ex As Exception
+            DisConnectDB(conn)
             Return False
         End Try
 
@@ -463,6 +474,7 @@ TestPoint:
         Try
             sqlpaths = Directory.GetFiles(fMain.ExecPath + "Template\SQL3.0.0\03_schema")
         Catch ex As Exception
+            DisConnectDB(conn)
             Return False
         End Try
 
@@ -514,6 +526,7 @@ TestPoint:
         Try
             sqlpaths = Directory.GetFiles(fMain.ExecPath + "Template\SQL3.0.0\04_sequence")
         Catch ex As Exception
+            DisConnectDB(conn)
             Return False
         End Try
 
@@ -565,6 +578,7 @@ TestPoint:
         Try
             sqlpaths = Directory.GetFiles(fMain.ExecPath + "Template\SQL3.0.0\05_table")
         Catch ex As Exception
+            DisConnectDB(conn)
             Return False
         End Try
 
@@ -616,6 +630,7 @@ TestPoint:
         Try
             sqlpaths = Directory.GetFiles(fMain.ExecPath + "Template\SQL3.0.0\06_function")
         Catch ex As Exception
+            DisConnectDB(conn)
             Return False
         End Try
 
@@ -649,7 +664,7 @@ TestPoint:
             ' statements.
             sColumn = Split(sColumn(1), ";")        ' サフィックス[;]で分割
             For Each wRec As String In sColumn
-                If wRec <> "" Or wRec <> vbCrLf Then
+                If wRec <> "" AndAlso wRec <> vbCrLf Then
                     ' SQL実行
                     rtnCD = fMain.cDB.ExecDB_Command(wRec, conn)
                     ' 異常終了チェック
@@ -686,6 +701,7 @@ TestPoint:
         Try
             sqlpaths = Directory.GetFiles(fMain.ExecPath + "Template\SQL3.0.0\07_Trigger")
         Catch ex As Exception
+            DisConnectDB(conn)
             Return False
         End Try
 
@@ -713,6 +729,7 @@ TestPoint:
                     DisConnectDB(conn)
                     Return False
                 End If
+                sColumn = Split(sColumn(1), ";")        ' サフィックス[;]で分割
 
             Else                                    ' "$;"なし、1行で完結
 
@@ -720,9 +737,8 @@ TestPoint:
 
             End If
 
-            sColumn = Split(sColumn(1), ";")        ' サフィックス[;]で分割
             For Each wRec As String In sColumn
-                If wRec <> "" Or wRec <> vbCrLf Then
+                If wRec <> "" AndAlso wRec <> vbCrLf Then
                     ' SQL実行
                     rtnCD = fMain.cDB.ExecDB_Command(wRec, conn)
                     ' 異常終了チェック
@@ -761,6 +777,7 @@ TestPoint:
         Try
             sqlpaths = Directory.GetFiles(fMain.ExecPath + "Template\SQL3.0.0\08_View")
         Catch ex As Exception
+            DisConnectDB(conn)
             Return False
         End Try
 
@@ -794,13 +811,13 @@ TestPoint:
 
             End If
 
-            ' InStr is 1-based. A ";" at the very first position returns 1, so it does not trigger
-            ' this split.
-            If (InStr(sColumn(1), ";") > 1) Then
+            ' After a "$;" block only the rest of the file is split and run; without one, the
+            ' pieces above are run as they are.
+            If (InStr(sDataLine, "$;") > 0) Then
                 sColumn = Split(sColumn(1), ";")        ' サフィックス[;]で分割
             End If
             For Each wRec As String In sColumn
-                If wRec <> "" Or wRec <> vbCrLf Then
+                If wRec <> "" AndAlso wRec <> vbCrLf Then
                     ' SQL実行
                     rtnCD = fMain.cDB.ExecDB_Command(wRec, conn)
                     ' 異常終了チェック
@@ -837,6 +854,7 @@ TestPoint:
         Try
             sqlpaths = Directory.GetFiles(fMain.ExecPath + "Template\SQL3.0.0\09_initial_data")
         Catch ex As Exception
+            DisConnectDB(conn)
             Return False
         End Try
 

@@ -19,7 +19,17 @@ Public Class DataBaseTests
         TestHost.Exec("postgres", "DROP DATABASE IF EXISTS zalvero WITH (FORCE)")
         TestHost.Exec("postgres", "DROP ROLE IF EXISTS zalvero")
         NpgsqlConnection.ClearAllPools()
-        RunSetupSteps()
+        ' a trigger file of one plain statement, a view file of one dollar-quoted block only
+        Dim Probes = {"07_Trigger", "08_View"}.Select(Function(d) Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Template", "SQL3.0.0", d, "probe.sql")).ToArray()
+        IO.File.WriteAllText(Probes(0), "CREATE TRIGGER folder_probe BEFORE UPDATE ON zalvero.folder FOR EACH ROW EXECUTE FUNCTION suppress_redundant_updates_trigger();" & vbCrLf)
+        IO.File.WriteAllText(Probes(1), "DO $$ BEGIN CREATE VIEW zalvero.probe AS SELECT 1 AS x; END $$;" & vbCrLf)
+        Try
+            RunSetupSteps()
+        Finally
+            For Each p In Probes : IO.File.Delete(p) : Next
+        End Try
+        Assert.Equal(1L, CLng(Scalar("SELECT count(*) FROM pg_trigger WHERE tgname = 'folder_probe'")))
+        Assert.Equal(1L, CLng(Scalar("SELECT count(*) FROM pg_views WHERE viewname = 'probe'")))
 
         Assert.Equal(1L, CLng(Scalar("SELECT count(*) FROM zalvero.license")))
         Assert.NotEqual(CType(CEnum.License.Trial, String), Scalar("SELECT license_cd FROM zalvero.license").ToString)
@@ -35,6 +45,15 @@ Public Class DataBaseTests
 
     Private Sub RunSetupSteps()
         Using frm As New FrmDatabaseCreate(f)
+            ' このコンピュータ: an empty port box is marked, the empty keep-alive box is not read
+            Dim Check = Function(Name As String) CBool(GetType(FrmDatabaseCreate).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, Nothing))
+            Control(frm, "txtPassword").Text = TestHost.Password
+            Control(frm, "txtPortNumber").Text = ""
+            Assert.False(Check("DataCheck"))
+            Assert.Equal("未入力", CType(Control(frm, "ErrorProvider"), ErrorProvider).GetError(CType(Control(frm, "txtPortNumber"), Control)))
+            Control(frm, "txtPortNumber").Text = TestHost.Port.ToString
+            Control(frm, "txtKeepAliveTime").Text = ""
+            Assert.True(Check("DataCheck") AndAlso Check("DBConnectTest"))
             Control(frm, "radOtherComputer").Checked = True
             Control(frm, "txtServerName").Text = "127.0.0.1"
             Control(frm, "txtPortNumber").Text = TestHost.Port.ToString
