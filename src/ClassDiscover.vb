@@ -203,6 +203,8 @@ Public Class ClassDiscover
             Exit Sub
         Catch ex As UnauthorizedAccessException
             Exit Sub
+        Catch ex As IOException
+            Exit Sub
         Catch ex As Exception
             Throw
         End Try
@@ -268,7 +270,7 @@ Public Class ClassDiscover
                         IfileList = GetFileList(dir, token)
                         DelFileList.Clear()
                         AddMoveFileList.Clear()
-                        CreateAddDelFileList(FolderNo, IfileList, DelFileList, AddMoveFileList, token)
+                        If Not IsNothing(IfileList) Then CreateAddDelFileList(FolderNo, IfileList, DelFileList, AddMoveFileList, token)
                         If DelFileList.Count > 0 Then
                             '削除されたファイルがあった場合
                             For Each obj In DelFileList
@@ -329,30 +331,28 @@ Public Class ClassDiscover
         Try
             dirs = dirInfo.GetFiles("*", System.IO.SearchOption.TopDirectoryOnly)
         Catch ex As Security.SecurityException
-
+            Return Nothing
         Catch ex As UnauthorizedAccessException
-
+            Return Nothing
         Catch ex As IO.DirectoryNotFoundException
 
         Catch ex As IO.IOException
             ' A drive that is not ready is recognised only by the text of the exception message.
-            ' Other I/O errors fall through to an empty list.
+            ' Any I/O error returns Nothing, so the folder's records are not taken as deleted.
             If InStr(ex.ToString, "準備ができていません") > 0 Then
                 MessageBox.Show(FolderName.Substring(0, 1) & "ドライブの準備が出来ていません。", "警告", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                Return ListOfFiles
             End If
-
+            Return Nothing
         Catch ex As Exception
             Throw
         End Try
-        ' dirs is still Nothing when listing failed, which gives an empty list.
+        ' dirs is still Nothing when the folder is gone, which gives an empty list.
         If dirs Is Nothing OrElse dirs.Count = 0 Then
             Return ListOfFiles
         End If
         For Each FileItem As IO.FileInfo In dirs
             If token.IsCancellationRequested Then
-                ' Nothing is returned only on cancellation. CreateAddDelFileList checks the token
-                ' before reading the list.
+                ' Nothing is returned on cancellation and when the folder cannot be listed.
                 Return Nothing
             End If
             Dim InvalidFile As Boolean = True

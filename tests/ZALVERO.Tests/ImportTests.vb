@@ -95,6 +95,25 @@ Public Class ImportTests
         f.FileSystemWatcher_Stop()
     End Sub
 
+    ''' <summary>
+    ''' A folder that cannot be listed (a link to itself: an I/O error) keeps its records, opened
+    ''' alone, and a recursive import of it ends.
+    ''' </summary>
+    <Fact>
+    Public Sub AFolderThatCannotBeListedKeepsItsRecords()
+        MakeImage(Path.Combine(Pics, "a.jpg"), 1)
+        OpenFolder(Pics)
+        Directory.Move(Pics, Pics & ".away")
+        Process.Start("ln", "-s pics " & Pics).WaitForExit()
+        Try
+            OpenFolder(Pics)
+            Assert.Equal({"a.jpg"}, Names())
+            OpenFolder(Pics, False)
+        Finally
+            File.Delete(Pics)
+        End Try
+    End Sub
+
     ''' <summary>J15: a file renamed outside the program renames its own record.</summary>
     <Fact>
     Public Sub RenameOutsideUpdatesTheRenamedRecord()
