@@ -216,31 +216,31 @@ Public Class ClassDiscover
         For Each dir As String In AlbumPath
             Dim DeleteFolderFlag = False
 
-            ' A folder is skipped when its upper-cased path occurs anywhere inside one of the
-            ' configured move-destination paths.
-            Dim UpperPath = Path.GetFullPath(dir).ToUpper                                 'Mono では / と \ が混ざるので両方を正規形にする
+            ' A folder is skipped when it is one of the configured move-destination folders or
+            ' lies inside one (compared upper-cased, each path ending with a separator).
+            Dim UpperPath = Path.GetFullPath(dir & "\").ToUpper                                'Mono では / と \ が混ざるので両方を正規形にする
             If Not IsNothing(fMain.cMoveFolder.NotReadFolder) Then
-                If InStr(Path.GetFullPath(fMain.cMoveFolder.NotReadFolder).ToUpper, UpperPath) > 0 Then
+                If InStr(UpperPath, Path.GetFullPath(fMain.cMoveFolder.NotReadFolder & "\").ToUpper) = 1 Then
                     DeleteFolderFlag = True
                 End If
             End If
             If Not IsNothing(fMain.cMoveFolder.NotImageFolder) Then
-                If InStr(Path.GetFullPath(fMain.cMoveFolder.NotImageFolder).ToUpper, UpperPath) > 0 Then
+                If InStr(UpperPath, Path.GetFullPath(fMain.cMoveFolder.NotImageFolder & "\").ToUpper) = 1 Then
                     DeleteFolderFlag = True
                 End If
             End If
             If Not IsNothing(fMain.cMoveFolder.SmallFileFolder) Then
-                If InStr(Path.GetFullPath(fMain.cMoveFolder.SmallFileFolder).ToUpper, UpperPath) > 0 Then
+                If InStr(UpperPath, Path.GetFullPath(fMain.cMoveFolder.SmallFileFolder & "\").ToUpper) = 1 Then
                     DeleteFolderFlag = True
                 End If
             End If
             If Not IsNothing(fMain.cMoveFolder.DeleteFileFolder) Then
-                If InStr(Path.GetFullPath(fMain.cMoveFolder.DeleteFileFolder).ToUpper, UpperPath) > 0 Then
+                If InStr(UpperPath, Path.GetFullPath(fMain.cMoveFolder.DeleteFileFolder & "\").ToUpper) = 1 Then
                     DeleteFolderFlag = True
                 End If
             End If
             If Not IsNothing(fMain.cMoveFolder.DuplexImageFolder) Then
-                If InStr(Path.GetFullPath(fMain.cMoveFolder.DuplexImageFolder).ToUpper, UpperPath) > 0 Then
+                If InStr(UpperPath, Path.GetFullPath(fMain.cMoveFolder.DuplexImageFolder & "\").ToUpper) = 1 Then
                     DeleteFolderFlag = True
                 End If
             End If

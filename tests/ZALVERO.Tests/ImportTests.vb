@@ -71,22 +71,25 @@ Public Class ImportTests
 
     ''' <summary>
     ''' Paths from the file system ("/" under Mono) and from the tree or settings ("\") must meet:
-    ''' the move folders are skipped in a recursive import, the watcher on the tree's path reports
-    ''' a new file, and a drop from the folder shown is refused.
+    ''' the move folders and the folders inside them are skipped in a recursive import (not the
+    ''' folder that holds them), the watcher on the tree's path reports a new file, and a drop from
+    ''' the folder shown is refused.
     ''' </summary>
     <Fact>
     Public Sub FileSystemPathsMeetTheTreesAndTheSettingsPaths()
         MakeImage(Path.Combine(Pics, "a.jpg"), 1)
-        Directory.CreateDirectory(Path.Combine(Moved, "TrashBox"))
+        Directory.CreateDirectory(Path.Combine(Moved, "TrashBox", "pics"))
         MakeImage(Path.Combine(Moved, "TrashBox", "trash.jpg"), 2)
+        MakeImage(Path.Combine(Moved, "TrashBox", "pics", "trash2.jpg"), 4)
+        MakeImage(Path.Combine(Moved, "m.jpg"), 5)
         OpenFolder(Root, False)
-        Assert.Equal({"a.jpg"}, Names())
+        Assert.Equal({"a.jpg", "m.jpg"}, Names())
 
         OpenFolder(Pics)
         MakeImage(Path.Combine(Root, "new.jpg"), 3)
         File.Move(Path.Combine(Root, "new.jpg"), Path.Combine(Pics, "new.jpg"))
-        WaitFor(Function() Names().Length = 2 AndAlso Not f.cDiscover.isRun)
-        Assert.Equal({"a.jpg", "new.jpg"}, Names())
+        WaitFor(Function() Names().Length = 3 AndAlso Not f.cDiscover.isRun)
+        Assert.Equal({"a.jpg", "m.jpg", "new.jpg"}, Names())
 
         f.cThbnail.URLFlag = False
         f.cThbnail.DropFiles = {Path.Combine(Pics, "a.jpg")}
