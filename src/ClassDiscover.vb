@@ -506,6 +506,9 @@ Public Class ClassDiscover
             BHASH = ab.MakeAverageHash(CType(cc, Bitmap), "B")
             PHASH = ab.MakePerceptualHash(ac)
             CHASH = ab.MakeContour(Img, Path)
+            aq.Dispose()
+            ac.Dispose()
+            cc.Dispose()
 
             ' The five colour and perceptual hashes must be 32 bytes each. Otherwise the exception
             ' propagates out of the GetImage task.
@@ -740,9 +743,10 @@ Public Class ClassDiscover
                fMain.cDB.SaveImageMother(SessNo_EntryImage, cts.Token)     'データベースに必要情報を書き込む(本処理は)
            }
         Dim GetImageStartNo As Integer
-        ' In Single mode Read_Parallel is overwritten with 3 and tasks 0 to 2 start. Otherwise
-        ' Read_Parallel tasks start. SetTaskInfo runs after this so the completion array matches
-        ' the task count.
+        Dim UserReadParallel As Integer = fMain.cSysConfig.Read_Parallel
+        ' In Single mode Read_Parallel is 3 for this run (the user's value is put back at the end)
+        ' and tasks 0 to 2 start. Otherwise Read_Parallel tasks start. SetTaskInfo runs after this
+        ' so the completion array matches the task count.
         If fMain.stsSearchMode.Text = "Single" Then
             GetImageStartNo = 2
             fMain.cSysConfig.Read_Parallel = 3
@@ -761,6 +765,7 @@ Public Class ClassDiscover
             Thread.Sleep(50)
         Next
         Await Task.WhenAll(TaskList)
+        fMain.cSysConfig.Read_Parallel = UserReadParallel
         ' The order matters here. The write queue is completed and drained before the sessions
         ' close, and the queues are disposed last. Start creates new ones on the next run.
         DatabaseWriteListQ.CompleteAdding()
