@@ -109,6 +109,10 @@ Public Class ClassMakeHash
             Next i2
         Next j2
         cBitmapHandeling.Terminate()
+        If grayImage IsNot img Then grayImage.Dispose()
+        srcImage.Dispose()
+        cannyImage.Dispose()
+        destImage.Dispose()
 
         ' 16*16 bits / 8 = 32 bytes.
         ReDim HashValue(((16 * 16) \ 8) - 1)
@@ -150,6 +154,7 @@ Public Class ClassMakeHash
         Catch ex As Exception
             DestImg = Nothing
         End Try
+        CompactImg.Dispose()
 
         Return DestImg
     End Function
@@ -255,7 +260,7 @@ Public Class ClassMakeHash
     ''' </summary>
     Public Function ReWrite(ByVal Path As String, ByRef AddRec As ClassDiscover.AddFileList, quality As Integer) As System.Drawing.Image
         Dim bmp As Bitmap = Nothing
-        Dim covertimage As Bitmap
+        Dim covertimage As Bitmap = Nothing
         Dim newFileName As String = Nothing
 
 
@@ -284,6 +289,7 @@ Public Class ClassMakeHash
             '新しいファイルを移動
             '作成時間、変更時間を反映
         Catch ex As Exception
+            If covertimage IsNot Nothing Then covertimage.Dispose()
             bmp = Nothing
             Return bmp
         End Try
