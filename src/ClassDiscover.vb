@@ -203,6 +203,8 @@ Public Class ClassDiscover
             Exit Sub
         Catch ex As UnauthorizedAccessException
             Exit Sub
+        Catch ex As IOException
+            Exit Sub
         Catch ex As Exception
             Throw
         End Try
@@ -214,31 +216,31 @@ Public Class ClassDiscover
         For Each dir As String In AlbumPath
             Dim DeleteFolderFlag = False
 
-            ' A folder is skipped when its upper-cased path occurs anywhere inside one of the
-            ' configured move-destination paths.
-            Dim UpperPath = Path.GetFullPath(dir).ToUpper                                 'Mono では / と \ が混ざるので両方を正規形にする
+            ' A folder is skipped when it is one of the configured move-destination folders or
+            ' lies inside one (compared upper-cased, each path ending with a separator).
+            Dim UpperPath = Path.GetFullPath(dir & "\").ToUpper                                'Mono では / と \ が混ざるので両方を正規形にする
             If Not IsNothing(fMain.cMoveFolder.NotReadFolder) Then
-                If InStr(Path.GetFullPath(fMain.cMoveFolder.NotReadFolder).ToUpper, UpperPath) > 0 Then
+                If InStr(UpperPath, Path.GetFullPath(fMain.cMoveFolder.NotReadFolder & "\").ToUpper) = 1 Then
                     DeleteFolderFlag = True
                 End If
             End If
             If Not IsNothing(fMain.cMoveFolder.NotImageFolder) Then
-                If InStr(Path.GetFullPath(fMain.cMoveFolder.NotImageFolder).ToUpper, UpperPath) > 0 Then
+                If InStr(UpperPath, Path.GetFullPath(fMain.cMoveFolder.NotImageFolder & "\").ToUpper) = 1 Then
                     DeleteFolderFlag = True
                 End If
             End If
             If Not IsNothing(fMain.cMoveFolder.SmallFileFolder) Then
-                If InStr(Path.GetFullPath(fMain.cMoveFolder.SmallFileFolder).ToUpper, UpperPath) > 0 Then
+                If InStr(UpperPath, Path.GetFullPath(fMain.cMoveFolder.SmallFileFolder & "\").ToUpper) = 1 Then
                     DeleteFolderFlag = True
                 End If
             End If
             If Not IsNothing(fMain.cMoveFolder.DeleteFileFolder) Then
-                If InStr(Path.GetFullPath(fMain.cMoveFolder.DeleteFileFolder).ToUpper, UpperPath) > 0 Then
+                If InStr(UpperPath, Path.GetFullPath(fMain.cMoveFolder.DeleteFileFolder & "\").ToUpper) = 1 Then
                     DeleteFolderFlag = True
                 End If
             End If
             If Not IsNothing(fMain.cMoveFolder.DuplexImageFolder) Then
-                If InStr(Path.GetFullPath(fMain.cMoveFolder.DuplexImageFolder).ToUpper, UpperPath) > 0 Then
+                If InStr(UpperPath, Path.GetFullPath(fMain.cMoveFolder.DuplexImageFolder & "\").ToUpper) = 1 Then
                     DeleteFolderFlag = True
                 End If
             End If
@@ -268,7 +270,7 @@ Public Class ClassDiscover
                         IfileList = GetFileList(dir, token)
                         DelFileList.Clear()
                         AddMoveFileList.Clear()
-                        CreateAddDelFileList(FolderNo, IfileList, DelFileList, AddMoveFileList, token)
+                        If Not IsNothing(IfileList) Then CreateAddDelFileList(FolderNo, IfileList, DelFileList, AddMoveFileList, token)
                         If DelFileList.Count > 0 Then
                             '削除されたファイルがあった場合
                             For Each obj In DelFileList
@@ -329,30 +331,28 @@ Public Class ClassDiscover
         Try
             dirs = dirInfo.GetFiles("*", System.IO.SearchOption.TopDirectoryOnly)
         Catch ex As Security.SecurityException
-
+            Return Nothing
         Catch ex As UnauthorizedAccessException
-
+            Return Nothing
         Catch ex As IO.DirectoryNotFoundException
 
         Catch ex As IO.IOException
             ' A drive that is not ready is recognised only by the text of the exception message.
-            ' Other I/O errors fall through to an empty list.
+            ' Any I/O error returns Nothing, so the folder's records are not taken as deleted.
             If InStr(ex.ToString, "準備ができていません") > 0 Then
                 MessageBox.Show(FolderName.Substring(0, 1) & "ドライブの準備が出来ていません。", "警告", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                Return ListOfFiles
             End If
-
+            Return Nothing
         Catch ex As Exception
             Throw
         End Try
-        ' dirs is still Nothing when listing failed, which gives an empty list.
+        ' dirs is still Nothing when the folder is gone, which gives an empty list.
         If dirs Is Nothing OrElse dirs.Count = 0 Then
             Return ListOfFiles
         End If
         For Each FileItem As IO.FileInfo In dirs
             If token.IsCancellationRequested Then
-                ' Nothing is returned only on cancellation. CreateAddDelFileList checks the token
-                ' before reading the list.
+                ' Nothing is returned on cancellation and when the folder cannot be listed.
                 Return Nothing
             End If
             Dim InvalidFile As Boolean = True
@@ -506,6 +506,9 @@ Public Class ClassDiscover
             BHASH = ab.MakeAverageHash(CType(cc, Bitmap), "B")
             PHASH = ab.MakePerceptualHash(ac)
             CHASH = ab.MakeContour(Img, Path)
+            aq.Dispose()
+            ac.Dispose()
+            cc.Dispose()
 
             ' The five colour and perceptual hashes must be 32 bytes each. Otherwise the exception
             ' propagates out of the GetImage task.
@@ -740,9 +743,10 @@ Public Class ClassDiscover
                fMain.cDB.SaveImageMother(SessNo_EntryImage, cts.Token)     'データベースに必要情報を書き込む(本処理は)
            }
         Dim GetImageStartNo As Integer
-        ' In Single mode Read_Parallel is overwritten with 3 and tasks 0 to 2 start. Otherwise
-        ' Read_Parallel tasks start. SetTaskInfo runs after this so the completion array matches
-        ' the task count.
+        Dim UserReadParallel As Integer = fMain.cSysConfig.Read_Parallel
+        ' In Single mode Read_Parallel is 3 for this run (the user's value is put back at the end)
+        ' and tasks 0 to 2 start. Otherwise Read_Parallel tasks start. SetTaskInfo runs after this
+        ' so the completion array matches the task count.
         If fMain.stsSearchMode.Text = "Single" Then
             GetImageStartNo = 2
             fMain.cSysConfig.Read_Parallel = 3
@@ -761,6 +765,7 @@ Public Class ClassDiscover
             Thread.Sleep(50)
         Next
         Await Task.WhenAll(TaskList)
+        fMain.cSysConfig.Read_Parallel = UserReadParallel
         ' The order matters here. The write queue is completed and drained before the sessions
         ' close, and the queues are disposed last. Start creates new ones on the next run.
         DatabaseWriteListQ.CompleteAdding()
