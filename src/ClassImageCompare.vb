@@ -119,8 +119,8 @@ Public Class ClassImageCompare
         cts = New System.Threading.CancellationTokenSource
         NearImageDic = New SortedDictionary(Of Long, CompCacheRecord)
         ' Each source runs MaxThreads + 1 worker tasks (TaskNo 0 to MaxThreads). With CpuCount
-        ' 8 this value is 6, so seven tasks run.
-        MaxThreads = fMain.CpuCount - 2
+        ' 8 this value is 6, so seven tasks run; with one or two CPUs it is 0, so one task runs.
+        MaxThreads = Math.Max(fMain.CpuCount - 2, 0)
         StartTime = Now
         Dim GetMemoryData As Long
         If fMain.cSysConfig.MaxMemory = 0 Then
@@ -130,9 +130,8 @@ Public Class ClassImageCompare
             Dim Tc As ULong = T * 0.25
             GetMemoryData = (T - Tc) / 53
         Else
-            ' MaxMemory must not be below MemoryUsage. A negative difference ends in an
-            ' OverflowException.
-            GetMemoryData = Convert.ToUInt64(fMain.cSysConfig.MaxMemory - fMain.MemoryUsage) / 53
+            ' A MemoryUsage already above MaxMemory leaves no room: 0 records.
+            GetMemoryData = Math.Max(0, fMain.cSysConfig.MaxMemory - fMain.MemoryUsage) / 53
         End If
         ' Above 21,474,836,470 both limits become Integer.MaxValue. NearImageGetCache's size
         ' check never reaches that value, so DicCleanup does not run.

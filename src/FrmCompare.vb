@@ -500,7 +500,7 @@ Public Class FrmCompare
         CurrentState = lblSourceFile.Text
 
         ' Over 20 matches, the source label becomes a red countdown while records are read. With
-        ' 50 matches the first pass shows 48.
+        ' 50 matches the first pass shows 49.
         If MatchCounter > 20 Then
             lblSourceFile.BackColor = Color.Red
             lblSourceFile.TextAlign = ContentAlignment.MiddleCenter
@@ -511,7 +511,7 @@ Public Class FrmCompare
 
 
             If MatchCounter > 20 Then
-                lblSourceFile.Text = "表示データを準備中です  残り " + (MatchCounter - (q + 1)).ToString("#,##0件").PadLeft(5, " "c)
+                lblSourceFile.Text = "表示データを準備中です  残り " + (MatchCounter - q).ToString("#,##0件").PadLeft(5, " "c)
             Else
                 lblSourceFile.Text = CurrentState
             End If
@@ -588,6 +588,7 @@ Public Class FrmCompare
         ' A source whose image failed to load, or that has no surviving target, still counts as
         ' processed, so the processed and found counts can meet.
         If SRec.Img Is Nothing Or TargetList.Count = 0 Then
+            If SRec.Img IsNot Nothing Then SRec.Img.Dispose()
             IncDisposalCount = 1
             lblSourceFile.TextAlign = ContentAlignment.MiddleLeft
             lblSourceFile.BackColor = Color.White
@@ -698,7 +699,10 @@ Public Class FrmCompare
             Next
         Next
 
-        If searchTarget = -1 Then Exit Sub
+        If searchTarget = -1 Then
+            KeyIn = True
+            Exit Sub
+        End If
         If System.IO.File.Exists(TargetList(searchTarget).FullPath) = False Or
            System.IO.File.Exists(SRec.FullPath) = False Then
             KeyIn = True
@@ -748,11 +752,13 @@ Public Class FrmCompare
 
         ImageInfo = fMain.cDB.GetImageDataByID(TargetList(searchTarget).ID)
 
+        Dim OldImage As Image = picRight.Image
         If TargetList(searchTarget).Img IsNot Nothing Then
             picRight.Image = TargetList(searchTarget).Img
         Else
             picRight.Image = fMain.cFileOpe.GetImage(TargetList(searchTarget).FullPath)
         End If
+        If OldImage IsNot Nothing Then OldImage.Dispose()
         If ImageInfo.FileSize = 0 Then
             AfterDisplay(True)
             Exit Sub
@@ -1409,6 +1415,8 @@ Public Class FrmCompare
             TimerDrag.Interval = 20
             TimerDrag.Enabled = True
 
+        Else
+            Img.Dispose()
         End If
 
         'ExplorerにドラッグされたFile名の配列を用いてDataObjectを作成
@@ -1799,6 +1807,7 @@ Public Class FrmCompare
         Dim ColorRight As Color
 
 
+        If PicSupper.Image IsNot Nothing Then PicSupper.Image.Dispose()
         PicSupper.Image = Nothing
 
         ' True shows the left image next.

@@ -174,7 +174,7 @@ Partial Public Class FrmQuickSearch
         picDrop.Image = Nothing
         picResult.Image = Nothing
         '退避していたサムネイルの復帰
-        If ArchiveThumbnailList.Count > 0 Then Call RestoreThumbnail()
+        Call RestoreThumbnail()
         Dim record As ClassImageCompare.CompCacheRecord = Nothing
         Call fMain.cImageCompare.NearImageGetCache(-1, record, True)
 
@@ -304,13 +304,14 @@ Partial Public Class FrmQuickSearch
             ' "x.jpg?w=1" yields ".jpg?w=1" and is rejected.
             Dim ext As String = System.IO.Path.GetExtension(URLStr).ToUpper
             Dim TaisyoFlag As Boolean = False
+            Dim DropUri As Uri = Nothing
             For Each tstr As String In fMain.Extentions
                 If tstr = ext Then
                     TaisyoFlag = True
                     Exit For
                 End If
             Next
-            If TaisyoFlag = False Then
+            If TaisyoFlag = False OrElse Not Uri.TryCreate(URLStr, UriKind.Absolute, DropUri) Then
                 fMain.PlaySound(1)
                 MessageDisplay = "未対応ファイルです。 " & vbCrLf & URLStr
                 Exit Sub
@@ -319,7 +320,7 @@ Partial Public Class FrmQuickSearch
                 GetFileFullPath = fMain.WorkDir & stFileName
                 If System.IO.File.Exists(GetFileFullPath) Then System.IO.File.Delete(GetFileFullPath)
 
-                fMain.cWebClient.url = New Uri(URLStr)
+                fMain.cWebClient.url = DropUri
                 fMain.cWebClient.DestinationPath = GetFileFullPath
                 If fMain.cWebClient.Start = False Then Exit Sub
                 ' Polls every 100 ms on the UI thread until the download ends. A download that
@@ -476,7 +477,9 @@ Partial Public Class FrmQuickSearch
         ' This event also fires on deselection, when no item is selected.
         If lvResult.SelectedItems.Count = 0 Then Exit Sub
         Dim Path As String = lvResult.SelectedItems(0).Text
+        Dim OldImage As Image = picResult.Image
         picResult.Image = fMain.cFileOpe.GetImage(Path)
+        If OldImage IsNot Nothing Then OldImage.Dispose()
         lblPath.Text = Path
 
     End Sub
@@ -665,6 +668,7 @@ Partial Public Class FrmQuickSearch
             Beep()
             MessageDisplay = "読取り不能ファイルです。"
             Call ScarechDisplay(False)
+            isScarching = False
             Exit Sub
         End If
         ' The perfect-match lookup runs for every rate. With radPerfect it is the whole search, so

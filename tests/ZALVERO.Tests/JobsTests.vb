@@ -52,11 +52,16 @@ Public Class JobsTests
     End Function
 
     ''' <summary>
-    ''' J40 in the folder: an exact copy and a resized copy are found (whatever the CPU count), the
-    ''' source of the first pair is deleted to the Duplex folder, the second pair is marked 不一致.
+    ''' J40 in the folder: an exact copy and a resized copy are found (whatever the CPU count, and
+    ''' with a memory limit below what the program already uses), the overlay lets each copy it
+    ''' replaces go, the source of the first pair is deleted to the Duplex folder, the second pair is
+    ''' marked 不一致.
     ''' </summary>
     <Fact>
     Public Sub CompareInFolderShowsThePairsDeletesAndMarksUnmatched()
+        f.MemoryUsage = Process.GetCurrentProcess().WorkingSet64     ' as the main form's display timer reads it
+        f.cSysConfig.MaxMemory = 1
+        f.cImageCompare = New ClassImageCompare(f)
         MakeImage(Path.Combine(Pics, "p1.jpg"), 1)
         MakeImage(Path.Combine(Pics, "p2.jpg"), 2)
         File.Copy(Path.Combine(Pics, "p1.jpg"), Path.Combine(Pics, "dup.jpg"))
@@ -68,6 +73,11 @@ Public Class JobsTests
             WaitFor(Function() lv.Items.Count > 0 AndAlso Not f.cImageCompare.IsRun)
             Assert.Equal(Path.Combine(Pics, "p1.jpg"), lv.Items(0).Text)
             Assert.Single(lv.Items)
+            Dim Tick As MethodInfo = GetType(FrmCompare).GetMethod("TimerPictureSwap_Tick", Flags)
+            Tick.Invoke(c, {Nothing, EventArgs.Empty})
+            Dim Overlay As Image = Find(Of PictureBox)(c, "PicSupper").Image
+            Tick.Invoke(c, {Nothing, EventArgs.Empty})
+            Assert.Throws(Of ArgumentException)(Function() Overlay.Width)
             Find(Of Button)(c, "btnLeftDelete").PerformClick()
             Assert.False(File.Exists(Path.Combine(Pics, "dup.jpg")))
             Assert.Single(Directory.GetFiles(Path.Combine(Moved, "Duplex"), "dup.jpg", SearchOption.AllDirectories))
@@ -83,32 +93,36 @@ Public Class JobsTests
 
     ''' <summary>
     ''' J41: an image dropped on クイック比較 finds its resized copy among the registered images with
-    ''' the default 高精度比較, which compares the dropped image's own hashes (source ID -1).
+    ''' the default 高精度比較, which compares the dropped image's own hashes (source ID -1); closing
+    ''' gives the main list back as it was, also when an empty folder was shown.
     ''' </summary>
     <Fact>
     Public Sub QuickSearchFindsTheResizedCopyOfTheDroppedImage()
         MakeImage(Path.Combine(Pics, "p1.jpg"), 1)
         MakeImage(Path.Combine(Pics, "p2.jpg"), 2)
-        OpenFolder(Pics)
         MakeImage(Path.Combine(Root, "drop.jpg"), 2, 288)
+        Directory.CreateDirectory(Path.Combine(Root, "empty"))
         Dim Server As String = f.cSetting.DatabaseServerName
         f.cSetting.DatabaseServerName = "localhost"                ' the compare cache through COPY on this host
         f.cFileOpe.DeleteImageCompareCache()
         Try
-            Using q As New FrmQuickSearch(f)
-                q.Show()
-                Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, {Path.Combine(Root, "drop.jpg")}), 0, 0, 0, DragDropEffects.All, DragDropEffects.Copy)
-                GetType(FrmQuickSearch).GetMethod("_DragDrop", Flags).Invoke(q, {Find(Of PictureBox)(q, "picDrop"), e})
-                Assert.True(Find(Of CheckBox)(q, "chkDeepAnarize").Checked)
-                Dim lv = Find(Of ListView)(q, "lvResult")
-                WaitFor(Function() lv.Items.Count > 0 AndAlso Not q.isScarching AndAlso Not f.cImageCompare.IsRun)
-                Assert.Equal(Path.Combine(Pics, "p2.jpg"), lv.Items(0).Text)
-                q.Close()
-            End Using
+            For Each Shown In {Pics, Path.Combine(Root, "empty")}
+                OpenFolder(Shown)
+                Using q As New FrmQuickSearch(f)
+                    q.Show()
+                    Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, {Path.Combine(Root, "drop.jpg")}), 0, 0, 0, DragDropEffects.All, DragDropEffects.Copy)
+                    GetType(FrmQuickSearch).GetMethod("_DragDrop", Flags).Invoke(q, {Find(Of PictureBox)(q, "picDrop"), e})
+                    Assert.True(Find(Of CheckBox)(q, "chkDeepAnarize").Checked)
+                    Dim lv = Find(Of ListView)(q, "lvResult")
+                    WaitFor(Function() lv.Items.Count > 0 AndAlso Not q.isScarching AndAlso Not f.cImageCompare.IsRun)
+                    Assert.Equal(Path.Combine(Pics, "p2.jpg"), lv.Items(0).Text)
+                    q.Close()
+                End Using
+                Assert.Equal(Directory.GetFiles(Shown).Select(Function(n) Path.GetFileName(n)).OrderBy(Function(n) n), f.cThbnail.ThumbnailList.Select(Function(t) t.FileName))
+            Next
         Finally
             f.cSetting.DatabaseServerName = Server
         End Try
-        Assert.Equal({"p1.jpg", "p2.jpg"}, f.cThbnail.ThumbnailList.Select(Function(t) t.FileName))
     End Sub
 
     ''' <summary>
