@@ -130,7 +130,8 @@ Public Class ClassImageCompare
             Dim Tc As ULong = T * 0.25
             GetMemoryData = (T - Tc) / 53
         Else
-            ' A MemoryUsage already above MaxMemory leaves no room: 0 records.
+            ' A MemoryUsage already above MaxMemory leaves no room: 0, and GetCompareData then
+            ' reads the whole cache as one set.
             GetMemoryData = Math.Max(0, fMain.cSysConfig.MaxMemory - fMain.MemoryUsage) / 53
         End If
         ' Above 21,474,836,470 both limits become Integer.MaxValue. NearImageGetCache's size
