@@ -115,7 +115,7 @@ Public Class ClassTreeView
 
             ' Only fixed and network drives are added. Text is "label (X:)", e.g. "Data (C:)", or
             ' "/ (/)" for the root under Mono on Linux.
-            ' BeforeExpand reads the drive back from inside the parentheses.
+            ' BeforeExpand of the root reads the drive back from the key, e.g. "C:\".
             If tDrv.DriveType = DriveType.Fixed Or tDrv.DriveType = DriveType.Network Then
                 rootNode.Nodes.Add(tDrv.Name, DrvLabel & " (" & tDrv.Name.TrimEnd("\"c) + ")",
                                        ImageIndex, ImageIndex)
@@ -165,10 +165,9 @@ Public Class ClassTreeView
                     targetFolder = Environment.GetFolderPath(Environment.SpecialFolder.MyMusic)
                 End If
                 ' Special folders get their path from Environment. Other root children are drives,
-                ' whose path is the text between the parentheses: "Data (C:)" gives "C:".
+                ' whose path is their key, the drive name: "Data (C:)" gives "C:\".
                 If targetFolder = Nothing Then
-                    targetFolder = pcNode.Text
-                    targetFolder = Split(Split(targetFolder, "(")(1), ")")(0)
+                    targetFolder = pcNode.Name
                 End If
 
                 ' Expanding the root lists one level under every child and replaces what each
@@ -244,7 +243,12 @@ Public Class ClassTreeView
         End If
 
 
-        Dim childDirectoryList() As String = Directory.GetDirectories(tmpPath, "*", SearchOption.TopDirectoryOnly)
+        Dim childDirectoryList() As String = Nothing
+        Try
+            childDirectoryList = Directory.GetDirectories(tmpPath, "*", SearchOption.TopDirectoryOnly)
+        Catch ex As Exception                   '読めないフォルダ
+            errMsg = ex.Message
+        End Try
         If childDirectoryList Is Nothing Then
             MessageBox.Show("エラーが発生しました。" & vbCrLf & errMsg, "エラーが発生", MessageBoxButtons.OK,
                             MessageBoxIcon.Error)
@@ -282,7 +286,12 @@ Public Class ClassTreeView
                                                     CInt(TreeViewIcon.Folder),
                                                     CInt(TreeViewIcon.SelectedFolder))
                 errMsg = ""
-                childDirectoryList = Directory.GetDirectories(subDirectory, "*", SearchOption.TopDirectoryOnly)
+                Try
+                    childDirectoryList = Directory.GetDirectories(subDirectory, "*", SearchOption.TopDirectoryOnly)
+                Catch ex As Exception           '読めないフォルダ
+                    errMsg = ex.Message
+                    childDirectoryList = Nothing
+                End Try
 
                 If childDirectoryList Is Nothing Then
                     MessageBox.Show("エラーが発生しました。" & vbCrLf & errMsg, "エラーが発生", MessageBoxButtons.OK,
@@ -352,8 +361,8 @@ Public Class ClassTreeView
 
     '＊＊＊フォルダーの編集制御＊＊＊
     Private Sub TView_BeforeLabelEdit(ByVal sender As Object, ByVal e As NodeLabelEditEventArgs)
-        '親がない場合には編集しない
-        If (e.Node.Parent Is Nothing) Then
+        'PC とその直下（特殊フォルダ、ドライブ）は編集しない
+        If (e.Node.Parent Is Nothing OrElse e.Node.Parent.Parent Is Nothing) Then
             e.CancelEdit = True
         End If
     End Sub
@@ -390,11 +399,14 @@ Public Class ClassTreeView
         If Directory.Exists(newPath) Then
             fMain.MessageDisplay("新しいフォルダが既に存在しています。", True)
             fMain.PlaySound(5)
+            System.Windows.Forms.Cursor.Current = Cursors.Default
+            e.CancelEdit = True
             Exit Sub
         End If
         ' Database rows are rewritten before the folder is moved. If the database update fails,
-        ' nothing on disk has changed yet.
+        ' nothing on disk has changed yet; if the move fails, the rows are written back.
         fMain.cDB.GetFolderLike(OldPath, FolderList)
+        Dim OldFolderList As New List(Of FolderRecoed)(FolderList)
         For i As Integer = 0 To FolderList.Count - 1
             Dim tmp As FolderRecoed
             tmp = FolderList(i)
@@ -422,6 +434,7 @@ Public Class ClassTreeView
             fMain.PlaySound(3)
             fMain.MessageDisplay("フォルダの改名に失敗しました。", True)
             fMain.cCommon.LogWrite("フォルダの改名に失敗しました。" & ex.ToString, 0)
+            fMain.cDB.UpdateFolderName(OldFolderList)                   'DB を元に戻す
             System.Windows.Forms.Cursor.Current = Cursors.Default
             e.CancelEdit = True
             Exit Sub

@@ -32,10 +32,18 @@ Public Class CommonTests
         Assert.Equal(c.PathForming(Environment.GetFolderPath(Environment.SpecialFolder.MyPictures).Replace("/", "\")) & "a\",
                      c.GetPathWithTreeView("PC\ピクチャ\a"))
 
-        ' The tree of this machine: PC expands without error, and every node below it maps to a
-        ' real folder, also one level down a drive node; a folder removed since is not expanded.
+        ' The tree of this machine: PC expands without error, also with drive labels that hold
+        ' parentheses, and every node below it maps to a real folder, also one level down a drive
+        ' node; a folder removed since is not expanded, and an unreadable one (/proc/1/fdinfo, even
+        ' for root here) is reported.
         f.cTView.TViewCreate()
         Dim pc As TreeNode = CType(f.Controls.Find("TView", True)(0), TreeView).Nodes(0)
+        For Each n As TreeNode In pc.Nodes
+            If n.ImageIndex = ClassTreeView.TreeViewIcon.Drive Then
+                n.Text = "Data (x) " & n.Text
+                n.Nodes.Clear()
+            End If
+        Next
         pc.Collapse()
         pc.Expand()
         Dim drive As TreeNode = Nothing
@@ -48,6 +56,7 @@ Public Class CommonTests
             Next
         Next
         Assert.NotNull(drive)
+        Assert.NotEmpty(drive.Nodes)
         Assert.True(Directory.Exists(c.GetPathWithTreeView(drive.FullPath)))
         drive.Expand()
         Dim sub1 As TreeNode = drive.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "tmp" OrElse n.Text = "Windows" OrElse n.Text = "Users")
@@ -63,6 +72,11 @@ Public Class CommonTests
         Directory.Delete(c.GetPathWithTreeView(goneNode.FullPath), True)
         goneNode.Expand()
         Assert.False(goneNode.IsExpanded)
+        Dim p1 As TreeNode = drive.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "proc").Nodes.Add("1")
+        Using a As New Answerer(DialogResult.OK)
+            f.cTView.TView_BeforeExpand(New TreeViewCancelEventArgs(p1, False, TreeViewAction.Expand))
+            Assert.StartsWith("エラーが発生:", a.Seen.Single())
+        End Using
     End Sub
 
     <Fact>

@@ -185,7 +185,9 @@ Public Class JobsTests
 
     ''' <summary>
     ''' J35: renaming a folder in the tree (its path "\tmp\...\pics" while the database holds
-    ''' "/tmp/.../pics") moves it on disk and renames it and its subfolders in the database.
+    ''' "/tmp/.../pics") moves it on disk and renames it and its subfolders in the database. The
+    ''' drive's label is not edited, and a rename that the disk refuses (a file has the new name)
+    ''' leaves the database as it was.
     ''' </summary>
     <Fact>
     Public Sub RenamingAFolderInTheTreeRenamesItAndItsSubfoldersInTheDatabase()
@@ -195,6 +197,12 @@ Public Class JobsTests
         ' a tree of its own in the form's TView (the shared form's tree is in whatever state other tests left)
         Dim TView = GetType(FrmMain).GetProperty("TView", Flags), OldTree = TView.GetValue(f), Tree As New TreeView
         Dim Node As TreeNode = FolderNode(Tree, Pics)
+        Tree.ExpandAll()                                            ' before the form's BeforeExpand would list the disk
+        Dim Host As New Form
+        Host.Controls.Add(Tree)
+        Assert.NotEqual(IntPtr.Zero, Tree.Handle)                   ' a tree with a window edits labels
+        Tree.LabelEdit = True                                       ' as TViewCreate
+        AddHandler Tree.BeforeLabelEdit, CType([Delegate].CreateDelegate(GetType(NodeLabelEditEventHandler), f.cTView, "TView_BeforeLabelEdit"), NodeLabelEditEventHandler)
         Dim SaveInit As Boolean = f.Init
         TView.SetValue(f, Tree)
         Try
@@ -202,10 +210,18 @@ Public Class JobsTests
             Tree.SelectedNode = Node
             f.Init = SaveInit
             f.CurrentPath = f.cCommon.GetPathWithTreeView(Node.FullPath)
+            Tree.Nodes(0).Nodes(0).BeginEdit()                      ' a click on the label of / (/)
+            Assert.False(Tree.Nodes(0).Nodes(0).IsEditing)
+            File.WriteAllText(Path.Combine(Root, "taken"), "")
+            Node.BeginEdit()
+            GetType(ClassTreeView).GetMethod("TView_AfterLabelEdit", Flags).Invoke(f.cTView, {Tree, New NodeLabelEditEventArgs(Node, "taken")})
+            Assert.Equal(Pics, f.cDB.GetFilderNameByNumber(A))
+            Node.BeginEdit()
             GetType(ClassTreeView).GetMethod("TView_AfterLabelEdit", Flags).Invoke(f.cTView, {Tree, New NodeLabelEditEventArgs(Node, "renamed")})
         Finally
             f.Init = SaveInit
             TView.SetValue(f, OldTree)
+            Host.Dispose()
         End Try
         Dim NewPath As String = Path.Combine(Root, "renamed")
         Assert.True(Directory.Exists(Path.Combine(NewPath, "sub")))
