@@ -92,8 +92,8 @@ Public Class ClassThumbnail
                 Size_LabelY = 32
         End Select
         Dim No As Integer
-        ' Handlers must be detached from the old boxes before ImageBox is reallocated below.
-        ' OldImageBoxCount starts at -1, so the first call skips this loop.
+        ' Handlers must be detached from the old boxes, and the boxes disposed, before ImageBox is
+        ' reallocated below. OldImageBoxCount starts at -1, so the first call skips this loop.
         For No = 0 To OldImageBoxCount - 1                      'イベント登録を解除
             RemoveClickHandle(No)
             RemoveWClickHandle(No)
@@ -102,6 +102,8 @@ Public Class ClassThumbnail
             RemoveDragEnterHandle(No)
             RemoveDragStartHandle(No)
             RemoveImageBoxLostForcusHandle(No)
+            ImageBox(No).Dispose()
+            LabelBox(No).Dispose()
         Next
         fMain.pnlImage.AllowDrop = False
         fMain.pnlImage.Location = fMain.pnlRight.Location
@@ -281,13 +283,15 @@ Public Class ClassThumbnail
             End If
         Next
         fMain.pnlImage.AllowDrop = True
+        RemoveHandler fMain.pnlImage.DragEnter, AddressOf Drag_Enter                '前回の登録を解除して１つだけ登録する
+        RemoveHandler fMain.pnlImage.DragDrop, AddressOf Drag_Drop
         AddHandler fMain.pnlImage.DragEnter, AddressOf Drag_Enter
         AddHandler fMain.pnlImage.DragDrop, AddressOf Drag_Drop
         NowScroll = False
     End Sub
     Public Sub EraseImagebox()
         ' Nothing is cleared when the grid has already been erased while fMain.Init is set. The
-        ' controls are removed from the panel, not disposed.
+        ' controls are removed from the panel; Initialize disposes them.
         If DisplayFlag = False And fMain.Init = True Then Exit Sub
         If ImageBox Is Nothing Then Exit Sub
         fMain.pnlImage.Controls.Clear()
@@ -609,10 +613,10 @@ Public Class ClassThumbnail
     End Sub
 
     Private Sub Drag_Enter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)      'ドラッグ中
-        ' URLFlag is cleared only when at least one dropped path exists as a file. If none exists,
-        ' it keeps its value from the previous drag. Plain text sets it, and the drop is then
-        ' treated as a web link.
+        ' Dropped paths clear URLFlag, whether they exist or not. Plain text sets it, and the drop
+        ' is then treated as a web link.
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then                           'ドラッグされてきたデータが対象ならば
+            URLFlag = False                                                             '前回のドラッグの値を残さない
             Dim fArray() As String
             fArray = CType(e.Data.GetData(DataFormats.FileDrop), String())
             If fArray IsNot Nothing Then
@@ -783,8 +787,10 @@ Public Class ClassThumbnail
         ' Codes: 1 draws a sky-blue frame (selected), 2 a gray frame (cut), and 4 clears it. Any
         ' other value draws orange. The frame is drawn on Image, which sits over the thumbnail in
         ' BackgroundImage, so clearing it leaves the thumbnail in place.
+        Dim OldSq As Image = ImageBox(BoxNo).Image                                          '前の枠
         If SelectFlag = 4 Then                                                              '選択解除の時は枠を消す
             ImageBox(BoxNo).Image = Nothing
+            If OldSq IsNot Nothing Then OldSq.Dispose()
             LabelBox(BoxNo).BackColor = SystemColors.Control
             Exit Sub
         End If
@@ -795,12 +801,12 @@ Public Class ClassThumbnail
         Dim p As New Pen(Color.Orange, 3)
 
         If SelectFlag = 1 Then
-            p = New Pen(Color.SkyBlue, 3)
+            p.Color = Color.SkyBlue
             ' The sky-blue label colour is also what _inputBoxLeave looks for to find the label to
             ' retitle after a rename.
             LabelBox(BoxNo).BackColor = Color.SkyBlue                                        '選択状態の記憶
         ElseIf SelectFlag = 2 Then                                                          '      　選択状態の記憶(Cut処理)
-            p = New Pen(Color.Gray, 3)
+            p.Color = Color.Gray
             LabelBox(BoxNo).BackColor = Color.Gray                                          '      　選択状態の記憶(Cut処理)
         End If
         g.DrawLine(p, 0, 0, X - 3, 0)
@@ -808,7 +814,9 @@ Public Class ClassThumbnail
         g.DrawLine(p, 0, Y - 1 - 3 - 1, X - 1 - 3, Y - 1 - 3 - 1)
         g.DrawLine(p, 0, 0, 0, Y - 1 - 3)
         g.Dispose()
+        p.Dispose()
         ImageBox(BoxNo).Image = selectedSq
+        If OldSq IsNot Nothing Then OldSq.Dispose()
     End Sub
     Private Sub UnSelectImageBox()                                                      '選択状態の設定をクリア
         Dim Parts As ThumbnailRecord
@@ -993,6 +1001,7 @@ Public Class ClassThumbnail
     End Sub
 
     Public Sub Paste()
+        If Not ThumbnailList.Exists(Function(t) t.Selected) Then Exit Sub            '貼り付け先が選択されていなければ何もしない
         Dim DataList As New Stack(Of ThumbnailRecord)
         Dim Parts As ThumbnailRecord
         Dim SelectedID As Long
@@ -1277,12 +1286,20 @@ Public Class ClassThumbnail
         fMain.cDB.DB_Close(dbcon)
 
         ' Each path from the last drag is moved, even after an earlier failure. Failures are
-        ' reported once, at the end.
+        ' reported once, at the end; their records stay in the list and in their folder.
+        Dim FailedList As New List(Of String)
         For Each OldPath As String In DragList
-            If Not fMain.cFileOpe.FileMove(OldPath, DestinationPath, "") Then FileMoveOK = False
+            If Not fMain.cFileOpe.FileMove(OldPath, DestinationPath, "") Then
+                FileMoveOK = False
+                FailedList.Add(OldPath)
+            End If
         Next
         For No As Integer = 0 To ThumbnailList.Count - 1
             Dim Rec As ThumbnailRecord = ThumbnailList(No)
+            If Rec.Selected AndAlso FailedList.Contains(fMain.cCommon.PathForming(fMain.CurrentPath) & Rec.FileName) Then
+                Rec.Selected = False                                                    '移動できなかったものは残す
+                ThumbnailList(No) = Rec
+            End If
             If Rec.Selected Then
                 Rec.FolderNo = destFolderNo
                 ThumbnailList(No) = Rec
