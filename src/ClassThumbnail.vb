@@ -539,7 +539,9 @@ Public Class ClassThumbnail
         Using dimg = IO.File.OpenRead(fName)                                            '画像をフルパスで取得
             Dim fs As System.IO.FileStream = CType(dimg,
                           System.IO.FileStream)
-            DisplayImage = System.Drawing.Image.FromStream(fs, True, True)
+            Using src As Image = System.Drawing.Image.FromStream(fs, True, True)
+                DisplayImage = New Bitmap(src)                                          'ストリームを閉じた後も使えるように複製する
+            End Using
         End Using
         fFullScreen.Image = DisplayImage                                                'Formを作る
         fFullScreen.Path = fName
