@@ -251,7 +251,7 @@ Public Class ClassSlidshow
                     End If
                 End If
             Next
-            If Not fMain.cSSConfig.AllDifferentImage Or Not fMain.cSSConfig.SingleDifferentImage Then
+            If (SlidTarget = 1 And Not fMain.cSSConfig.AllDifferentImage) Or (SlidTarget = 0 And Not fMain.cSSConfig.SingleDifferentImage) Then
                 ImgList.Dequeue()
             End If
 

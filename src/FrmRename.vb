@@ -160,6 +160,10 @@ Public Class FrmRename
                                 MessageBoxButtons.OK,
                                 MessageBoxIcon.Error)
                 fMain.cCommon.LogWrite("ファイル名の変更に失敗" & ex.ToString, 0)
+                ' 仮の名前にした分を元の名前に戻す
+                For Back = ThumbnailCount - 1 To 0 Step -1
+                    File.Move(fMain.cCommon.PathForming(fMain.CurrentPath) & FileList(Back).IntermediateFileName, fMain.cCommon.PathForming(fMain.CurrentPath) & FileList(Back).CurrentFileName)
+                Next
 
                 btnEnd.Enabled = True
                 Exit Sub
@@ -242,7 +246,7 @@ Public Class FrmRename
     End Sub
 
     Private Sub btnPreView_Click(sender As System.Object, e As System.EventArgs) Handles btnPreView.Click
-        If fMain.cCommon.FileNameValidtion(txtHeader.Text) = False Then
+        If fMain.cCommon.FileNameValidtion(txtHeader.Text & ConvertConnect()) = False Then
             MessageBox.Show("新しいファイル名に使用できない文字が含まれています。",
                             "警告",
                             MessageBoxButtons.OK,
@@ -314,7 +318,7 @@ Public Class FrmRename
         End If
 
         fMain.cRNConfig.NumberDigits = numFixLength.Value
-        fMain.cRNConfig.NumberDigits = numUserFixLength.Value
+        If Not radFixLength.Checked Then fMain.cRNConfig.NumberDigits = numUserFixLength.Value
         fMain.cRNConfig.NumberStep = numUserStep.Value
         fMain.cRNConfig.StartNumberZero = chkZeroStart.Checked
 

@@ -164,23 +164,61 @@ Public Class JobsTests
         f.cSlidshow.FullScreenFormClose(fs, EventArgs.Empty)
         Assert.False(f.cSlidshow.NowSlidShow)
         Assert.Empty(Application.OpenForms.OfType(Of FrmFullScreen))
+        ' on two monitors with different images (the all-folders show's setting off) each screen
+        ' takes the next picture: the first screen shows p1, then p3 (widths 320, 288, 256)
+        f.cSSConfig.SingleMultiMonitor = True
+        f.cSSConfig.SingleDifferentImage = True
+        f.cSSConfig.AllDifferentImage = False
+        f.FileSystemWatcher_Stop()
+        MakeImage(Path.Combine(Pics, "p2.jpg"), 2, 288)
+        MakeImage(Path.Combine(Pics, "p3.jpg"), 3, 256)
+        Dim Monitors As Screen() = f.MultiMonitor, Widths As New List(Of Integer)
+        f.MultiMonitor = {Screen.PrimaryScreen, Screen.PrimaryScreen}
+        Try
+            f.cSlidshow = New ClassSlidshow(f, 0)
+            f.cSlidshow.Init()
+            fs = CType(GetType(ClassSlidshow).GetProperty("f0", Flags).GetValue(f.cSlidshow), FrmFullScreen)
+            Widths.Add({"PictureBox1", "PictureBox2"}.Select(Function(n) Find(Of PictureBox)(fs, n)).Single(Function(p) p.Visible).Image.Width)
+            Dim t2 = Task.Run(Sub() f.cSlidshow.PlaySlidShow())
+            WaitFor(Function() t2.IsCompleted)
+            Widths.Add({"PictureBox1", "PictureBox2"}.Select(Function(n) Find(Of PictureBox)(fs, n)).Single(Function(p) p.Visible).Image.Width)
+            f.cSlidshow.FullScreenFormClose(fs, EventArgs.Empty)
+        Finally
+            f.MultiMonitor = Monitors
+        End Try
+        Assert.Equal({320, 256}, Widths)
     End Sub
 
-    ''' <summary>J25: 連番化 renames the folder's files in display order, on disk and in the database.</summary>
+    ''' <summary>
+    ''' J25: 連番化 renames the folder's files in display order, on disk and in the database. Then a
+    ''' separator not allowed in file names is refused at the preview, and a file gone since the
+    ''' preview stops the run with the files before it back under their names.
+    ''' </summary>
     <Fact>
     Public Sub RenameInSequenceRenamesFilesAndRecords()
         For Each n In {"c", "a", "b"}
             MakeImage(Path.Combine(Pics, n & ".jpg"), Asc(n))
         Next
         OpenFolder(Pics)
-        Using r As New FrmRename(f)
-            r.Show()
-            Find(Of TextBox)(r, "txtHeader").Text = "pic"
-            Find(Of Button)(r, "btnPreView").PerformClick()
-            Find(Of Button)(r, "btnGo").PerformClick()
-        End Using
-        Assert.Equal({"pic_1.jpg", "pic_2.jpg", "pic_3.jpg"}, Directory.GetFiles(Pics).Select(Function(p) Path.GetFileName(p)).OrderBy(Function(n) n))
+        f.FileSystemWatcher_Stop()                                  ' as the menu does
+        Dim Rename = Sub(Sep As String, Gone As String)
+                         Using a As New Answerer(DialogResult.OK), r As New FrmRename(f)
+                             r.Show()
+                             Find(Of TextBox)(r, "txtHeader").Text = "pic"
+                             Find(Of ComboBox)(r, "cmbConnect").Text = Sep
+                             Find(Of Button)(r, "btnPreView").PerformClick()
+                             If Gone IsNot Nothing Then File.Delete(Path.Combine(Pics, Gone))
+                             Find(Of Button)(r, "btnGo").PerformClick()
+                         End Using
+                     End Sub
+        Dim OnDisk = Function() Directory.GetFiles(Pics).Select(Function(p) Path.GetFileName(p)).OrderBy(Function(n) n)
+        Rename("_", Nothing)
+        Assert.Equal({"pic_1.jpg", "pic_2.jpg", "pic_3.jpg"}, OnDisk())
         Assert.Equal("pic_1.jpg,pic_2.jpg,pic_3.jpg", Names())
+        Rename("/", Nothing)
+        Assert.Equal({"pic_1.jpg", "pic_2.jpg", "pic_3.jpg"}, OnDisk())
+        Rename("_", "pic_2.jpg")
+        Assert.Equal({"pic_1.jpg", "pic_3.jpg"}, OnDisk())
     End Sub
 
     ''' <summary>
