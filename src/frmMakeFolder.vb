@@ -38,7 +38,8 @@ Public Class FrmMakeFolder
             MessageBox.Show("フォルダ数が制限値に達しています。" & vbCrLf & _
                             "これ以上、フォルダを作成できません。", "ZALVERO フォルダ作成", _
                             MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            ' This leaves Load only; the dialog itself still opens.
+            ' The dialog closes without being used.
+            Me.Close()
             Exit Sub
         End If
 

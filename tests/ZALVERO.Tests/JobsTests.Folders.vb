@@ -124,7 +124,7 @@ Partial Public Class JobsTests
     ''' <summary>
     ''' J33/J34: フォルダの作成 under the folder selected in the tree refuses an existing name in the
     ''' dialog, then makes the new folder on disk and selects its node; フォルダの削除 removes it from
-    ''' disk and its node from the tree.
+    ''' disk and its node from the tree. At the folder limit the dialog warns and closes.
     ''' </summary>
     <Fact>
     Public Sub MakingAFolderRefusesAnExistingNameAndDeletingRemovesIt()
@@ -146,6 +146,22 @@ Partial Public Class JobsTests
             f.Init = False                                          ' as at the end of FrmMain_Load
             Tree.SelectedNode = Node
             WaitFor(Function() Not f.cDiscover.isRun)
+            Dim Folders As Integer = f.TotalFolders, StillOpen As Boolean = False
+            f.TotalFolders = 2147483646
+            Using t As New Windows.Forms.Timer With {.Interval = 200}
+                AddHandler t.Tick, Sub()
+                                       Dim Box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(m) m.GetType().Name = "MessageBoxForm")
+                                       If Box IsNot Nothing Then Box.DialogResult = DialogResult.OK : Return
+                                       For Each d In Application.OpenForms.OfType(Of FrmMakeFolder).ToList()
+                                           StillOpen = True
+                                           d.Close()
+                                       Next
+                                   End Sub
+                t.Start()
+                Item("menuMakeFolder").PerformClick()
+            End Using
+            f.TotalFolders = Folders
+            Assert.False(StillOpen)
             Using t As New Windows.Forms.Timer With {.Interval = 200}
                 AddHandler t.Tick, Sub()
                                        For Each d In Application.OpenForms.OfType(Of FrmMakeFolder).ToList()
