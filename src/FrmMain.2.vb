@@ -378,7 +378,7 @@ Partial Public Class FrmMain
                       "yyyyMMddHHmm",
                       "yyyyMMddHHmmss",
                       "HH:mm",
-                      "yyyymmdd_HHmm"}
+                      "yyyyMMdd_HHmm"}
 
         ' New PerformanceCounter(0) {} is a one-element array and New String(1) {} is a
         ' two-element array. All their entries start as Nothing.
@@ -652,9 +652,8 @@ Partial Public Class FrmMain
             Else
 
 
-                ' When menus are locked (menuEnableChange False), the handler returns without
-                ' cancelling. The form then closes without any of the shutdown steps below,
-                ' including saving settings and statistics.
+                ' When menus are locked (menuEnableChange False, which also hides the close box),
+                ' the close is cancelled until the run that locked them ends or is cancelled.
                 If menuEnableChange Then
                     If FourceEndFlag Then
                         '強制終了の場合は確認しない'
@@ -665,6 +664,7 @@ Partial Public Class FrmMain
                         End If
                     End If
                 Else
+                    e.Cancel = True
                     Return
                 End If
             End If

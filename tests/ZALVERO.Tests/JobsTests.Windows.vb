@@ -162,7 +162,8 @@ Partial Public Class JobsTests
     ''' <summary>
     ''' J08: ファイル→終了 answered Yes saves the window size and the last folder in the settings
     ''' file, and an activity row. A FormClosing handler of the test, run after the program's,
-    ''' cancels the close so the shared form stays for the other tests.
+    ''' cancels the close so the shared form stays for the other tests. While the menus are locked
+    ''' (a recursive import) the program itself cancels a close.
     ''' </summary>
     <Fact>
     Public Sub ExitSavesTheWindowTheLastFolderAndAnActivityRow()
@@ -173,6 +174,11 @@ Partial Public Class JobsTests
         f.StartBackgroudCleaner()
         f.Act.StartTime = Now.AddMinutes(-1)
         f.DiscoverAfterDisposal = 0
+        Dim Locked As New FormClosingEventArgs(CloseReason.UserClosing, False)
+        f.menuEnableChange = False
+        GetType(FrmMain).GetMethod("FrmMain_FormClosing", Flags).Invoke(f, {f, Locked})
+        f.menuEnableChange = True
+        Assert.True(Locked.Cancel)
         f.Size = New Size(900, 700)
         Dim SettingFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, ClassSetting.SetteingFile)
         File.Delete(SettingFile)
