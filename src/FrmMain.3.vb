@@ -713,16 +713,16 @@ Partial Public Class FrmMain
 
         If SplitContainer.Panel1Collapsed = False Then
             cCommon.LogWrite("左ペイン非表示", 0)
+            ' The current distance is saved before the pane is hidden, and set again once it shows.
+            SpliterSpace = SplitContainer.SplitterDistance
             SplitContainer.Panel1Collapsed = True
             SplitContainer.Panel2Collapsed = False
             menuDisplay_LeftPaint_Nodisplay.Text = "左ペインを表示(&L)"
-            SplitContainer.SplitterDistance = SpliterSpace
         Else
             cCommon.LogWrite("左ペイン表示", 0)
-            ' The current distance is saved before the pane is shown again.
-            SpliterSpace = SplitContainer.SplitterDistance
             SplitContainer.Panel1Collapsed = False
             SplitContainer.Panel2Collapsed = False
+            SplitContainer.SplitterDistance = SpliterSpace
             menuDisplay_LeftPaint_Nodisplay.Text = "左ペインを非表示(&L)"
         End If
         cFunDisp.Display()

@@ -151,9 +151,8 @@ Public Class FrmPropaty
 
         Dim FullPath As String = fMain.cDB.GetImageFullPathByID(Img.ID, 255)
 
-        Using Strm As New IO.FileStream(FullPath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
-            pic = Image.FromStream(Strm, True, True)
-        End Using
+        Dim Strm As New IO.FileStream(FullPath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+        pic = Image.FromStream(Strm, True, True)
 
         f.Image = pic
         f.Path = FullPath
@@ -169,9 +168,10 @@ Public Class FrmPropaty
         f.Show(Me)
         f.ShowImage()
 
-        ' Disposed once ShowImage returns; the full-screen form must take what it needs from it
-        ' during that call.
+        ' Disposed once ShowImage returns, with the stream the image reads from while it lives;
+        ' the full-screen form must take what it needs from it during that call.
         pic.Dispose()
+        Strm.Dispose()
 
     End Sub
 
