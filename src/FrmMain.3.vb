@@ -142,22 +142,29 @@ Partial Public Class FrmMain
         DriveNode.Expand()
 
         ' GetAllNodes is called again for each path segment because Expand on the previous segment
-        ' may add child nodes, and a list taken only once would not contain them.
+        ' may add child nodes, and a list taken only once would not contain them. The folders on the
+        ' way are selected with Init set, so only the last one selected is imported.
+        Dim Before As TreeNode = TView.SelectedNode, Parent As TreeNode = DriveNode
+        Init = True
         For i As Integer = 1 To SubStrings.Length - 1
             Dim EachPath As String = SubStrings(i)
 
 
             For Each cNode In GetAllNodes(TView.Nodes)
-                ' Every node whose text equals the segment is expanded and selected, so when
-                ' several folders share a name, the last one in tree order ends up selected.
-                If cNode.Text = SubStrings(i) Then
+                ' The child of the previous segment's node whose text equals the segment is
+                ' expanded and selected (a folder of that name elsewhere in the tree is not).
+                If cNode.Text = SubStrings(i) AndAlso cNode.Parent Is Parent Then
                     cNode.Expand()
                     TView.SelectedNode = cNode
                     TView.Focus()
+                    Parent = cNode
+                    Exit For
                 End If
             Next
 
         Next
+        Init = False
+        If TView.SelectedNode IsNot Before Then TView_AfterSelect(TView, New TreeViewEventArgs(TView.SelectedNode))
 
     End Sub
 

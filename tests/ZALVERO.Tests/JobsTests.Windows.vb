@@ -200,4 +200,40 @@ Partial Public Class JobsTests
         Assert.Equal(f.CurrentPath, x.DocumentElement("BeforePath").InnerText)
         Assert.Equal(1L, Scalar("SELECT count(*) FROM zalvero.activity WHERE finish_time > start_time"))
     End Sub
+
+    ''' <summary>
+    ''' The start opens the last folder again (TViewRecover at the end of FrmMain_Load): only that
+    ''' folder is imported, not the folders on its way (each was selected in turn and imported) nor
+    ''' a folder of the same name elsewhere in the tree (the last one in tree order was taken).
+    ''' </summary>
+    <Fact>
+    Public Sub StartOpensTheLastFolderAndImportsOnlyIt()
+        MakeImage(Path.Combine(Root, "r.jpg"), 1)
+        MakeImage(Path.Combine(Pics, "p1.jpg"), 2)
+        Directory.CreateDirectory(Path.Combine(Root, "other", "pics"))
+        MakeImage(Path.Combine(Root, "other", "pics", "o.jpg"), 3)
+        Dim TView = GetType(FrmMain).GetProperty("TView", Flags), OldTree = TView.GetValue(f), Tree As New TreeView
+        FolderNode(Tree, Pics).Parent.Nodes.Add("other").Nodes.Add("pics")
+        Tree.ExpandAll()                                            ' before the form's BeforeExpand would list the disk
+        Dim Host As New Form
+        Host.Controls.Add(Tree)
+        Assert.NotEqual(IntPtr.Zero, Tree.Handle)                   ' a tree with a window raises AfterSelect
+        SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        If f.cDiscover Is Nothing Then f.cDiscover = New ClassDiscover(f)     ' as FrmMain_Load
+        f.DiscoverAfterDisposal = 1                                 ' no statistics box
+        Dim SaveInit As Boolean = f.Init
+        TView.SetValue(f, Tree)
+        Try
+            f.Init = False                                          ' as at the end of FrmMain_Load
+            GetType(FrmMain).GetMethod("TViewRecover", Flags).Invoke(f, {f.cCommon.PathForming(Pics.Replace("/", "\"))})
+            WaitFor(Function() Not f.cDiscover.isRun)
+            Assert.Equal("pics", Tree.SelectedNode.Text)
+        Finally
+            f.Init = SaveInit
+            TView.SetValue(f, OldTree)
+            Host.Dispose()
+        End Try
+        Assert.Equal("p1.jpg", Names())
+        Assert.Equal(Pics, Scalar("SELECT string_agg(folder_name, ',') FROM zalvero.folder"))
+    End Sub
 End Class
