@@ -142,22 +142,29 @@ Partial Public Class FrmMain
         DriveNode.Expand()
 
         ' GetAllNodes is called again for each path segment because Expand on the previous segment
-        ' may add child nodes, and a list taken only once would not contain them.
+        ' may add child nodes, and a list taken only once would not contain them. The folders on the
+        ' way are selected with Init set, so only the last one selected is imported.
+        Dim Before As TreeNode = TView.SelectedNode, Parent As TreeNode = DriveNode
+        Init = True
         For i As Integer = 1 To SubStrings.Length - 1
             Dim EachPath As String = SubStrings(i)
 
 
             For Each cNode In GetAllNodes(TView.Nodes)
-                ' Every node whose text equals the segment is expanded and selected, so when
-                ' several folders share a name, the last one in tree order ends up selected.
-                If cNode.Text = SubStrings(i) Then
+                ' The child of the previous segment's node whose text equals the segment is
+                ' expanded and selected (a folder of that name elsewhere in the tree is not).
+                If cNode.Text = SubStrings(i) AndAlso cNode.Parent Is Parent Then
                     cNode.Expand()
                     TView.SelectedNode = cNode
                     TView.Focus()
+                    Parent = cNode
+                    Exit For
                 End If
             Next
 
         Next
+        Init = False
+        If TView.SelectedNode IsNot Before Then TView_AfterSelect(TView, New TreeViewEventArgs(TView.SelectedNode))
 
     End Sub
 
@@ -713,16 +720,16 @@ Partial Public Class FrmMain
 
         If SplitContainer.Panel1Collapsed = False Then
             cCommon.LogWrite("左ペイン非表示", 0)
+            ' The current distance is saved before the pane is hidden, and set again once it shows.
+            SpliterSpace = SplitContainer.SplitterDistance
             SplitContainer.Panel1Collapsed = True
             SplitContainer.Panel2Collapsed = False
             menuDisplay_LeftPaint_Nodisplay.Text = "左ペインを表示(&L)"
-            SplitContainer.SplitterDistance = SpliterSpace
         Else
             cCommon.LogWrite("左ペイン表示", 0)
-            ' The current distance is saved before the pane is shown again.
-            SpliterSpace = SplitContainer.SplitterDistance
             SplitContainer.Panel1Collapsed = False
             SplitContainer.Panel2Collapsed = False
+            SplitContainer.SplitterDistance = SpliterSpace
             menuDisplay_LeftPaint_Nodisplay.Text = "左ペインを非表示(&L)"
         End If
         cFunDisp.Display()
