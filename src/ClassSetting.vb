@@ -338,9 +338,9 @@ Public Class ClassSetting
         'BeforPath
         elmList = elmRoot.GetElementsByTagName("BeforePath")
         ' Save writes an empty text node when the path is "". That reloads as an element with no
-        ' child, so the empty case has to be checked here. If the tag is missing entirely,
-        ' elmList(0) is Nothing.
-        If elmList(0).FirstChild Is Nothing Then
+        ' child, so the empty case has to be checked here. If the tag is missing entirely, as in a
+        ' file from an older version, elmList(0) is Nothing and the path is empty too.
+        If elmList(0) Is Nothing OrElse elmList(0).FirstChild Is Nothing Then
             _BeforePath = ""
         Else
             For Each elm As System.Xml.XmlElement In elmList

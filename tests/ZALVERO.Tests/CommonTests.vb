@@ -126,6 +126,14 @@ Public Class CommonTests
             f.cSetting.PostgresPassword = "other"
             f.cSetting.Load()
             Assert.Equal("pässword<&>", f.cSetting.PostgresPassword)
+            ' A file without BeforePath, as an older version wrote it, loads the rest all the same.
+            Dim x As New Xml.XmlDocument
+            x.Load(file)
+            x.DocumentElement.RemoveChild(x.DocumentElement("BeforePath"))
+            x.Save(file)
+            f.cSetting.PostgresPassword = "other"
+            Assert.True(f.cSetting.Load())
+            Assert.Equal("pässword<&>", f.cSetting.PostgresPassword)
         Finally
             f.cSetting.PostgresPassword = old
             If Not existed Then IO.File.Delete(file)
