@@ -98,11 +98,11 @@ Public Class FrmEviroment
             lblDeleteRequest.Visible = True
         Else
             Dim Mb As Integer
-            ' MaxMemory is in bytes. Anything over 1024 MB is shown in GB, for example 2147483648
-            ' bytes gives 2048 MB and shows "2" GB. Exactly 1024 MB stays in MB, and 1536 MB would
-            ' show "1.5".
+            ' MaxMemory is in bytes. Whole GB over 1024 MB are shown in GB, for example 2147483648
+            ' bytes gives 2048 MB and shows "2" GB. Exactly 1024 MB stays in MB, and so does 1536 MB,
+            ' since the box takes whole numbers only.
             Mb = CInt(fMain.cSysConfig.MaxMemory / (1024 * 1024))
-            If Mb > 1024 Then
+            If Mb > 1024 AndAlso Mb Mod 1024 = 0 Then
                 txtMaxUseMemory.Text = (Mb / 1024).ToString
                 cmbAuxUnit.SelectedIndex = cmbAuxUnit.FindStringExact("GB")
             Else
@@ -256,7 +256,12 @@ Public Class FrmEviroment
         ' because SetError replaces it.
         CheckSystem = True
         Dim lngUseMemory As ULong
-        lngUseMemory = CULng(txtMaxUseMemory.Text)
+        ' An emptied box is an error here; the buffers read as 0 and fail their minimum below.
+        If txtMaxUseMemory.Text = "" Then
+            EProv.SetError(cmbAuxUnit, "未入力")
+            CheckSystem = False
+        End If
+        lngUseMemory = CULng(Val(txtMaxUseMemory.Text))
         If cmbAuxUnit.Text = "MB" Then
             lngUseMemory = lngUseMemory * CULng(1024 * 1024)
         Else
@@ -291,7 +296,7 @@ Public Class FrmEviroment
             CheckSystem = False
         End If
 
-        Dim intReadBuffer As Integer = CInt(txtFileReadBuffer.Text)
+        Dim intReadBuffer As Integer = CInt(Val(txtFileReadBuffer.Text))
         If intReadBuffer < (intDSReadCount * ReadBufPerCPU) Then
             EProv.SetError(txtFileReadBuffer, "読込並列度*" & ReadBufPerCPU.ToString & "は必要")
             CheckSystem = False
@@ -301,7 +306,7 @@ Public Class FrmEviroment
             CheckSystem = False
         End If
 
-        Dim intWriteBuffer As Integer = CInt(txtDB_Write_Buffer.Text)
+        Dim intWriteBuffer As Integer = CInt(Val(txtDB_Write_Buffer.Text))
         ' The write buffer must lie between 300 and 1000.
         If intWriteBuffer < MinDBBuf Then
             EProv.SetError(txtDB_Write_Buffer, "最低" & MinDBBuf.ToString & "必要")
@@ -492,14 +497,15 @@ Public Class FrmEviroment
     End Sub
 
     ''' <summary>
-    ''' When small-file moves are on, height and width must be at least 16. The file-size box is not
-    ''' checked here. The delete and duplicate paths are always required.
+    ''' When small-file moves are on, height and width must be at least 16. The file-size box, stored
+    ''' either way, must not be empty. The delete and duplicate paths are always required.
     ''' </summary>
     Private Function CheckDelete() As Boolean
         EProv.SetError(txtNotRead_Path, "")
         EProv.SetError(txtOtherFile_Path, "")
         EProv.SetError(txtSmallImageHeight, "")
         EProv.SetError(txtSmallImageWidth, "")
+        EProv.SetError(txtSmallImage_FileSize, "")
         EProv.SetError(txtSmallFile_Path, "")
         EProv.SetError(txtDeleteFile_Path, "")
         EProv.SetError(txtDuplicate_Path, "")
@@ -518,11 +524,11 @@ Public Class FrmEviroment
             End If
         End If
         If chkSmallFile.Checked Then
-            If CInt(txtSmallImageHeight.Text) < 16 Then
+            If Val(txtSmallImageHeight.Text) < 16 Then
                 EProv.SetError(txtSmallImageHeight, "最小高さは16")
                 CheckDelete = False
             End If
-            If CInt(txtSmallImageWidth.Text) < 16 Then
+            If Val(txtSmallImageWidth.Text) < 16 Then
                 EProv.SetError(txtSmallImageWidth, "最小幅は16")
                 CheckDelete = False
             End If
@@ -530,6 +536,10 @@ Public Class FrmEviroment
                 EProv.SetError(txtSmallFile_Path, "未入力")
                 CheckDelete = False
             End If
+        End If
+        If txtSmallImage_FileSize.Text = "" Then
+            EProv.SetError(txtSmallImage_FileSize, "未入力")
+            CheckDelete = False
         End If
         If txtDeleteFile_Path.Text = Nothing OrElse txtDeleteFile_Path.Text = "" Then
             EProv.SetError(txtDeleteFile_Path, "未入力")

@@ -56,6 +56,12 @@ Partial Public Class JobsTests
                 Find(Of TextBox)(s, n).Text = M
             Next
             Find(Of CheckBox)(s, "chkOtherFile_Move").Checked = True
+            Dim Size = Find(Of TextBox)(s, "txtSmallImage_FileSize")
+            Dim Kb As String = Size.Text
+            Size.Text = ""                                          ' an emptied size box is refused
+            Find(Of Button)(s, "btnDelete_Save").PerformClick()
+            Assert.Contains("入力エラー:設定に誤りがあります。" & vbCrLf & "修正してください。", a.Seen)
+            Size.Text = Kb
             Find(Of Button)(s, "btnDelete_Save").PerformClick()
             Assert.Contains("システム:保存しました。", a.Seen)
 
@@ -92,6 +98,29 @@ Partial Public Class JobsTests
                      Scalar("SELECT string_agg(kind || '=' || move_folder_name, ',' ORDER BY kind) FROM zalvero.move_folder WHERE kind BETWEEN 1 AND 5"))
         Assert.Equal(".xyz", Scalar("SELECT coalesce(string_agg(extension, ','), '') FROM zalvero.file_move_exclusion_list WHERE exclusion"))
         Assert.Equal("|NONE|", Scalar("SELECT move_folder_name FROM zalvero.move_folder WHERE kind = 6"))
+    End Sub
+
+    ''' <summary>
+    ''' 環境設定's システム tab: a stored limit of 1536 MB is saved unchanged, and an emptied memory
+    ''' or buffer box is refused, not saved.
+    ''' </summary>
+    <Fact>
+    Public Sub SystemTabKeepsTheMemoryLimitAndRefusesEmptyBoxes()
+        f.cSSConfig.Load()
+        f.cSysConfig.Set(1, 1536UL * 1024 * 1024, 1, 100, 400, 1, False)
+        Using a As New Answerer(DialogResult.OK), s As New FrmEviroment(f)
+            s.Show()
+            Find(Of Button)(s, "btnSystem_Save").PerformClick()
+            Assert.Equal({"システム:保存しました。"}, a.Seen)
+            Assert.Equal(1536UL * 1024 * 1024, f.cSysConfig.MaxMemory)
+            For Each n In {"txtMaxUseMemory", "txtFileReadBuffer", "txtDB_Write_Buffer"}
+                Find(Of TextBox)(s, n).Text = ""
+                Find(Of Button)(s, "btnSystem_Save").PerformClick()
+                Assert.Equal("入力エラー:設定に誤りがあります。" & vbCrLf & "修正してください。", a.Seen.Last)
+            Next
+            Assert.Single(a.Seen.Where(Function(m) m.StartsWith("システム")))
+        End Using
+        Assert.Equal(1536L * 1024 * 1024, CLng(Scalar("SELECT max_memory FROM zalvero.system_config")))
     End Sub
 
     ''' <summary>J60: 保守's 分析 analyzes the program's tables and its status says it has ended.</summary>
