@@ -126,7 +126,8 @@ Public Class ClsLogWrite
     '備考：ログを呼び出したプログラムのプロセス番号
     Public Property ProcessNumber() As Integer
         Get
-            Return pProcessNo
+            ' Val reads the padded number back, and the unset "------" as 0.
+            Return Val(pProcessNo)
         End Get
         Set(ByVal value As Integer)
             Dim s As String
@@ -237,11 +238,16 @@ Public Class ClsLogWrite
             End If
 
             '空き容量の確認
-            Dim Di As New System.IO.DriveInfo(pLogDirectory.Substring(0, 1))
-            ' With less than 10 MB free on the drive, the entry is dropped without being queued.
-            ' 10 MB is 10,485,760 bytes.
-            If CInt(Di.TotalFreeSpace / (1024 * 1024)) < 10 Then
-                Exit Sub
+            ' A relative folder is measured on the drive of its full path. A network share
+            ' (\\server\share) has no drive to ask, so its free space is not checked.
+            Dim sRoot As String = System.IO.Path.GetPathRoot(System.IO.Path.GetFullPath(pLogDirectory))
+            If Not sRoot.StartsWith("\\") Then
+                Dim Di As New System.IO.DriveInfo(sRoot)
+                ' With less than 10 MB free on the drive, the entry is dropped without being queued.
+                ' 10 MB is 10,485,760 bytes.
+                If CInt(Di.TotalFreeSpace / (1024 * 1024)) < 10 Then
+                    Exit Sub
+                End If
             End If
 
             'ログファイルの存在チェック
@@ -287,6 +293,12 @@ Public Class ClsLogWrite
             If f.Length >= LimitSize Then
                 fLogFileNo += 1
             End If
+        Catch full As Exception When q.Count >= 10000
+            ' A write that keeps failing (for example access denied on the folder) fills the queue:
+            ' it grows no further, and the failure is reported as when no folder is set.
+            Using sw As New IO.StreamWriter(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetCallingAssembly().Location) & "\_Emergency.Log", True, System.Text.Encoding.GetEncoding("UTF-8"))
+                sw.WriteLine(sDatetime & " " & sLogDateTime & " " & "ログを書き込めず、キューが大きくなりすぎています。QUEUE Depth : " & q.Count.ToString() & " " & full.Message)
+            End Using
         Catch ioex As System.IO.IOException
             ' A failed write puts the stamped entry back in the queue, so the next successful
             ' write flushes it.

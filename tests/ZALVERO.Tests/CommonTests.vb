@@ -17,6 +17,29 @@ Public Class CommonTests
         f.cCommon.LogWrite(msg, CEnum.LogLvl.Outline)
         Dim logs() As String = Directory.GetFiles(f.ExecPath & "Log", FrmMain.MyName & "_*.Log")
         Assert.Contains(logs, Function(l) File.ReadAllText(l).Contains(msg))
+
+        ' A folder given relative to the current one is written to, not only queued (Mono makes
+        ' "name\" an empty folder of its own, so the folder itself is made first).
+        Dim Rel As String = "zalvero_log_relative"
+        Directory.CreateDirectory(Rel)
+        Dim w As New ClsLogWrite With {.LogFilePrifix = "t", .LogDirectory = Rel}
+        w.LogWrite(msg, 0)
+        Assert.Contains(msg, File.ReadAllText(Directory.GetFiles(Rel).Single()))
+        Directory.Delete(Rel, True)
+
+        ' A write that keeps failing (the file's name taken by a folder) grows a full queue no
+        ' further and says so beside the caller's assembly.
+        Dim d As String = TempDir()
+        w = New ClsLogWrite With {.LogFilePrifix = "t", .LogDirectory = d}
+        Directory.CreateDirectory(Path.Combine(d, "t_" & Now.ToString("yyyyMMdd") & "_001.Log"))
+        Dim q = CType(GetType(ClsLogWrite).GetField("q", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(w), Queue(Of String))
+        For i = 1 To 10000
+            q.Enqueue("queued")
+        Next
+        w.LogWrite(msg, 0)
+        Directory.Delete(d, True)
+        Assert.Equal(10000, q.Count)
+        Assert.Contains("QUEUE Depth : 10000", File.ReadAllLines(Path.Combine(Path.GetDirectoryName(GetType(CommonTests).Assembly.Location), "_Emergency.Log")).Last)
     End Sub
 
     <Fact>
