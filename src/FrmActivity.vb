@@ -187,9 +187,9 @@ Public Class FrmActivity
 
 			Dim span As New TimeSpan()
 			span = actrec.FinishTime - actrec.StartTime
-			' TimeSpan.ToString gives hh:mm:ss, so the first five characters keep hh:mm, e.g.
-			' 01:23:45 becomes 01:23.
-			Dim elaps As String = span.ToString().Substring(0, 5)
+			' Whole hours and minutes, e.g. 01:23:45 becomes 01:23, and a span of 1 day 2 hours 3
+			' minutes becomes 26:03.
+			Dim elaps As String = Int(span.TotalHours).ToString("00") & ":" & span.Minutes.ToString("00")
 
 			Dim sHitRate As String
 			' A stored rate of 0 shows blank, the same as no cache access.
