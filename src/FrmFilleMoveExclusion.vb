@@ -39,7 +39,7 @@ Public Class FrmFilleMoveExclusion
     End Sub
 
     Private Sub FrmFilleMoveExclusion_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        ' Ask only when something has been added or moved since the form opened.
+        ' Ask only when something has been added or moved since the form opened or last saved.
         If UpdateFlag = True Then
             If MessageBox.Show("データが変更されています" + vbCrLf + "画面を閉じますか？", "ファイル移動除外", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
                 e.Cancel = True
@@ -210,6 +210,7 @@ Public Class FrmFilleMoveExclusion
 
             ' CSV (ファイル_移動除外_拡張子.csv)に保存
             fMain.cFMExc.Save()
+            UpdateFlag = False
             MessageBox.Show("データを登録しました", "ファイル移動除外", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Else
             MessageBox.Show("データが更新されていません", "ファイル移動除外", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -222,24 +223,24 @@ Public Class FrmFilleMoveExclusion
 
 
     ''' <summary>
-    ''' Returns True only when the extension is in neither stored list. False means it is already
-    ''' registered, so the name reads the opposite way.
+    ''' Returns True only when the extension is in neither grid, the lists as edited, saved or not.
+    ''' False means it is already registered, so the name reads the opposite way.
     ''' </summary>
     Private Function CheckAlreadryRgisteredExtension(Extension As String) As Boolean
 
         '選択候補にある
-        For Each c As ClassFileMoveExclusion.CandidatesRecord In fMain.cFMExc.Candidates
+        For Each row As DataGridViewRow In dgSource.Rows
             ' ToUpper makes the match case-insensitive, so ".JPG" and ".jpg" count as the same
             ' extension.
-            If c.Extension.ToUpper = Extension.ToUpper Then
+            If CStr(row.Cells("colExtensionS").Value).ToUpper = Extension.ToUpper Then
                 CheckAlreadryRgisteredExtension = False
                 Exit Function
             End If
         Next
 
         '除外指定のリストにある
-        For Each c As ClassFileMoveExclusion.CandidatesRecord In fMain.cFMExc.Exclusion
-            If c.Extension.ToUpper = Extension.ToUpper Then
+        For Each row As DataGridViewRow In dgTarget.Rows
+            If CStr(row.Cells("colExtensionT").Value).ToUpper = Extension.ToUpper Then
                 CheckAlreadryRgisteredExtension = False
                 Exit Function
             End If
