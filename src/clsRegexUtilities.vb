@@ -43,10 +43,13 @@ Public Class clsRegexUtilities
                            "^(?("")(""[^""]+?""@)|(([0-9a-z]((\.(?!\.))|[-!#\$%&'\*\+/=\?\^`\{\}\|~\w])*)(?<=[0-9a-z])@))(?(\[)(\[(\d{1,3}\.){3}\d{1,3}\])|(([0-9a-z][-\w]*[0-9a-z]*\.)+[a-z0-9]{2,17}))$",
                            RegexOptions.IgnoreCase, TimeSpan.FromMilliseconds(250)) Then
 
+                        ' Only the domain counts, a listed one or a subdomain of it, not any text
+                        ' that contains it.
+                        Dim Domain As String = strIn.Substring(strIn.LastIndexOf("@") + 1)
                         '携帯メール拒否？
                         If MobileMail = False Then
                             For Each m In MobileDomain
-                                If InStr(strIn, m) > 0 Then
+                                If Domain = m OrElse Domain.EndsWith("." & m) Then
                                     Return False
                                 End If
                             Next
@@ -55,7 +58,7 @@ Public Class clsRegexUtilities
                         'フリーメール検査
                         If FreeMail = False Then
                             For Each f In FreeDomain
-                                If InStr(strIn, f) > 0 Then
+                                If Domain = f OrElse Domain.EndsWith("." & f) Then
                                     Return False
                                 End If
                             Next
@@ -175,7 +178,7 @@ Public Class clsRegexUtilities
         MobileDomain.Add("sky.tkk.ne.jp")       'FREENET
         MobileDomain.Add("sky.tkc.ne.jp")       'FREENET
         MobileDomain.Add("sky.tu-ka.ne.jp")     '東京ウェイブ
-        MobileDomain.Add("em.nttpnetne,jp")     'NTTぷらら
+        MobileDomain.Add("em.nttpnet.ne.jp")    'NTTぷらら
         MobileDomain.Add("phone.ne.jp")         'イーモバイル
         MobileDomain.Add("mozio.ne.jp")         'Mozio
 
