@@ -58,6 +58,7 @@ Public Class ClassWeb
                 wc.Dispose()
                 gd = True
             Catch ex As Exception
+                wc.Dispose()
                 gd = False
                 fMain.MessageDisplay("お知らせを取得できませんでした。", True)
             End Try
