@@ -222,14 +222,14 @@ Partial Public Class FrmQuickSearch
 
         Dim files() As String
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
+            URLFlag = False                                     '前回のドラッグの値を残さない
             files = DirectCast(e.Data.GetData(DataFormats.FileDrop), String())
             If files Is Nothing Then
                 Exit Sub
             End If
             For Each file As String In files
                 If System.IO.File.Exists(file) Then
-                    ' URLFlag is set False only when at least one dropped path exists. Otherwise
-                    ' it keeps the value from the previous drag.
+                    ' Dropped paths clear URLFlag above, whether they exist or not.
                     URLFlag = False
                     Exit For
                 End If

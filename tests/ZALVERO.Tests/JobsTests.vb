@@ -108,8 +108,14 @@ Public Class JobsTests
         Try
             For Each Shown In {Pics, Path.Combine(Root, "empty")}
                 OpenFolder(Shown)
-                Using q As New FrmQuickSearch(f)
+                Using q As New FrmQuickSearch(f), a As New Answerer(DialogResult.OK)
                     q.Show()
+                    ' a folder dropped once a text has been dragged over is taken as a path (not an image), not as a link
+                    For Each d In {New DataObject(DataFormats.Text, "a text"), New DataObject(DataFormats.FileDrop, {Root})}
+                        GetType(FrmQuickSearch).GetMethod("_DragEnter", Flags).Invoke(q, {Find(Of PictureBox)(q, "picDrop"), New DragEventArgs(d, 0, 0, 0, DragDropEffects.All, DragDropEffects.Copy)})
+                    Next
+                    GetType(FrmQuickSearch).GetMethod("_DragDrop", Flags).Invoke(q, {Find(Of PictureBox)(q, "picDrop"), New DragEventArgs(New DataObject(DataFormats.FileDrop, {Root}), 0, 0, 0, DragDropEffects.All, DragDropEffects.Copy)})
+                    Assert.Equal({"クイック検索:ドロップされたファイルは画像ファイルではありません。"}, a.Seen)
                     Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, {Path.Combine(Root, "drop.jpg")}), 0, 0, 0, DragDropEffects.All, DragDropEffects.Copy)
                     GetType(FrmQuickSearch).GetMethod("_DragDrop", Flags).Invoke(q, {Find(Of PictureBox)(q, "picDrop"), e})
                     Assert.True(Find(Of CheckBox)(q, "chkDeepAnarize").Checked)
