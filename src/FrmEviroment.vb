@@ -497,8 +497,9 @@ Public Class FrmEviroment
     End Sub
 
     ''' <summary>
-    ''' When small-file moves are on, height and width must be at least 16. The file-size box, stored
-    ''' either way, must not be empty. The delete and duplicate paths are always required.
+    ''' When small-file moves are on, height and width must be at least 16. The three size boxes,
+    ''' stored and read by the import either way, must not be empty. The delete and duplicate paths
+    ''' are always required.
     ''' </summary>
     Private Function CheckDelete() As Boolean
         EProv.SetError(txtNotRead_Path, "")
@@ -537,10 +538,12 @@ Public Class FrmEviroment
                 CheckDelete = False
             End If
         End If
-        If txtSmallImage_FileSize.Text = "" Then
-            EProv.SetError(txtSmallImage_FileSize, "未入力")
-            CheckDelete = False
-        End If
+        For Each Box As TextBox In {txtSmallImageWidth, txtSmallImageHeight, txtSmallImage_FileSize}
+            If Box.Text = "" Then
+                EProv.SetError(Box, "未入力")
+                CheckDelete = False
+            End If
+        Next
         If txtDeleteFile_Path.Text = Nothing OrElse txtDeleteFile_Path.Text = "" Then
             EProv.SetError(txtDeleteFile_Path, "未入力")
             CheckDelete = False

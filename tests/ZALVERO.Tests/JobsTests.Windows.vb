@@ -56,12 +56,16 @@ Partial Public Class JobsTests
                 Find(Of TextBox)(s, n).Text = M
             Next
             Find(Of CheckBox)(s, "chkOtherFile_Move").Checked = True
-            Dim Size = Find(Of TextBox)(s, "txtSmallImage_FileSize")
-            Dim Kb As String = Size.Text
-            Size.Text = ""                                          ' an emptied size box is refused
-            Find(Of Button)(s, "btnDelete_Save").PerformClick()
-            Assert.Contains("入力エラー:設定に誤りがあります。" & vbCrLf & "修正してください。", a.Seen)
-            Size.Text = Kb
+            Dim Small = Find(Of CheckBox)(s, "chkSmallFile"), WasSmall As Boolean = Small.Checked
+            Small.Checked = False                                   ' an emptied size box is refused, small-file moves on or off
+            For Each n In {"txtSmallImageWidth", "txtSmallImageHeight", "txtSmallImage_FileSize"}
+                Dim Size = Find(Of TextBox)(s, n), Kb As String = Size.Text
+                Size.Text = ""
+                Find(Of Button)(s, "btnDelete_Save").PerformClick()
+                Assert.Equal("入力エラー:設定に誤りがあります。" & vbCrLf & "修正してください。", a.Seen.Last)
+                Size.Text = Kb
+            Next
+            Small.Checked = WasSmall
             Find(Of Button)(s, "btnDelete_Save").PerformClick()
             Assert.Contains("システム:保存しました。", a.Seen)
 
