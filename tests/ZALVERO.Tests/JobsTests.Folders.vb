@@ -24,10 +24,7 @@ Partial Public Class JobsTests
         ' a tree of its own in the form's TView, as in the J35 test
         Dim TView = GetType(FrmMain).GetProperty("TView", Flags), OldTree = TView.GetValue(f), Tree As New TreeView
         Dim Node As TreeNode = FolderNode(Tree, Pics)
-        Tree.ExpandAll()                                            ' before the form's BeforeExpand would list the disk
-        Dim Host As New Form
-        Host.Controls.Add(Tree)
-        Assert.NotEqual(IntPtr.Zero, Tree.Handle)                   ' a tree with a window raises AfterSelect
+        Dim Host As Form = HostTree(Tree)
         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         If f.cDiscover Is Nothing Then f.cDiscover = New ClassDiscover(f)     ' as FrmMain_Load
         Using a As New Answerer(DialogResult.OK), t As New Windows.Forms.Timer With {.Interval = 200}
@@ -134,10 +131,7 @@ Partial Public Class JobsTests
         Dim TView = GetType(FrmMain).GetProperty("TView", Flags), OldTree = TView.GetValue(f), Tree As New TreeView
         Dim Node As TreeNode = FolderNode(Tree, Pics)
         Node.Nodes.Add("old")
-        Tree.ExpandAll()                                            ' before the form's BeforeExpand would list the disk
-        Dim Host As New Form
-        Host.Controls.Add(Tree)
-        Assert.NotEqual(IntPtr.Zero, Tree.Handle)                   ' a tree with a window raises AfterSelect
+        Dim Host As Form = HostTree(Tree)
         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         If f.cDiscover Is Nothing Then f.cDiscover = New ClassDiscover(f)     ' as FrmMain_Load
         Dim Refusal As String = Nothing, SaveInit As Boolean = f.Init

@@ -259,10 +259,7 @@ Partial Public Class JobsTests
         MakeImage(Path.Combine(Root, "other", "pics", "o.jpg"), 3)
         Dim TView = GetType(FrmMain).GetProperty("TView", Flags), OldTree = TView.GetValue(f), Tree As New TreeView
         FolderNode(Tree, Pics).Parent.Nodes.Add("other").Nodes.Add("pics")
-        Tree.ExpandAll()                                            ' before the form's BeforeExpand would list the disk
-        Dim Host As New Form
-        Host.Controls.Add(Tree)
-        Assert.NotEqual(IntPtr.Zero, Tree.Handle)                   ' a tree with a window raises AfterSelect
+        Dim Host As Form = HostTree(Tree)
         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         If f.cDiscover Is Nothing Then f.cDiscover = New ClassDiscover(f)     ' as FrmMain_Load
         f.DiscoverAfterDisposal = 1                                 ' no statistics box

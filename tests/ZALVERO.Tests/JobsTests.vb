@@ -47,6 +47,18 @@ Public Class JobsTests
         Return Node
     End Function
 
+    ''' <summary>
+    ''' Tree expanded (before the form's BeforeExpand would list the disk) in a form of its own, its
+    ''' window made, so that it raises AfterSelect and edits labels; the caller disposes the form.
+    ''' </summary>
+    Private Shared Function HostTree(Tree As TreeView) As Form
+        Tree.ExpandAll()
+        Dim Host As New Form
+        Host.Controls.Add(Tree)
+        Assert.NotEqual(IntPtr.Zero, Tree.Handle)
+        Return Host
+    End Function
+
     Private Shared Function Find(Of T As Control)(c As Control, Name As String) As T
         Return CType(c.Controls.Find(Name, True)(0), T)
     End Function
@@ -255,10 +267,7 @@ Public Class JobsTests
         ' a tree of its own in the form's TView (the shared form's tree is in whatever state other tests left)
         Dim TView = GetType(FrmMain).GetProperty("TView", Flags), OldTree = TView.GetValue(f), Tree As New TreeView
         Dim Node As TreeNode = FolderNode(Tree, Pics)
-        Tree.ExpandAll()                                            ' before the form's BeforeExpand would list the disk
-        Dim Host As New Form
-        Host.Controls.Add(Tree)
-        Assert.NotEqual(IntPtr.Zero, Tree.Handle)                   ' a tree with a window edits labels
+        Dim Host As Form = HostTree(Tree)
         Tree.LabelEdit = True                                       ' as TViewCreate
         AddHandler Tree.BeforeLabelEdit, CType([Delegate].CreateDelegate(GetType(NodeLabelEditEventHandler), f.cTView, "TView_BeforeLabelEdit"), NodeLabelEditEventHandler)
         Dim SaveInit As Boolean = f.Init
