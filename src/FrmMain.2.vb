@@ -39,11 +39,12 @@ Partial Public Class FrmMain
     End Property
     Public WriteOnly Property FolderAddDeleteCount As Integer
         Set(value As Integer)
-            ' Unlike the file count, the folder display is refreshed while Obj03 is still held.
+            ' As with the file count, the folder display is refreshed after Obj03 is released: it
+            ' Invokes the UI thread, which may itself be waiting for Obj03 (GetFolderNumber).
             Threading.Monitor.Enter(Obj03)
             TotalFolders += value
-            TolaFoldersCountDislay()
             Threading.Monitor.Exit(Obj03)
+            TolaFoldersCountDislay()
         End Set
     End Property
     Public WriteOnly Property FileGetInFolderAddDeleteCount As Integer

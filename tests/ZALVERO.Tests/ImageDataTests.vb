@@ -96,6 +96,14 @@ Public Class ImageDataTests
         Assert.Equal(2L, f.cDB.GetImageFileVolume())
         Assert.Equal(Ids("1.jpg"), f.cThbnail.ThumbnailList.Single(Function(t) t.FileName = "1.jpg").ID)
         Assert.True(f.cThbnail.ThumbnailList.Single(Function(t) t.FileName = "2.jpg").ID > Ids("2.jpg"))
+        ' an import task counting a new folder does not keep the count's lock while it waits for the
+        ' UI thread, which takes that lock in GetFolderNumber
+        Dim Count = Task.Run(Sub() f.FolderAddDeleteCount = 0)
+        Thread.Sleep(300)
+        Dim Obj03 As Object = GetType(FrmMain).GetField("Obj03", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+        Assert.True(Monitor.TryEnter(Obj03, 5000))
+        Monitor.Exit(Obj03)
+        WaitFor(Function() Count.IsCompleted)
     End Sub
 
     <Fact>
