@@ -1,5 +1,5 @@
 ' Stand-in for the vendor's licence and news web server, which cannot be had here. ZALVERO started
-' with /dev=true sends its requests to http://localhost/ (FrmMain.4.vb Get_CommandLine_Args); this
+' with /dev=true sends its requests to http://localhost/ (FrmMain.StatusAndTimers.vb Get_CommandLine_Args); this
 ' answers only the paths ClassWeb calls or opens in the browser, in the forms ClassWeb parses:
 ' the licence check and the licence move always refuse, the news comes from notices.txt.
 ' Usage: mono WebServer.exe [notices file]   (default: notices.txt beside the exe; port 80 needs root)

@@ -2,7 +2,7 @@ Imports System.Collections.Concurrent
 Imports Npgsql
 
 ''' <summary>
-''' Folders, images and compare data in the database (ClassDataBase.2.vb), through the program's
+''' Folders, images and compare data in the database (ClassDataBase.Images.vb), through the program's
 ''' own FrmMain, on a fresh database from the templates for each test.
 ''' </summary>
 Public Class ImageDataTests
