@@ -1,7 +1,7 @@
 Public Class CleanerTests
 
     ''' <summary>
-    ''' J06: the clean-up started with the program removes the record whose file is gone, keeps the
+    ''' The clean-up started with the program removes the record whose file is gone, keeps the
     ''' one whose file exists, and takes the removed record off the total in the status bar.
     ''' </summary>
     <Fact>

@@ -8,7 +8,7 @@ Public Class CompareSettingTests
     End Function
 
     ''' <summary>
-    ''' J40: the setting dialog shows the stored settings, and 比較開始 saves what was chosen (read
+    ''' The setting dialog shows the stored settings, and 比較開始 saves what was chosen (read
     ''' back from the database) and runs FrmCompare with that method and threshold.
     ''' </summary>
     <Fact>
@@ -67,7 +67,7 @@ Public Class CompareSettingTests
     End Sub
 
     ''' <summary>
-    ''' J74: the licence server refuses the move; the refusal is shown and the licence keeps its
+    ''' The licence server refuses the move; the refusal is shown and the licence keeps its
     ''' MAC address and token.
     ''' </summary>
     <Fact>

@@ -12,8 +12,8 @@ Public Class DataBaseTests
         Return frm.GetType().GetProperty(Name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(frm)
     End Function
 
-    ' J02/J03: FrmDatabaseCreate's own steps run the shipped templates, then MakeIni writes the
-    ' settings and the trial licence; J05: the next start passes the version check.
+    ' FrmDatabaseCreate's own steps run the shipped templates, then MakeIni writes the
+    ' settings and the trial licence; the next start passes the version check.
     <Fact>
     Public Sub FirstStartCreatesDatabaseAndTrialLicence()
         TestHost.Exec("postgres", "DROP DATABASE IF EXISTS zalvero WITH (FORCE)")
@@ -70,7 +70,7 @@ Public Class DataBaseTests
         End Using
     End Sub
 
-    ' J05: a missing schema version reads as 0 and VersionUpMother brings it to 1.0
+    ' A missing schema version reads as 0 and VersionUpMother brings it to 1.0
     <Fact>
     Public Sub VersionUpRestoresMissingVersion()
         TestHost.ResetDatabase()
@@ -102,7 +102,7 @@ Public Class DataBaseTests
         Assert.NotEqual("T2", Scalar("SELECT token FROM zalvero.license").ToString)
     End Sub
 
-    ' J50-J53: settings saved and read back (slideshow saved before any load, with ID 0)
+    ' Settings saved and read back (slideshow saved before any load, with ID 0)
     <Fact>
     Public Sub SettingsRoundTrip()
         TestHost.ResetDatabase()
@@ -150,7 +150,7 @@ Public Class DataBaseTests
         Assert.Null(f.cFMExc.Exclusion(0).Description)
     End Sub
 
-    ' J70: notices stored once, unread counted, a deleted one is hidden but keeps the last number
+    ' Notices stored once, unread counted, a deleted one is hidden but keeps the last number
     <Fact>
     Public Sub NoticesCountUnreadAndKeepLastNumber()
         TestHost.ResetDatabase()
@@ -168,7 +168,7 @@ Public Class DataBaseTests
         Assert.Equal(#2024/01/02 10:00:00#, f.cWeb.NewsList(0).NotifyDate)
     End Sub
 
-    ' J62: page 1 = running session + 41 stored rows, later pages 42 rows, newest first
+    ' Page 1 = running session + 41 stored rows, later pages 42 rows, newest first
     <Fact>
     Public Sub ActivityPaging()
         TestHost.ResetDatabase()
@@ -197,7 +197,7 @@ Public Class DataBaseTests
         Assert.Equal(t0, rows.Single.StartTime)
     End Sub
 
-    ' J60/J61: every maintenance statement runs on every table; re-initialisation keeps settings
+    ' Every maintenance statement runs on every table; re-initialisation keeps settings
     <Fact>
     Public Sub MaintenanceAndReInitial()
         TestHost.ResetDatabase()

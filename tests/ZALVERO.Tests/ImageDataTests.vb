@@ -54,7 +54,7 @@ Public Class ImageDataTests
     End Sub
 
     ''' <summary>
-    ''' J11 as a tree click runs it: folder number, a Single-mode ClassDiscover, Start; waits
+    ''' Opening a folder as a tree click runs it: folder number, a Single-mode ClassDiscover, Start; waits
     ''' (pumping messages) until the import has ended.
     ''' </summary>
     Private Sub OpenFolder()
@@ -272,7 +272,7 @@ Public Class ImageDataTests
         Dim n As Integer = f.cDB.GetFilderNumberByPath(255, Root)
         Dim m As Integer = f.cDB.GetFilderNumberByPath(255, Path.Combine(Root, "x"))
         Import(False, {}, {Rec(n, "a.jpg", A:=7), Rec(m, "b.jpg"), Rec(m, "c.jpg")})
-        ' J40 with a local server: COPY of the hashes into Temp, then Cache.bin of 44-byte records
+        ' With a local server: COPY of the hashes into Temp, then Cache.bin of 44-byte records
         Dim Server As String = f.cSetting.DatabaseServerName
         f.cSetting.DatabaseServerName = "localhost"
         Try

@@ -117,7 +117,7 @@ Public Class ImportTests
         End Try
     End Sub
 
-    ''' <summary>J15: a file renamed outside the program renames its own record.</summary>
+    ''' <summary>A file renamed outside the program renames its own record.</summary>
     <Fact>
     Public Sub RenameOutsideUpdatesTheRenamedRecord()
         MakeImage(Path.Combine(Pics, "a.jpg"), 1)

@@ -8,7 +8,7 @@ Imports System.Reflection
 Partial Public Class JobsTests
 
     ''' <summary>
-    ''' J12/J55: F7 turns the range to Multi; selecting a folder in the tree and 設定 in 取込み後の処置
+    ''' F7 turns the range to Multi; selecting a folder in the tree and 設定 in 取込み後の処置
     ''' import the images of its subfolders at every depth, the statistics box counts them and the
     ''' range is Single again.
     ''' </summary>
@@ -21,7 +21,7 @@ Partial Public Class JobsTests
         Dim m As Message = Message.Create(f.Handle, &H100, New IntPtr(Keys.F7), IntPtr.Zero)
         If Not f.PreProcessMessage(m) Then GetType(Form).GetMethod("OnKeyDown", Flags).Invoke(f, {New KeyEventArgs(Keys.F7)})
         Assert.Equal("Multi", Item("stsSearchMode").Text)
-        ' a tree of its own in the form's TView, as in the J35 test
+        ' a tree of its own in the form's TView, as in the folder-rename test
         Dim TView = GetType(FrmMain).GetProperty("TView", Flags), OldTree = TView.GetValue(f), Tree As New TreeView
         Dim Node As TreeNode = FolderNode(Tree, Pics)
         Dim Host As Form = HostTree(Tree)
@@ -48,7 +48,7 @@ Partial Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J13: 再スキャン after 設定 in 取込み後の処置 removes the record of a file deleted from disk and
+    ''' 再スキャン after 設定 in 取込み後の処置 removes the record of a file deleted from disk and
     ''' imports a file added since.
     ''' </summary>
     <Fact>
@@ -56,7 +56,7 @@ Partial Public Class JobsTests
         MakeImage(Path.Combine(Pics, "p1.jpg"), 1)
         MakeImage(Path.Combine(Pics, "p2.jpg"), 2)
         OpenFolder(Pics)
-        f.FileSystemWatcher_Stop()                                  ' no automatic re-import (J15) of these changes
+        f.FileSystemWatcher_Stop()                                  ' no automatic re-import of these changes
         File.Delete(Path.Combine(Pics, "p1.jpg"))
         MakeImage(Path.Combine(Pics, "p3.jpg"), 3)
         Dim Item = CType(GetType(FrmMain).GetProperty("menuEditReScan", Flags).GetValue(f), ToolStripMenuItem)
@@ -71,7 +71,7 @@ Partial Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J14: Esc while a Single import runs cancels it: fewer images are registered than the folder
+    ''' Esc while a Single import runs cancels it: fewer images are registered than the folder
     ''' holds and the status line reads 画像の取り込みをキャンセル.
     ''' </summary>
     <Fact>
@@ -93,7 +93,7 @@ Partial Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J31/J54: with a program set as the 外部プログラム tab stores it ("name|path" in kind 6),
+    ''' With a program set as the 外部プログラム tab stores it ("name|path" in kind 6),
     ''' Shift+Enter on a clicked thumbnail starts the program with that image's path; before, with
     ''' |NONE| as the first start leaves it, Shift+Enter does nothing.
     ''' </summary>
@@ -119,7 +119,7 @@ Partial Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J33/J34: フォルダの作成 under the folder selected in the tree refuses an existing name in the
+    ''' フォルダの作成 under the folder selected in the tree refuses an existing name in the
     ''' dialog, then makes the new folder on disk and selects its node; フォルダの削除 removes it from
     ''' disk and its node from the tree. At the folder limit the dialog warns and closes.
     ''' </summary>
@@ -127,7 +127,7 @@ Partial Public Class JobsTests
     Public Sub MakingAFolderRefusesAnExistingNameAndDeletingRemovesIt()
         Directory.CreateDirectory(Path.Combine(Pics, "old"))
         Dim Item = Function(n As String) CType(GetType(FrmMain).GetProperty(n, Flags).GetValue(f), ToolStripMenuItem)
-        ' a tree of its own in the form's TView, as in the J35 test
+        ' a tree of its own in the form's TView, as in the folder-rename test
         Dim TView = GetType(FrmMain).GetProperty("TView", Flags), OldTree = TView.GetValue(f), Tree As New TreeView
         Dim Node As TreeNode = FolderNode(Tree, Pics)
         Node.Nodes.Add("old")
@@ -184,7 +184,7 @@ Partial Public Class JobsTests
         Assert.Equal({"old"}, Node.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
     End Sub
 
-    ''' <summary>J42: データベースキャッシュの削除 in クイック比較, answered Yes, deletes Cache.bin.</summary>
+    ''' <summary>データベースキャッシュの削除 in クイック比較, answered Yes, deletes Cache.bin.</summary>
     <Fact>
     Public Sub DeletingTheCompareCacheRemovesCacheBin()
         File.WriteAllBytes(f.cFileOpe.Cache, {0, 0, 0, 0})

@@ -3,7 +3,7 @@ Imports System.Reflection
 Partial Public Class JobsTests
 
     ''' <summary>
-    ''' J21: d is cut (click, Ctrl+X) and pasted before a (click, Ctrl+V): the thumbnails show
+    ''' Image d is cut (click, Ctrl+X) and pasted before a (click, Ctrl+V): the thumbnails show
     ''' d a b c and the database holds that display order, with the folder marked user-sorted.
     ''' A Ctrl+V before a is clicked keeps d in its place.
     ''' </summary>
@@ -27,7 +27,7 @@ Partial Public Class JobsTests
         Assert.Equal(True, Scalar("SELECT user_sort FROM zalvero.folder WHERE folder_number = " & f.cDiscover.FolderNo))
     End Sub
 
-    ''' <summary>J22: 並べ替え → サイズ 降順 shows the thumbnails from the largest file to the smallest.</summary>
+    ''' <summary>並べ替え → サイズ 降順 shows the thumbnails from the largest file to the smallest.</summary>
     <Fact>
     Public Sub SortBySizeDescendingShowsTheLargestFirst()
         MakeImage(Path.Combine(Pics, "a.jpg"), 1, 160)
@@ -41,7 +41,7 @@ Partial Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J26/J27: Ctrl+R on the selected b shows its file size and dimensions; a double-click on
+    ''' Ctrl+R on the selected b shows its file size and dimensions; a double-click on
     ''' it opens the full-screen view of the file with its path, and a click closes it.
     ''' </summary>
     <Fact>
@@ -75,7 +75,7 @@ Partial Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J28: b dragged onto the node of another folder (drag start, drag over, the mouse timer's
+    ''' Image b dragged onto the node of another folder (drag start, drag over, the mouse timer's
     ''' tick after the release over the tree, as under Mono, and the drop) is moved there on disk,
     ''' its record keeps its id and gets that folder's number, and it leaves the grid. c, dragged
     ''' with it but deleted outside meanwhile, is not moved: its record keeps its folder and grid place.
@@ -122,7 +122,7 @@ Partial Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J30: an image and a text file dropped from outside on the thumbnail panel: the image is
+    ''' An image and a text file dropped from outside on the thumbnail panel: the image is
     ''' moved into the folder and imported, the text file stays where it was. Before, a drag from the
     ''' grid dropped back on the panel (drawn twice) is not taken for one from outside; after, a
     ''' folder dropped once a text has been dragged over is taken as paths, not as a link.

@@ -1,7 +1,7 @@
 Partial Public Class JobsTests
 
     ''' <summary>
-    ''' J16: on a folder of two pages (the page is the grid's columns × rows), PgDn shows the next
+    ''' On a folder of two pages (the page is the grid's columns × rows), PgDn shows the next
     ''' page from its first thumbnail and Home goes back to the first.
     ''' </summary>
     <Fact>
@@ -28,7 +28,7 @@ Partial Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J17: F3, F5 and F4 rebuild the grid with 160, 90 and 120 pixel wide thumbnails, and the size
+    ''' F3, F5 and F4 rebuild the grid with 160, 90 and 120 pixel wide thumbnails, and the size
     ''' goes to cSetting.PicBoxSize (3, 1, 2), which FormClosing saves because NeedSave is set.
     ''' </summary>
     <Fact>
@@ -45,7 +45,7 @@ Partial Public Class JobsTests
         Assert.True(f.cSetting.NeedSave)
     End Sub
 
-    ''' <summary>J32: 設定→ドラッグ中のイメージ表示 turns the drag image off and on, and saves the settings file at once.</summary>
+    ''' <summary>設定→ドラッグ中のイメージ表示 turns the drag image off and on, and saves the settings file at once.</summary>
     <Fact>
     Public Sub DragImageMenuTogglesAndSavesTheSettingsFile()
         Dim Item = CType(GetType(FrmMain).GetProperty("menuSettingDragImage", Flags).GetValue(f), ToolStripMenuItem)
@@ -60,7 +60,7 @@ Partial Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J20/J23: a click and a Ctrl+click select two of three images; Delete moves those two files
+    ''' A click and a Ctrl+click select two of three images; Delete moves those two files
     ''' to the TrashBox folder and drops their records, and the third stays on disk, in the
     ''' database and on screen.
     ''' </summary>
@@ -85,7 +85,7 @@ Partial Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J24: after a Ctrl+click selection, a plain click selects one image again; F2, a new name and
+    ''' After a Ctrl+click selection, a plain click selects one image again; F2, a new name and
     ''' Enter rename its file and record. Renaming the other image to that name is refused with
     ''' 新しい名前のファイルが存在します。 and renames nothing.
     ''' </summary>

@@ -6,7 +6,7 @@
 Partial Public Class JobsTests
 
     ''' <summary>
-    ''' J45: F10 shows the pictures of every registered folder, not the thumbnails of the folder
+    ''' F10 shows the pictures of every registered folder, not the thumbnails of the folder
     ''' shown (one folder's pictures are narrower), and a click closes it.
     ''' </summary>
     <Fact>
@@ -38,7 +38,7 @@ Partial Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J51/J52/J54 in 環境設定: the 削除 tab's 設定 creates the five move folders and stores them, the
+    ''' In 環境設定: the 削除 tab's 設定 creates the five move folders and stores them, the
     ''' 除外設定 window stores an added extension moved to 除外リスト, and the 外部プログラム tab
     ''' refuses a program that does not exist (its error mark, no row changed). As on the first
     ''' start, the move folders have not been loaded: the external program stays |NONE|.
@@ -128,7 +128,7 @@ Partial Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J60: 保守's 分析 analyzes the program's tables and its status says it has ended; a table that
+    ''' 保守's 分析 analyzes the program's tables and its status says it has ended; a table that
     ''' fails keeps its failure shown, with every button (再作成 too) off while a step runs.
     ''' </summary>
     <Fact>
@@ -162,7 +162,7 @@ Partial Public Class JobsTests
         Assert.Equal(0L, Scalar("SELECT count(*) FROM pg_stat_user_tables WHERE schemaname = 'zalvero' AND last_analyze IS NULL"))
     End Sub
 
-    ''' <summary>J62: Ctrl+H lists the running session first, then the stored activity rows.</summary>
+    ''' <summary>Ctrl+H lists the running session first, then the stored activity rows.</summary>
     <Fact>
     Public Sub CtrlHListsTheStoredActivityRows()
         Exec("zalvero", "INSERT INTO zalvero.activity (start_time, finish_time, operation_time, peek_memory, total_volume, add_delete_count, cache_volume, hit_rate, " &
@@ -184,7 +184,7 @@ Partial Public Class JobsTests
         Assert.Equal("2024/01/02 03:04|2024/01/02 05:06|02:02|1,234|5|1.00MB||6|7|8", Rows(1))
     End Sub
 
-    ''' <summary>J72: the version dialog shows the customer number and the edition.</summary>
+    ''' <summary>The version dialog shows the customer number and the edition.</summary>
     <Fact>
     Public Sub VersionDialogShowsTheCustomerNumberAndEdition()
         f.cLicense.UserInfo.UserNo = "123456"
@@ -205,7 +205,7 @@ Partial Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J08: ファイル→終了 answered Yes saves the window size and the last folder in the settings
+    ''' ファイル→終了 answered Yes saves the window size and the last folder in the settings
     ''' file, and an activity row. A FormClosing handler of the test, run after the program's,
     ''' cancels the close so the shared form stays for the other tests. While the menus are locked
     ''' (a recursive import) the program itself cancels a close.

@@ -64,7 +64,7 @@ Public Class JobsTests
     End Function
 
     ''' <summary>
-    ''' J40 in the folder: an exact copy and a resized copy are found (whatever the CPU count, and
+    ''' In the folder: an exact copy and a resized copy are found (whatever the CPU count, and
     ''' with a memory limit below what the program already uses), the overlay lets each copy it
     ''' replaces go, the source of the first pair is deleted to the Duplex folder, the second pair is
     ''' marked 不一致.
@@ -104,7 +104,7 @@ Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J41: an image dropped on クイック比較 finds its resized copy among the registered images with
+    ''' An image dropped on クイック比較 finds its resized copy among the registered images with
     ''' the default 高精度比較, which compares the dropped image's own hashes (source ID -1); closing
     ''' gives the main list back as it was, also when an empty folder was shown.
     ''' </summary>
@@ -144,7 +144,7 @@ Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J28: a thumbnail dragged (its drag picture shown) and dropped on the tree node of the folder
+    ''' A thumbnail dragged (its drag picture shown) and dropped on the tree node of the folder
     ''' being shown is neither moved nor renamed, and the drag picture goes.
     ''' </summary>
     <Fact>
@@ -171,7 +171,7 @@ Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J44 on one monitor: the slideshow opens, the 1 s timer (a pool thread) changes the picture
+    ''' On one monitor: the slideshow opens, the 1 s timer (a pool thread) changes the picture
     ''' through Invoke without hanging, and a click (CloseRequest) closes it.
     ''' </summary>
     <Fact>
@@ -222,7 +222,7 @@ Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J25: 連番化 renames the folder's files in display order, on disk and in the database. Then a
+    ''' 連番化 renames the folder's files in display order, on disk and in the database. Then a
     ''' separator not allowed in file names is refused at the preview, and a file gone since the
     ''' preview stops the run with the files before it back under their names.
     ''' </summary>
@@ -254,7 +254,7 @@ Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J35: renaming a folder in the tree (its path "\tmp\...\pics" while the database holds
+    ''' Renaming a folder in the tree (its path "\tmp\...\pics" while the database holds
     ''' "/tmp/.../pics") moves it on disk and renames it and its subfolders in the database. The
     ''' drive's label is not edited, and a rename that the disk refuses (a file has the new name)
     ''' leaves the database as it was.
@@ -297,7 +297,7 @@ Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J43: the cache saved at exit keeps a record that was put out of the memory cache (listed
+    ''' The cache saved at exit keeps a record that was put out of the memory cache (listed
     ''' for deletion) and read again since.
     ''' </summary>
     <Fact>
@@ -317,7 +317,7 @@ Public Class JobsTests
     End Sub
 
     ''' <summary>
-    ''' J18/J19: F6 is not taken by the 表示スタイル menu but cycles the style (Explorer → Simple),
+    ''' F6 is not taken by the 表示スタイル menu but cycles the style (Explorer → Simple),
     ''' and hiding the menu bar keeps the thumbnails on screen.
     ''' </summary>
     <Fact>

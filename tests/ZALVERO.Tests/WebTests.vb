@@ -1,7 +1,7 @@
 Imports System.Diagnostics
 
 ''' <summary>
-''' Licence, news and browser jobs (J04, J70-J73) through the program's ClassWeb against the web
+''' Licence, news and browser jobs through the program's ClassWeb against the web
 ''' stand-in on http://localhost/ (stubs/WebServer, started by stubs/start-web.sh, which needs root
 ''' for port 80) and the browser stand-in behind stubs/bin/xdg-open.
 ''' </summary>
@@ -40,7 +40,7 @@ Public Class WebTests
     End Function
 
     <Fact>
-    Public Sub J04_LicenceRefused_CountsFailureAndRunsAsTrial()
+    Public Sub LicenceRefused_CountsFailureAndRunsAsTrial()
         Dim f As FrmMain = Main()
         Dim msg As String = "unchanged"
         Assert.False(f.cWeb.LicenseAuthByServer(Server, msg))
@@ -56,7 +56,7 @@ Public Class WebTests
     End Sub
 
     <Fact>
-    Public Sub J70_News_FetchedOnceStoredAndMarkedRead()
+    Public Sub News_FetchedOnceStoredAndMarkedRead()
         Dim f As FrmMain = Main()
         TestHost.ResetDatabase()
         Dim lines = File.ReadAllLines(Path.Combine(Root, "stubs", "WebServer", "notices.txt")).
@@ -82,7 +82,7 @@ Public Class WebTests
 
     ''' <summary>Reading a notice, help and the purchase page open the browser (the stand-in logs each fetch).</summary>
     <Fact>
-    Public Sub J70_J71_J73_PagesOpenInTheBrowser()
+    Public Sub PagesOpenInTheBrowser()
         Dim f As FrmMain = Main()
         Dim log As String = Path.GetTempFileName()
         Environment.SetEnvironmentVariable("ZALVERO_BROWSER_LOG", log)
