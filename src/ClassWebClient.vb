@@ -55,11 +55,11 @@ Public Class ClassWebClient
         ' A cancelled download is reported to the user as a timeout.
         If e.Cancelled Then
             fMain.MessageDisplay("新たな通知取得でタイムアウトが発生しました。", False)
-            fMain.PlaySound(5)
+            fMain.PlaySound(CEnum.SoundEffect.Warning)
             isComplete = False
         ElseIf e.Error IsNot Nothing Then
             fMain.MessageDisplay("新たな通知取得でエラーが発生 原因：" & e.Error.Message, False)
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             isComplete = False
         Else
             ' Success is flagged only after the file is visible on disk, checking every 10 ms.
