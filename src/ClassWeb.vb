@@ -51,26 +51,26 @@ Public Class ClassWeb
             ps.Add("hn", HoldNo.ToString())
 
             'データ受信
-            Dim gd As Boolean
+            Dim received As Boolean
             Dim resBytes As Byte() = Nothing
             Try
                 resBytes = wc.UploadValues(uriString, ps)
                 wc.Dispose()
-                gd = True
+                received = True
             Catch ex As Exception
                 wc.Dispose()
-                gd = False
+                received = False
                 fMain.MessageDisplay("お知らせを取得できませんでした。", True)
             End Try
 
-            If gd = True Then
+            If received = True Then
 
                 '受信データ解析
-                Dim Data0() As String = Split(Encoding.UTF8.GetString(resBytes), "<br>")
+                Dim NewsStrings() As String = Split(Encoding.UTF8.GetString(resBytes), "<br>")
 
                 'ニュースリスト初期化
                 NewsList = New List(Of News_Record)
-                For Each NewsString In Data0
+                For Each NewsString In NewsStrings
                     'テキストの終端処理
                     If NewsString = Nothing Or NewsString = "" Then
                         Exit For

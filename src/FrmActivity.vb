@@ -155,20 +155,20 @@ Public Class FrmActivity
 					sHitRate = ""
 				End If
 
-				Dim lvItemx As ListViewItem = New ListViewItem()
-				lvItemx.Text = .StartTime.ToString("yyyy/MM/dd HH:mm")
-				lvItemx.SubItems.Add("")		'FinishTime
-				lvItemx.SubItems.Add("")		'ElapsTime
-				lvItemx.SubItems.Add(fMain.TotalFiles.ToString("#,##0"))
+				Dim lvRunning As ListViewItem = New ListViewItem()
+				lvRunning.Text = .StartTime.ToString("yyyy/MM/dd HH:mm")
+				lvRunning.SubItems.Add("")		'FinishTime
+				lvRunning.SubItems.Add("")		'ElapsTime
+				lvRunning.SubItems.Add(fMain.TotalFiles.ToString("#,##0"))
 				' Files now minus files at start, e.g. 1,200 - 1,150 = 50.
-				lvItemx.SubItems.Add((fMain.TotalFiles - fMain.TotalVolumeAtSatrt).ToString("#,##0"))
-				lvItemx.SubItems.Add(sized)
-				lvItemx.SubItems.Add(sHitRate)
-				lvItemx.SubItems.Add(fMain.cImageCompare.NearImageDic.Count.ToString("#,##0"))
-				lvItemx.SubItems.Add(fMain.Act.ImageCompareCount.ToString("#,##0"))
-				lvItemx.SubItems.Add(fMain.Act.QuickCompareCount.ToString("#,##0"))
+				lvRunning.SubItems.Add((fMain.TotalFiles - fMain.TotalVolumeAtSatrt).ToString("#,##0"))
+				lvRunning.SubItems.Add(sized)
+				lvRunning.SubItems.Add(sHitRate)
+				lvRunning.SubItems.Add(fMain.cImageCompare.NearImageDic.Count.ToString("#,##0"))
+				lvRunning.SubItems.Add(fMain.Act.ImageCompareCount.ToString("#,##0"))
+				lvRunning.SubItems.Add(fMain.Act.QuickCompareCount.ToString("#,##0"))
 
-				lvData.Items.Add(lvItemx)
+				lvData.Items.Add(lvRunning)
 
 			End With
 		End If

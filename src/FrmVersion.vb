@@ -18,9 +18,9 @@ Public Class FrmVersion
 
     Private Sub FrmVersion_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        Dim w As String() = Split(My.Application.Info.Version.ToString, ".")
+        Dim ver As String() = Split(My.Application.Info.Version.ToString, ".")
 
-        Me.lblVersion.Text = "Version " & w(0) & "." & w(1) & "." & w(2)
+        Me.lblVersion.Text = "Version " & ver(0) & "." & ver(1) & "." & ver(2)
         Me.lblCopyright.Text = My.Application.Info.Copyright.ToString
 
         ' Ten-character customer numbers are marked provisional.

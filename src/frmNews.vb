@@ -71,7 +71,7 @@ Public Class frmNews
 
         For i = 0 To DataCount - 1
             Dim lnkLabel As LinkLabel = New LinkLabel
-            Dim bLabel As Label = New Label
+            Dim ageLabel As Label = New Label
 
             ' LinkLabel_Click parses the text after "_" back into the row index.
             lnkLabel.Name = "LinkLabel_" & i.ToString
@@ -94,7 +94,7 @@ Public Class frmNews
             Dim span As TimeSpan = Now() - fMain.cWeb.NewsList(i).NotifyDate
             Dim days As Integer = span.Days
             Dim hours As Integer = span.Hours
-            Dim mons As Integer = span.Minutes
+            Dim mins As Integer = span.Minutes
 
             Dim strDate As String = ""
             If days > 0 Then
@@ -102,19 +102,19 @@ Public Class frmNews
             ElseIf hours > 0 Then
                 strDate = hours.ToString & "時間前"
             Else
-                strDate = mons.ToString & "分前"
+                strDate = mins.ToString & "分前"
             End If
 
-            bLabel.Name = "Label" & i.ToString
-            bLabel.Height = 15
-            bLabel.Location = New Point(12, i * 45 + 9 + 20)
-            bLabel.Font = New Font("ＭＳ ゴシック", 9.75)
-            bLabel.Text = strDate
-            bLabel.ForeColor = Color.Gray
+            ageLabel.Name = "Label" & i.ToString
+            ageLabel.Height = 15
+            ageLabel.Location = New Point(12, i * 45 + 9 + 20)
+            ageLabel.Font = New Font("ＭＳ ゴシック", 9.75)
+            ageLabel.Text = strDate
+            ageLabel.ForeColor = Color.Gray
 
-            Me.Controls.Add(bLabel)
+            Me.Controls.Add(ageLabel)
 
-            Lbl.Add(bLabel)
+            Lbl.Add(ageLabel)
 
         Next
 
@@ -127,9 +127,9 @@ Public Class frmNews
 
         Dim Index As Integer
 
-        Dim LabelNo As String = CType(sender, LinkLabel).Name
+        Dim LabelName As String = CType(sender, LinkLabel).Name
 
-        Index = Val(Split(LabelNo, "_")(1))
+        Index = Val(Split(LabelName, "_")(1))
 
         Dim ID As Integer = Lnk(Index).Tag
 
