@@ -3,7 +3,7 @@ Public Class ClsLogWrite
     Private pLogSwitchSize As Integer
     Private pLogDirectory As String
     Private pLogKeepDays As Integer
-    Private pLogDensity As Integer
+    Private pLogLevel As Integer
     Private pProcessNo As String             '> ログを呼び出したプロセスのプロセス番号
 
     Private fLogFileNo As Integer
@@ -100,21 +100,21 @@ Public Class ClsLogWrite
 
     Public Property LogLevel() As Integer
         Get
-            Return pLogDensity
+            Return pLogLevel
         End Get
         Set(ByVal value As Integer)
             Select Case value
                 Case LogLvl.Outline
-                    pLogDensity = LogLvl.Outline
+                    pLogLevel = LogLvl.Outline
                 Case LogLvl.Abbre
-                    pLogDensity = LogLvl.Abbre
+                    pLogLevel = LogLvl.Abbre
                 Case LogLvl.Detail
-                    pLogDensity = LogLvl.Detail
+                    pLogLevel = LogLvl.Detail
                 Case LogLvl.Debug
-                    pLogDensity = LogLvl.Debug
+                    pLogLevel = LogLvl.Debug
                 Case Else
                     ' Values outside the enum fall back to Detail.
-                    pLogDensity = LogLvl.Detail
+                    pLogLevel = LogLvl.Detail
             End Select
         End Set
     End Property
@@ -165,7 +165,7 @@ Public Class ClsLogWrite
     Public Sub New()
         pLogSwitchSize = 50
         pLogDirectory = Nothing
-        pLogDensity = LogLvl.Detail
+        pLogLevel = LogLvl.Detail
         pLogKeepDays = 0
         pProcessNo = "------"
         fLogFileNo = 1
@@ -194,7 +194,7 @@ Public Class ClsLogWrite
         Try
             'ログの内容が取得したいログのレベルより大きい時は
             ' ログのレベルはLogLevel自体が小さいほど、重要度が高い
-            If Level > pLogDensity Then
+            If Level > pLogLevel Then
                 Exit Sub
             End If
 
@@ -208,9 +208,9 @@ Public Class ClsLogWrite
                 'キューに出力し過ぎると重要な情報を隠蔽してしまうので、それは制限する
 
                 If q.Count >= 10000 Then
-                    Dim tmpPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetCallingAssembly().Location)
+                    Dim assemblyDir = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetCallingAssembly().Location)
                     '異常事態発生！
-                    Using sw As New IO.StreamWriter(tmpPath & "\_Emergency.Log", True, System.Text.Encoding.GetEncoding("UTF-8"))
+                    Using sw As New IO.StreamWriter(assemblyDir & "\_Emergency.Log", True, System.Text.Encoding.GetEncoding("UTF-8"))
                         sw.WriteLine(sDatetime & " " & sLogDateTime & " " & "ログを蓄えるキューが大きくなりすぎています。QUEUE Depth : " & q.Count.ToString())
                         sw.WriteLine(sDatetime & " " & sLogDateTime & " " & "システムの稼働を保証するため、ログのキュー溜め込みを停止しています。")
                     End Using
