@@ -94,8 +94,8 @@ Public Class ClassAES
 
         Using decrypt As ICryptoTransform = AES.CreateDecryptor()
 
-          Dim bytDorp = decrypt.TransformFinalBlock(bSourceText, 0, bSourceText.Length)
-          Result = System.Text.Encoding.Unicode.GetString(bytDorp)
+          Dim bDecrypted = decrypt.TransformFinalBlock(bSourceText, 0, bSourceText.Length)
+          Result = System.Text.Encoding.Unicode.GetString(bDecrypted)
 
         End Using
 
