@@ -60,9 +60,8 @@ Public Class frmNews
         ' corner.
         Dim x As Integer = clientLocation.X + fMain.Width - Me.Width - 30
         Dim y As Integer = clientLocation.Y + fMain.Height - Me.Height - 60
-        Dim p As Point = New Point(x, y)
 
-        Me.Location = Me.PointToScreen(p)
+        Me.Location = Me.PointToScreen(New Point(x, y))
 
         ' Count is read before GetData; NewsList must hold DataCount entries, and zero builds no
         ' rows.
