@@ -88,7 +88,7 @@ Public Class FrmDatabaseCreate
 
         Dim rtnCD As Boolean = False                                ' リターンコード
 
-        ' 5.2 【データベースの作成】処理
+        ' 【データベースの作成】処理
 
         ' チェック
         If DataCheck() = False Then
