@@ -60,7 +60,7 @@ Partial Public Class ClassDataBase
                 Return Work(c)
             End Using
         Catch ex As Exception
-            fMain.cCommon.LogWrite("データベースエラー:" & ex.Message, 0)
+            fMain.cCommon.LogWrite("データベースエラー:" & ex.Message, CEnum.LogLvl.Outline)
             Return ErrorValue
         Finally
             Interlocked.Decrement(UseCount)
@@ -95,7 +95,7 @@ Partial Public Class ClassDataBase
             End Using
             Return True
         Catch ex As Exception
-            fMain.cCommon.LogWrite("データベースの接続試験に失敗:" & ex.Message, 0)
+            fMain.cCommon.LogWrite("データベースの接続試験に失敗:" & ex.Message, CEnum.LogLvl.Outline)
             Return False
         End Try
     End Function
@@ -118,7 +118,7 @@ Partial Public Class ClassDataBase
             End If
             Return conn
         Catch ex As Exception
-            fMain.cCommon.LogWrite("データベースに接続できません:" & ex.Message, 0)
+            fMain.cCommon.LogWrite("データベースに接続できません:" & ex.Message, CEnum.LogLvl.Outline)
             Return Nothing
         End Try
     End Function
@@ -140,7 +140,7 @@ Partial Public Class ClassDataBase
             End Using
             Return True
         Catch ex As Exception
-            fMain.cCommon.LogWrite("SQLの実行に失敗:" & ex.Message & " " & SQL, 0)
+            fMain.cCommon.LogWrite("SQLの実行に失敗:" & ex.Message & " " & SQL, CEnum.LogLvl.Outline)
             Return False
         End Try
     End Function
@@ -151,7 +151,7 @@ Partial Public Class ClassDataBase
         Try
             conn = OpenConnection(DBName)
         Catch ex As Exception
-            fMain.cCommon.LogWrite("データベースに接続できません:" & ex.Message, 0)
+            fMain.cCommon.LogWrite("データベースに接続できません:" & ex.Message, CEnum.LogLvl.Outline)
             Return 255
         End Try
         SyncLock SessionLock

@@ -41,12 +41,12 @@ Public Class ClassRenameConfig
   ''' </summary>
   Public Sub Load()
     fMain.cDB.GetRenameConfig()
-    fMain.cCommon.LogWrite("RenameConfigテーブルからデータを取得", 2)
+    fMain.cCommon.LogWrite("RenameConfigテーブルからデータを取得", CEnum.LogLvl.Detail)
   End Sub
 
   Public Sub Save()
     fMain.cDB.SetRenameConfig()
-    fMain.cCommon.LogWrite("RenameConfigテーブルのデータを更新", 2)
+    fMain.cCommon.LogWrite("RenameConfigテーブルのデータを更新", CEnum.LogLvl.Detail)
   End Sub
 
 End Class

@@ -45,12 +45,12 @@ Public Class ClassSystemConfig
   Public Sub Load()
     fMain.cDB.GetSystemConfig()
     ' This class logs at level 0, while the other config classes use level 2.
-    fMain.cCommon.LogWrite("SystemConfigテーブルからデータを取得", 0)
+    fMain.cCommon.LogWrite("SystemConfigテーブルからデータを取得", CEnum.LogLvl.Outline)
   End Sub
 
   Public Sub Save()
     fMain.cDB.SetSystemConfig()
-    fMain.cCommon.LogWrite("SystemConfigテーブルのデータを更新", 0)
+    fMain.cCommon.LogWrite("SystemConfigテーブルのデータを更新", CEnum.LogLvl.Outline)
   End Sub
 
 End Class

@@ -74,7 +74,7 @@ Public Class FrmDatabaseCreate
         MessageBox.Show("データベースの作成が終わっていません。" & vbCrLf &
                         "プログラムを終了します。", "ZALVERO プログラム終了", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         ' ログ出力
-        fMain.cCommon.LogWrite("データベースの未作成でプログラム終了", 0)
+        fMain.cCommon.LogWrite("データベースの未作成でプログラム終了", CEnum.LogLvl.Outline)
         End
     End Sub
 
@@ -195,7 +195,7 @@ TestPoint:
         MakeIni()
 
         ' ログ出力
-        fMain.cCommon.LogWrite("設定ファイルを作成", 0)
+        fMain.cCommon.LogWrite("設定ファイルを作成", CEnum.LogLvl.Outline)
 
         ' メッセージ出力
         fMain.PlaySound(4)

@@ -134,7 +134,7 @@ Public Class FrmDatabaseMaintenan
     ''' message, and the final message replaces them.
     ''' </summary>
     Private Sub butMaintinance_Click(sender As Object, e As EventArgs) Handles btnMaintinance.Click
-        fMain.cCommon.LogWrite(LogPrefixs & "全ての保守の開始", 0)
+        fMain.cCommon.LogWrite(LogPrefixs & "全ての保守の開始", CEnum.LogLvl.Outline)
 
         AllButtonDisable()
 
@@ -142,7 +142,7 @@ Public Class FrmDatabaseMaintenan
         btnReIndex_Click(Me, Nothing)
         btnAnalyze_Click(Me, Nothing)
 
-        fMain.cCommon.LogWrite(LogPrefixs & "全ての保守の終了", 0)
+        fMain.cCommon.LogWrite(LogPrefixs & "全ての保守の終了", CEnum.LogLvl.Outline)
         lblMessage.Text = "全ての保守の終了"
 
         fMain.PlaySound(CEnum.SoundEffect.Fanfare)
@@ -154,10 +154,10 @@ Public Class FrmDatabaseMaintenan
     Private Sub btnVacume_Click(sender As Object, e As EventArgs) Handles btnVacuum.Click
         AllButtonDisable()
 
-        fMain.cCommon.LogWrite(LogPrefixs & "断片化解消の開始", 0)
+        fMain.cCommon.LogWrite(LogPrefixs & "断片化解消の開始", CEnum.LogLvl.Outline)
 
         If VACUUM(False) Then
-            fMain.cCommon.LogWrite(LogPrefixs & "断片化解消の終了", 0)
+            fMain.cCommon.LogWrite(LogPrefixs & "断片化解消の終了", CEnum.LogLvl.Outline)
         Else
             AllButtonEnable()
             btnVacuum.Enabled = False
@@ -173,10 +173,10 @@ Public Class FrmDatabaseMaintenan
     Private Sub btnVacumeFull_Click(sender As Object, e As EventArgs) Handles btnVacuumFull.Click
         AllButtonDisable()
 
-        fMain.cCommon.LogWrite(LogPrefixs & "断片化解消(使用量削減)の開始", 0)
+        fMain.cCommon.LogWrite(LogPrefixs & "断片化解消(使用量削減)の開始", CEnum.LogLvl.Outline)
 
         If VACUUM(True) Then
-            fMain.cCommon.LogWrite(LogPrefixs & "断片化解消(使用量削減)の終了", 0)
+            fMain.cCommon.LogWrite(LogPrefixs & "断片化解消(使用量削減)の終了", CEnum.LogLvl.Outline)
         Else
             AllButtonEnable()
             btnVacuumFull.Enabled = False
@@ -200,10 +200,10 @@ Public Class FrmDatabaseMaintenan
     Private Sub btnAnalyze_Click(sender As Object, e As EventArgs) Handles btnAnalyze.Click
         AllButtonDisable()
 
-        fMain.cCommon.LogWrite(LogPrefixs & "分析の開始", 0)
+        fMain.cCommon.LogWrite(LogPrefixs & "分析の開始", CEnum.LogLvl.Outline)
 
         If Analyze() Then
-            fMain.cCommon.LogWrite(LogPrefixs & "分析の終了", 0)
+            fMain.cCommon.LogWrite(LogPrefixs & "分析の終了", CEnum.LogLvl.Outline)
             lblMessage.Text = "分析の終了"
             fMain.PlaySound(CEnum.SoundEffect.Fanfare)
         End If
@@ -215,10 +215,10 @@ Public Class FrmDatabaseMaintenan
     Private Sub btnReIndex_Click(sender As Object, e As EventArgs) Handles btnReIndex.Click
         AllButtonDisable()
 
-        fMain.cCommon.LogWrite(LogPrefixs & "インデックス再作成の開始", 0)
+        fMain.cCommon.LogWrite(LogPrefixs & "インデックス再作成の開始", CEnum.LogLvl.Outline)
 
         If ReIndex() Then
-            fMain.cCommon.LogWrite(LogPrefixs & "インデックス再作成の終了", 0)
+            fMain.cCommon.LogWrite(LogPrefixs & "インデックス再作成の終了", CEnum.LogLvl.Outline)
             lblMessage.Text = "インデックス再作成の終了"
             fMain.PlaySound(CEnum.SoundEffect.Fanfare)
         End If
@@ -281,7 +281,7 @@ Public Class FrmDatabaseMaintenan
             ' This lets the progress bar repaint before the blocking per-table call.
             fMain.cCommon.DoEvents()
             If fMain.cDB.Vacuum(FullFlag, TargetTable) = False Then
-                fMain.cCommon.LogWrite(LogPrefixs & TargetTable & "でVACUUM ANALYZEに失敗", 0)
+                fMain.cCommon.LogWrite(LogPrefixs & TargetTable & "でVACUUM ANALYZEに失敗", CEnum.LogLvl.Outline)
                 lblMessage.Text = "断片化解消に失敗しました。(" & TargetTable & ")"
                 fMain.PlaySound(CEnum.SoundEffect.Error)
                 ' Processing stops at the first table that fails. The tables after it are not
@@ -309,7 +309,7 @@ Public Class FrmDatabaseMaintenan
             ProgAnalyze.Value = counter
             fMain.cCommon.DoEvents()
             If fMain.cDB.Analyze(TargetTable) = False Then
-                fMain.cCommon.LogWrite(LogPrefixs & TargetTable & "で分析に失敗", 0)
+                fMain.cCommon.LogWrite(LogPrefixs & TargetTable & "で分析に失敗", CEnum.LogLvl.Outline)
                 lblMessage.Text = "分析に失敗しました。(" & TargetTable & ")"
                 Return False
             End If
@@ -334,7 +334,7 @@ Public Class FrmDatabaseMaintenan
             ProgReIndex.Value = counter
             fMain.cCommon.DoEvents()
             If fMain.cDB.ReIndex(TargetTable) = False Then
-                fMain.cCommon.LogWrite(LogPrefixs & TargetTable & "でインデックス再作成に失敗", 0)
+                fMain.cCommon.LogWrite(LogPrefixs & TargetTable & "でインデックス再作成に失敗", CEnum.LogLvl.Outline)
                 lblMessage.Text = "インデックス再作成に失敗しました。(" & TargetTable & ")"
                 Return False
             End If

@@ -58,7 +58,7 @@ Public Class FrmEviroment
 
     Private Sub FrmEviroment_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Show()
-        fMain.cCommon.LogWrite("FrmEviromentが開いた", 0)
+        fMain.cCommon.LogWrite("FrmEviromentが開いた", CEnum.LogLvl.Outline)
         If InitialFlag Then
             ' Takes the drive root of the Windows folder, so "C:\Windows" gives "C:\" and the
             ' default folder is "C:\ZALVERO_Moved_File". Under Mono on Linux the Windows folder is
@@ -454,35 +454,35 @@ Public Class FrmEviroment
             MessageBox.Show("画像以外ファイルの移動先フォルダの作成失敗" & vbCrLf & strErr, "フォルダの作成", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
-        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", 0)
+        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", CEnum.LogLvl.Outline)
         strfolder = txtSmallFile_Path.Text & fMain.cGolbalContant.DeleteSubFolderName("small")
         If Not fMain.cDirectoryIO.CreateDirectory(strfolder, strErr) Then
             MessageBox.Show("小さいファイルの移動先フォルダの作成失敗" & vbCrLf & strErr, "フォルダの作成", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
-        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", 0)
+        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", CEnum.LogLvl.Outline)
         strfolder = txtNotRead_Path.Text & fMain.cGolbalContant.DeleteSubFolderName("notread")
         If Not fMain.cDirectoryIO.CreateDirectory(strfolder, strErr) Then
             MessageBox.Show("読み込めないファイルの移動先フォルダの作成失敗" & vbCrLf & strErr, "フォルダの作成", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
-        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", 0)
+        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", CEnum.LogLvl.Outline)
         strfolder = txtDeleteFile_Path.Text & fMain.cGolbalContant.DeleteSubFolderName("trashbox")
         If Not fMain.cDirectoryIO.CreateDirectory(strfolder, strErr) Then
             MessageBox.Show("手動削除ファイルの移動先フォルダの作成失敗" & vbCrLf & strErr, "フォルダの作成", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
-        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", 0)
+        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", CEnum.LogLvl.Outline)
         strfolder = txtDuplicate_Path.Text & fMain.cGolbalContant.DeleteSubFolderName("duplex")
         If Not fMain.cDirectoryIO.CreateDirectory(strfolder, strErr) Then
             MessageBox.Show("重複画像ファイルの移動先フォルダの作成失敗" & vbCrLf & strErr, "フォルダの作成", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
-        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", 0)
+        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", CEnum.LogLvl.Outline)
 
         ' This is reached only after all five folders exist.
         fMain.cDB.SetMoveFolder()
-        fMain.cCommon.LogWrite("SystemConfigを更新", 0)
+        fMain.cCommon.LogWrite("SystemConfigを更新", CEnum.LogLvl.Outline)
 
         MessageBox.Show("保存しました。", "システム", MessageBoxButtons.OK, MessageBoxIcon.Information)
         NeedInput(1) = True
@@ -660,7 +660,7 @@ Public Class FrmEviroment
             End If
             fMain.cMoveFolder._Set(6, True, strBuf)
             fMain.cDB.SetMoveFolder()
-            fMain.cCommon.LogWrite("SystemConfigを更新", 0)
+            fMain.cCommon.LogWrite("SystemConfigを更新", CEnum.LogLvl.Outline)
 
             MessageBox.Show("保存しました。", "システム", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
@@ -672,7 +672,7 @@ Public Class FrmEviroment
     ''' One handler serves the close button on every tab.
     ''' </summary>
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnSystemCancel.Click, btnDelete_Cancel.Click, btnSlidshow_Cancel.Click, btnExternalProgramCancel.Click
-        fMain.cCommon.LogWrite("FrmEviromentが閉じた", 0)
+        fMain.cCommon.LogWrite("FrmEviromentが閉じた", CEnum.LogLvl.Outline)
         Close()
     End Sub
 

@@ -159,7 +159,7 @@ Public Class FrmRename
                                 "ファイル名の連番化",
                                 MessageBoxButtons.OK,
                                 MessageBoxIcon.Error)
-                fMain.cCommon.LogWrite("ファイル名の変更に失敗" & ex.ToString, 0)
+                fMain.cCommon.LogWrite("ファイル名の変更に失敗" & ex.ToString, CEnum.LogLvl.Outline)
                 ' 仮の名前にした分を元の名前に戻す
                 For Back = ThumbnailCount - 1 To 0 Step -1
                     File.Move(fMain.cCommon.PathForming(fMain.CurrentPath) & FileList(Back).IntermediateFileName, fMain.cCommon.PathForming(fMain.CurrentPath) & FileList(Back).CurrentFileName)
@@ -192,7 +192,7 @@ Public Class FrmRename
                                     "ファイル名の連番化",
                                     MessageBoxButtons.OK,
                                     MessageBoxIcon.Error)
-                    fMain.cCommon.LogWrite("ファイル名の変更に失敗" & ex.ToString, 0)
+                    fMain.cCommon.LogWrite("ファイル名の変更に失敗" & ex.ToString, CEnum.LogLvl.Outline)
 
                     btnEnd.Enabled = True
                     Exit Sub
