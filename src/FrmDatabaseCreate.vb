@@ -198,7 +198,7 @@ TestPoint:
         fMain.cCommon.LogWrite("設定ファイルを作成", CEnum.LogLvl.Outline)
 
         ' メッセージ出力
-        fMain.PlaySound(4)
+        fMain.PlaySound(CEnum.SoundEffect.Ready)
         MessageBox.Show("データベースの作成が完了しました。" + vbCrLf + vbCrLf +
                         "次は必須設定です。", "ZALVERO データベースの作成", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
@@ -244,7 +244,7 @@ TestPoint:
         ' All fields are checked before returning, so every bad field shows its marker at the same
         ' time.
         If hasError = True Then
-            fMain.PlaySound(1)
+            fMain.PlaySound(CEnum.SoundEffect.Cation)
             Return False
         Else
             ' Only the server, password, port and keep-alive markers are cleared here.
