@@ -47,7 +47,7 @@ Public Class FrmEviroment
         fromRefarence = f
         ' An empty slot 0, the small-image sizes, is taken as the first run. That run forces the
         ' system and delete tabs to be saved before the dialog can be closed.
-        If fMain.cMoveFolder.MoveFolderName(0) = "" Then
+        If fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.SmallPara) = "" Then
             InitialFlag = True
         Else
             InitialFlag = False
@@ -127,35 +127,35 @@ Public Class FrmEviroment
             ' of the cases does not matter.
             For i As Integer = 0 To 6
                 Select Case i
-                    Case 0 'SmallImageSize
-                        Dim strBuf As String() = fMain.cMoveFolder.MoveFolderName(0).Split(CChar(","))
+                    Case CEnum.MoveKind.SmallPara 'SmallImageSize
+                        Dim strBuf As String() = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.SmallPara).Split(CChar(","))
                         txtSmallImageWidth.Text = strBuf(0).ToString
                         txtSmallImageHeight.Text = strBuf(1).ToString
                         ' The size is stored in bytes and shown in KB, so 25600 shows as 25. A
                         ' size that is not a multiple of 1024 shows a fraction.
                         txtSmallImage_FileSize.Text = (CInt(strBuf(2)) / 1024).ToString
-                    Case 1
-                        chkOtherFile_Move.Checked = fMain.cMoveFolder.InUse(1)
-                        txtOtherFile_Path.Text = fMain.cMoveFolder.MoveFolderName(1)
-                    Case 3
-                        chkNotReadFile_Move.Checked = fMain.cMoveFolder.InUse(3)
-                        txtNotRead_Path.Text = fMain.cMoveFolder.MoveFolderName(3)
-                    Case 4
-                        txtDeleteFile_Path.Text = fMain.cMoveFolder.MoveFolderName(4)
-                    Case 2
-                        chkSmallFile.Checked = fMain.cMoveFolder.InUse(2)
-                        txtSmallFile_Path.Text = fMain.cMoveFolder.MoveFolderName(2)
-                    Case 5
-                        txtDuplicate_Path.Text = fMain.cMoveFolder.MoveFolderName(5)
-                    Case 6
+                    Case CEnum.MoveKind.NotImage
+                        chkOtherFile_Move.Checked = fMain.cMoveFolder.InUse(CEnum.MoveKind.NotImage)
+                        txtOtherFile_Path.Text = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.NotImage)
+                    Case CEnum.MoveKind.NotRead
+                        chkNotReadFile_Move.Checked = fMain.cMoveFolder.InUse(CEnum.MoveKind.NotRead)
+                        txtNotRead_Path.Text = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.NotRead)
+                    Case CEnum.MoveKind.TrashBox
+                        txtDeleteFile_Path.Text = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.TrashBox)
+                    Case CEnum.MoveKind.Small
+                        chkSmallFile.Checked = fMain.cMoveFolder.InUse(CEnum.MoveKind.Small)
+                        txtSmallFile_Path.Text = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.Small)
+                    Case CEnum.MoveKind.Duplex
+                        txtDuplicate_Path.Text = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.Duplex)
+                    Case CEnum.MoveKind.ExterPGM
                         ' "|NONE|" or an empty slot means no external program is set.
-                        If fMain.cMoveFolder.MoveFolderName(6) = "|NONE|" Or fMain.cMoveFolder.MoveFolderName(6) = "" Then
+                        If fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.ExterPGM) = "|NONE|" Or fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.ExterPGM) = "" Then
                             txtExternalProgramName.Text = ""
                             txtExternalProgramPath.Text = ""
                         Else
                             ' The name must not contain "|", or the path would be read from the
                             ' wrong part.
-                            Dim strBuf As String() = fMain.cMoveFolder.MoveFolderName(6).Split(CChar("|"))
+                            Dim strBuf As String() = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.ExterPGM).Split(CChar("|"))
                             txtExternalProgramName.Text = strBuf(0)
                             txtExternalProgramPath.Text = strBuf(1)
                         End If
@@ -437,12 +437,12 @@ Public Class FrmEviroment
         End If
 
         '値設定/更新
-        fMain.cMoveFolder._Set(0, True, txtSmallImageWidth.Text & "," & txtSmallImageHeight.Text & "," & (CInt(txtSmallImage_FileSize.Text) * 1024).ToString)
-        fMain.cMoveFolder._Set(1, chkOtherFile_Move.Checked, txtOtherFile_Path.Text)
-        fMain.cMoveFolder._Set(2, chkSmallFile.Checked, txtSmallFile_Path.Text)
-        fMain.cMoveFolder._Set(3, chkNotReadFile_Move.Checked, txtNotRead_Path.Text)
-        fMain.cMoveFolder._Set(4, True, txtDeleteFile_Path.Text)
-        fMain.cMoveFolder._Set(5, True, txtDuplicate_Path.Text)
+        fMain.cMoveFolder._Set(CEnum.MoveKind.SmallPara, True, txtSmallImageWidth.Text & "," & txtSmallImageHeight.Text & "," & (CInt(txtSmallImage_FileSize.Text) * 1024).ToString)
+        fMain.cMoveFolder._Set(CEnum.MoveKind.NotImage, chkOtherFile_Move.Checked, txtOtherFile_Path.Text)
+        fMain.cMoveFolder._Set(CEnum.MoveKind.Small, chkSmallFile.Checked, txtSmallFile_Path.Text)
+        fMain.cMoveFolder._Set(CEnum.MoveKind.NotRead, chkNotReadFile_Move.Checked, txtNotRead_Path.Text)
+        fMain.cMoveFolder._Set(CEnum.MoveKind.TrashBox, True, txtDeleteFile_Path.Text)
+        fMain.cMoveFolder._Set(CEnum.MoveKind.Duplex, True, txtDuplicate_Path.Text)
 
         'フォルダー作成
         Dim strErr As String = ""
@@ -658,7 +658,7 @@ Public Class FrmEviroment
             Else
                 strBuf = txtExternalProgramName.Text & "|" & txtExternalProgramPath.Text
             End If
-            fMain.cMoveFolder._Set(6, True, strBuf)
+            fMain.cMoveFolder._Set(CEnum.MoveKind.ExterPGM, True, strBuf)
             fMain.cDB.SetMoveFolder()
             fMain.cCommon.LogWrite("SystemConfigを更新", CEnum.LogLvl.Outline)
 
