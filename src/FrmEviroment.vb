@@ -164,7 +164,7 @@ Public Class FrmEviroment
 
             ' Method 1 is registration order and any other value is random. Clearing the sequence
             ' radio leaves the random one checked.
-            If fMain.cSSConfig.SingleDisplayMethod = 1 Then
+            If fMain.cSSConfig.SingleDisplayMethod = CEnum.DisplayMethod.Seqence Then
                 radDirectorySequence.Checked = True
             Else
                 radDirectorySequence.Checked = False
@@ -179,7 +179,7 @@ Public Class FrmEviroment
                 chkUseMultiMonitorSingle.Visible = False
                 chkDifferentImageSingle.Visible = False
             End If
-            If fMain.cSSConfig.AllDisplayMethod = 1 Then
+            If fMain.cSSConfig.AllDisplayMethod = CEnum.DisplayMethod.Seqence Then
                 radAllFilesSequence.Checked = True
                 chkNextImage.Enabled = True
             Else
@@ -587,18 +587,18 @@ Public Class FrmEviroment
         ' 1 is registration order and 2 is random. Intervals come from NumericUpDowns limited to
         ' 3–3600 seconds.
         If radDirectorySequence.Checked Then
-            fMain.cSSConfig.SingleDisplayMethod = 1
+            fMain.cSSConfig.SingleDisplayMethod = CEnum.DisplayMethod.Seqence
         Else
-            fMain.cSSConfig.SingleDisplayMethod = 2
+            fMain.cSSConfig.SingleDisplayMethod = CEnum.DisplayMethod.Random
         End If
         fMain.cSSConfig.SingleDisplayInterval = CInt(numDirectoryDisplayInterval.Value)
         fMain.cSSConfig.SingleMultiMonitor = chkUseMultiMonitorSingle.Checked
         fMain.cSSConfig.SingleDifferentImage = chkDifferentImageSingle.Checked
 
         If radAllFilesSequence.Checked Then
-            fMain.cSSConfig.AllDisplayMethod = 1
+            fMain.cSSConfig.AllDisplayMethod = CEnum.DisplayMethod.Seqence
         Else
-            fMain.cSSConfig.AllDisplayMethod = 2
+            fMain.cSSConfig.AllDisplayMethod = CEnum.DisplayMethod.Random
         End If
         fMain.cSSConfig.FollowedNextImage = chkNextImage.Checked
         fMain.cSSConfig.AllDisplayInterval = CInt(numAllFilesDisplayInterval.Value)
