@@ -101,7 +101,7 @@ Public Class FrmEviroment
             ' MaxMemory is in bytes. Whole GB over 1024 MB are shown in GB, for example 2147483648
             ' bytes gives 2048 MB and shows "2" GB. Exactly 1024 MB stays in MB, and so does 1536 MB,
             ' since the box takes whole numbers only.
-            Mb = CInt(fMain.cSysConfig.MaxMemory / (1024 * 1024))
+            Mb = CInt(fMain.cSysConfig.MaxMemory / FrmMain.MB)
             If Mb > 1024 AndAlso Mb Mod 1024 = 0 Then
                 txtMaxUseMemory.Text = (Mb / 1024).ToString
                 cmbAuxUnit.SelectedIndex = cmbAuxUnit.FindStringExact("GB")
@@ -133,7 +133,7 @@ Public Class FrmEviroment
                         txtSmallImageHeight.Text = strBuf(1).ToString
                         ' The size is stored in bytes and shown in KB, so 25600 shows as 25. A
                         ' size that is not a multiple of 1024 shows a fraction.
-                        txtSmallImage_FileSize.Text = (CInt(strBuf(2)) / 1024).ToString
+                        txtSmallImage_FileSize.Text = (CInt(strBuf(2)) / FrmMain.KB).ToString
                     Case CEnum.MoveKind.NotImage
                         chkOtherFile_Move.Checked = fMain.cMoveFolder.InUse(CEnum.MoveKind.NotImage)
                         txtOtherFile_Path.Text = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.NotImage)
@@ -263,16 +263,16 @@ Public Class FrmEviroment
         End If
         lngUseMemory = CULng(Val(txtMaxUseMemory.Text))
         If cmbAuxUnit.Text = "MB" Then
-            lngUseMemory = lngUseMemory * CULng(1024 * 1024)
+            lngUseMemory = lngUseMemory * FrmMain.MB
         Else
-            lngUseMemory = lngUseMemory * CULng(1024 * 1024 * 1024)
+            lngUseMemory = lngUseMemory * FrmMain.GB
         End If
 
         ' A zero size means automatic, so the minimum, installed-memory and free-memory limits
         ' apply only to non-zero input.
         If lngUseMemory <> 0 Then
             If lngUseMemory < MinUseMemory Then
-                EProv.SetError(cmbAuxUnit, (MinUseMemory / (1024 * 1024)).ToString & "MBは必要")
+                EProv.SetError(cmbAuxUnit, (MinUseMemory / FrmMain.MB).ToString & "MBは必要")
                 CheckSystem = False
             End If
             Dim lngPhysical As ULong
@@ -437,7 +437,7 @@ Public Class FrmEviroment
         End If
 
         '値設定/更新
-        fMain.cMoveFolder._Set(CEnum.MoveKind.SmallPara, True, txtSmallImageWidth.Text & "," & txtSmallImageHeight.Text & "," & (CInt(txtSmallImage_FileSize.Text) * 1024).ToString)
+        fMain.cMoveFolder._Set(CEnum.MoveKind.SmallPara, True, txtSmallImageWidth.Text & "," & txtSmallImageHeight.Text & "," & (CInt(txtSmallImage_FileSize.Text) * FrmMain.KB).ToString)
         fMain.cMoveFolder._Set(CEnum.MoveKind.NotImage, chkOtherFile_Move.Checked, txtOtherFile_Path.Text)
         fMain.cMoveFolder._Set(CEnum.MoveKind.Small, chkSmallFile.Checked, txtSmallFile_Path.Text)
         fMain.cMoveFolder._Set(CEnum.MoveKind.NotRead, chkNotReadFile_Move.Checked, txtNotRead_Path.Text)
