@@ -27,11 +27,8 @@ Public Class ClassSort
     ''' </summary>
     Public Function SortFolderPath(ByVal right As String, ByVal left As String) As Integer
         '実ファイルのソート
-        Dim utfStr1 = right
-        Dim utfStr2 = left
-
-        Dim utfByte1 = Text.Encoding.UTF8.GetBytes(utfStr1)
-        Dim utfByte2 = Text.Encoding.UTF8.GetBytes(utfStr2)
+        Dim utfByte1 = Text.Encoding.UTF8.GetBytes(right)
+        Dim utfByte2 = Text.Encoding.UTF8.GetBytes(left)
         Dim sjisByte1 = Text.Encoding.Convert(utf, sjis, utfByte1)
         Dim sjisByte2 = Text.Encoding.Convert(utf, sjis, utfByte2)
         Dim sjisStr1 = sjis.GetString(sjisByte1).ToUpper

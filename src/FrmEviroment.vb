@@ -277,12 +277,12 @@ Public Class FrmEviroment
             End If
             Dim lngPhysical As ULong
             lngPhysical = My.Computer.Info.TotalPhysicalMemory
-            If CULng(lngUseMemory) > lngPhysical Then
+            If lngUseMemory > lngPhysical Then
                 EProv.SetError(cmbAuxUnit, "搭載メモリ量を超過")
                 CheckSystem = False
             End If
             Dim lngAvailable As ULong = My.Computer.Info.AvailablePhysicalMemory
-            If CULng(lngUseMemory) > lngAvailable Then
+            If lngUseMemory > lngAvailable Then
                 EProv.SetError(cmbAuxUnit, "現在の空きメモリ量を超過")
                 CheckSystem = False
             End If

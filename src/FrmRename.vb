@@ -215,8 +215,7 @@ Public Class FrmRename
         lblMessage.Text = "データベース更新中"
         ' The database is updated only if at least one file was actually renamed.
         If NameChanged Then
-            Dim Ret As Boolean = fMain.cDB.ChangeNameByImage(fMain.CurrentPathNumber)
-            If Not Ret Then
+            If Not fMain.cDB.ChangeNameByImage(fMain.CurrentPathNumber) Then
                 MessageBox.Show("ファイル名の変更に失敗しました。",
                                 "ファイル名連番付与",
                                 MessageBoxButtons.OK,
