@@ -27,18 +27,18 @@ Public Class ClassSort
     ''' </summary>
     Public Function SortFolderPath(ByVal right As String, ByVal left As String) As Integer
         '実ファイルのソート
-        Dim utfByte1 = Text.Encoding.UTF8.GetBytes(right)
-        Dim utfByte2 = Text.Encoding.UTF8.GetBytes(left)
-        Dim sjisByte1 = Text.Encoding.Convert(utf, sjis, utfByte1)
-        Dim sjisByte2 = Text.Encoding.Convert(utf, sjis, utfByte2)
-        Dim sjisStr1 = sjis.GetString(sjisByte1).ToUpper
-        Dim sjisStr2 = sjis.GetString(sjisByte2).ToUpper
+        Dim rightUtf8 = Text.Encoding.UTF8.GetBytes(right)
+        Dim leftUtf8 = Text.Encoding.UTF8.GetBytes(left)
+        Dim rightSjis = Text.Encoding.Convert(utf, sjis, rightUtf8)
+        Dim leftSjis = Text.Encoding.Convert(utf, sjis, leftUtf8)
+        Dim rightKey = sjis.GetString(rightSjis).ToUpper
+        Dim leftKey = sjis.GetString(leftSjis).ToUpper
         ' VB string operators follow the project's Option Compare setting, binary or text.
-        If sjisStr1 < sjisStr2 Then
+        If rightKey < leftKey Then
             Return -1
-        ElseIf sjisStr1 > sjisStr2 Then
+        ElseIf rightKey > leftKey Then
             Return 1
-        ElseIf sjisStr1 = sjisStr2 Then
+        ElseIf rightKey = leftKey Then
             Return 0
         End If
         Return 0
