@@ -253,18 +253,18 @@ Public Class FrmRename
             Exit Sub
         End If
 
-        Dim FNo As Integer = 0
-        If Not NumberAsked(FNo) Then
-            MessageBox.Show("桁数が足りません。" & vbCrLf & vbCrLf & "最低" & FNo.ToString & "桁必要です。",
+        Dim FileDigits As Integer = 0
+        If Not NumberAsked(FileDigits) Then
+            MessageBox.Show("桁数が足りません。" & vbCrLf & vbCrLf & "最低" & FileDigits.ToString & "桁必要です。",
                             "警告",
                             MessageBoxButtons.OK,
                             MessageBoxIcon.Warning)
             Exit Sub
         End If
 
-        Dim Conectlen As String = ConvertConnect()
-        Dim TempFileNameLength As Integer = txtHeader.Text.Length + Conectlen.Length
-        TempFileNameLength = TempFileNameLength + FNo + MaxExtentionLength
+        Dim Connect As String = ConvertConnect()
+        Dim TempFileNameLength As Integer = txtHeader.Text.Length + Connect.Length
+        TempFileNameLength = TempFileNameLength + FileDigits + MaxExtentionLength
 
         ' 260 is the Windows full-path limit and 255 the limit for one file name. The name length
         ' combines the prefix, separator, digits and longest extension.
@@ -323,7 +323,7 @@ Public Class FrmRename
 
     End Sub
 
-    Private Sub FileListDisplay(ByVal Flag As Boolean)
+    Private Sub FileListDisplay(ByVal ShowNewNames As Boolean)
         Dim NewName As String
 
 
@@ -353,7 +353,7 @@ Public Class FrmRename
             LstViewItem.Text = TmpThumbnailRecord.FileName
             ' Without a preview FileList stays empty and only current names are shown. Execution
             ' therefore depends on a preview having filled FileList.
-            If Flag Then
+            If ShowNewNames Then
                 NewName = MakeNewFileName(Count)
                 If NewName = "" Then
                     Exit Sub
@@ -428,24 +428,24 @@ Public Class FrmRename
 
 
     Private Function NumberAsked(ByRef Len As Integer) As Boolean
-        Dim smax As Integer
+        Dim NeededDigits As Integer
 
         If chkZeroStart.Checked Then
             ' Digits needed for the largest sequence number. With 100 files starting at 0 the
             ' largest is 99, so Log10 gives 1.99, floored to 1, plus 1 is 2. Starting at 1 the
             ' largest is 100, which needs 3 digits. Math.Max keeps Log10 from getting 0 or a
             ' negative value when the list is empty.
-            smax = Math.Floor(Math.Log10(Math.Max(fMain.cThbnail.ThumbnailList.Count - 1, 1))) + 1
+            NeededDigits = Math.Floor(Math.Log10(Math.Max(fMain.cThbnail.ThumbnailList.Count - 1, 1))) + 1
         Else
-            smax = Math.Floor(Math.Log10(Math.Max(fMain.cThbnail.ThumbnailList.Count, 1))) + 1
+            NeededDigits = Math.Floor(Math.Log10(Math.Max(fMain.cThbnail.ThumbnailList.Count, 1))) + 1
         End If
 
         If radAutoNumber.Checked Then
-            Len = smax
+            Len = NeededDigits
             NumberAsked = True
         ElseIf radFixLength.Checked Then
-            If numFixLength.Value < smax Then
-                Len = smax
+            If numFixLength.Value < NeededDigits Then
+                Len = NeededDigits
                 NumberAsked = False
             Else
                 Len = numFixLength.Value
@@ -460,10 +460,10 @@ Public Class FrmRename
             If Not chkZeroStart.Checked Then
                 MaxSerialNo = MaxSerialNo + 1
             End If
-            Dim smaxc As Integer = Math.Floor(Math.Log10(Math.Max(MaxSerialNo, 1))) + 1
+            Dim NeededCustomDigits As Integer = Math.Floor(Math.Log10(Math.Max(MaxSerialNo, 1))) + 1
 
-            If smaxc > len_c Then
-                Len = smaxc
+            If NeededCustomDigits > len_c Then
+                Len = NeededCustomDigits
                 NumberAsked = False
             Else
                 Len = numUserFixLength.Value
