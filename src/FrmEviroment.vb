@@ -63,15 +63,15 @@ Public Class FrmEviroment
             ' Takes the drive root of the Windows folder, so "C:\Windows" gives "C:\" and the
             ' default folder is "C:\ZALVERO_Moved_File". Under Mono on Linux the Windows folder is
             ' empty and the root is "/".
-            Dim S As String = Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows) & "\")
+            Dim DriveRoot As String = Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows) & "\")
             ' Setting the unreadable-file path fires its TextChanged, which copies it to the other
             ' four while chkUseEqualFolder is checked. The other four are still set explicitly
             ' here.
-            txtNotRead_Path.Text = S & "ZALVERO_Moved_File"
-            txtOtherFile_Path.Text = S & "ZALVERO_Moved_File"
-            txtSmallFile_Path.Text = S & "ZALVERO_Moved_File"
-            txtDeleteFile_Path.Text = S & "ZALVERO_Moved_File"
-            txtDuplicate_Path.Text = S & "ZALVERO_Moved_File"
+            txtNotRead_Path.Text = DriveRoot & "ZALVERO_Moved_File"
+            txtOtherFile_Path.Text = DriveRoot & "ZALVERO_Moved_File"
+            txtSmallFile_Path.Text = DriveRoot & "ZALVERO_Moved_File"
+            txtDeleteFile_Path.Text = DriveRoot & "ZALVERO_Moved_File"
+            txtDuplicate_Path.Text = DriveRoot & "ZALVERO_Moved_File"
 
             ' During the first run every close button stays disabled until both required tabs are
             ' saved. ControlBox is off, so the title bar gives no other way to close.
