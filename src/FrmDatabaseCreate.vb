@@ -74,7 +74,7 @@ Public Class FrmDatabaseCreate
         MessageBox.Show("データベースの作成が終わっていません。" & vbCrLf &
                         "プログラムを終了します。", "ZALVERO プログラム終了", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         ' ログ出力
-        fMain.cCommon.LogWrite("データベースの未作成でプログラム終了", 0)
+        fMain.cCommon.LogWrite("データベースの未作成でプログラム終了", CEnum.LogLvl.Outline)
         End
     End Sub
 
@@ -88,7 +88,7 @@ Public Class FrmDatabaseCreate
 
         Dim rtnCD As Boolean = False                                ' リターンコード
 
-        ' 5.2 【データベースの作成】処理
+        ' 【データベースの作成】処理
 
         ' チェック
         If DataCheck() = False Then
@@ -195,10 +195,10 @@ TestPoint:
         MakeIni()
 
         ' ログ出力
-        fMain.cCommon.LogWrite("設定ファイルを作成", 0)
+        fMain.cCommon.LogWrite("設定ファイルを作成", CEnum.LogLvl.Outline)
 
         ' メッセージ出力
-        fMain.PlaySound(4)
+        fMain.PlaySound(CEnum.SoundEffect.Ready)
         MessageBox.Show("データベースの作成が完了しました。" + vbCrLf + vbCrLf +
                         "次は必須設定です。", "ZALVERO データベースの作成", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
@@ -244,7 +244,7 @@ TestPoint:
         ' All fields are checked before returning, so every bad field shows its marker at the same
         ' time.
         If hasError = True Then
-            fMain.PlaySound(1)
+            fMain.PlaySound(CEnum.SoundEffect.Cation)
             Return False
         Else
             ' Only the server, password, port and keep-alive markers are cleared here.

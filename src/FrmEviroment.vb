@@ -47,7 +47,7 @@ Public Class FrmEviroment
         fromRefarence = f
         ' An empty slot 0, the small-image sizes, is taken as the first run. That run forces the
         ' system and delete tabs to be saved before the dialog can be closed.
-        If fMain.cMoveFolder.MoveFolderName(0) = "" Then
+        If fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.SmallPara) = "" Then
             InitialFlag = True
         Else
             InitialFlag = False
@@ -58,20 +58,20 @@ Public Class FrmEviroment
 
     Private Sub FrmEviroment_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Show()
-        fMain.cCommon.LogWrite("FrmEviromentが開いた", 0)
+        fMain.cCommon.LogWrite("FrmEviromentが開いた", CEnum.LogLvl.Outline)
         If InitialFlag Then
             ' Takes the drive root of the Windows folder, so "C:\Windows" gives "C:\" and the
             ' default folder is "C:\ZALVERO_Moved_File". Under Mono on Linux the Windows folder is
             ' empty and the root is "/".
-            Dim S As String = Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows) & "\")
+            Dim DriveRoot As String = Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows) & "\")
             ' Setting the unreadable-file path fires its TextChanged, which copies it to the other
             ' four while chkUseEqualFolder is checked. The other four are still set explicitly
             ' here.
-            txtNotRead_Path.Text = S & "ZALVERO_Moved_File"
-            txtOtherFile_Path.Text = S & "ZALVERO_Moved_File"
-            txtSmallFile_Path.Text = S & "ZALVERO_Moved_File"
-            txtDeleteFile_Path.Text = S & "ZALVERO_Moved_File"
-            txtDuplicate_Path.Text = S & "ZALVERO_Moved_File"
+            txtNotRead_Path.Text = DriveRoot & "ZALVERO_Moved_File"
+            txtOtherFile_Path.Text = DriveRoot & "ZALVERO_Moved_File"
+            txtSmallFile_Path.Text = DriveRoot & "ZALVERO_Moved_File"
+            txtDeleteFile_Path.Text = DriveRoot & "ZALVERO_Moved_File"
+            txtDuplicate_Path.Text = DriveRoot & "ZALVERO_Moved_File"
 
             ' During the first run every close button stays disabled until both required tabs are
             ' saved. ControlBox is off, so the title bar gives no other way to close.
@@ -101,7 +101,7 @@ Public Class FrmEviroment
             ' MaxMemory is in bytes. Whole GB over 1024 MB are shown in GB, for example 2147483648
             ' bytes gives 2048 MB and shows "2" GB. Exactly 1024 MB stays in MB, and so does 1536 MB,
             ' since the box takes whole numbers only.
-            Mb = CInt(fMain.cSysConfig.MaxMemory / (1024 * 1024))
+            Mb = CInt(fMain.cSysConfig.MaxMemory / FrmMain.MB)
             If Mb > 1024 AndAlso Mb Mod 1024 = 0 Then
                 txtMaxUseMemory.Text = (Mb / 1024).ToString
                 cmbAuxUnit.SelectedIndex = cmbAuxUnit.FindStringExact("GB")
@@ -127,35 +127,35 @@ Public Class FrmEviroment
             ' of the cases does not matter.
             For i As Integer = 0 To 6
                 Select Case i
-                    Case 0 'SmallImageSize
-                        Dim strBuf As String() = fMain.cMoveFolder.MoveFolderName(0).Split(CChar(","))
+                    Case CEnum.MoveKind.SmallPara 'SmallImageSize
+                        Dim strBuf As String() = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.SmallPara).Split(CChar(","))
                         txtSmallImageWidth.Text = strBuf(0).ToString
                         txtSmallImageHeight.Text = strBuf(1).ToString
                         ' The size is stored in bytes and shown in KB, so 25600 shows as 25. A
                         ' size that is not a multiple of 1024 shows a fraction.
-                        txtSmallImage_FileSize.Text = (CInt(strBuf(2)) / 1024).ToString
-                    Case 1
-                        chkOtherFile_Move.Checked = fMain.cMoveFolder.InUse(1)
-                        txtOtherFile_Path.Text = fMain.cMoveFolder.MoveFolderName(1)
-                    Case 3
-                        chkNotReadFile_Move.Checked = fMain.cMoveFolder.InUse(3)
-                        txtNotRead_Path.Text = fMain.cMoveFolder.MoveFolderName(3)
-                    Case 4
-                        txtDeleteFile_Path.Text = fMain.cMoveFolder.MoveFolderName(4)
-                    Case 2
-                        chkSmallFile.Checked = fMain.cMoveFolder.InUse(2)
-                        txtSmallFile_Path.Text = fMain.cMoveFolder.MoveFolderName(2)
-                    Case 5
-                        txtDuplicate_Path.Text = fMain.cMoveFolder.MoveFolderName(5)
-                    Case 6
+                        txtSmallImage_FileSize.Text = (CInt(strBuf(2)) / FrmMain.KB).ToString
+                    Case CEnum.MoveKind.NotImage
+                        chkOtherFile_Move.Checked = fMain.cMoveFolder.InUse(CEnum.MoveKind.NotImage)
+                        txtOtherFile_Path.Text = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.NotImage)
+                    Case CEnum.MoveKind.NotRead
+                        chkNotReadFile_Move.Checked = fMain.cMoveFolder.InUse(CEnum.MoveKind.NotRead)
+                        txtNotRead_Path.Text = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.NotRead)
+                    Case CEnum.MoveKind.TrashBox
+                        txtDeleteFile_Path.Text = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.TrashBox)
+                    Case CEnum.MoveKind.Small
+                        chkSmallFile.Checked = fMain.cMoveFolder.InUse(CEnum.MoveKind.Small)
+                        txtSmallFile_Path.Text = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.Small)
+                    Case CEnum.MoveKind.Duplex
+                        txtDuplicate_Path.Text = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.Duplex)
+                    Case CEnum.MoveKind.ExterPGM
                         ' "|NONE|" or an empty slot means no external program is set.
-                        If fMain.cMoveFolder.MoveFolderName(6) = "|NONE|" Or fMain.cMoveFolder.MoveFolderName(6) = "" Then
+                        If fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.ExterPGM) = "|NONE|" Or fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.ExterPGM) = "" Then
                             txtExternalProgramName.Text = ""
                             txtExternalProgramPath.Text = ""
                         Else
                             ' The name must not contain "|", or the path would be read from the
                             ' wrong part.
-                            Dim strBuf As String() = fMain.cMoveFolder.MoveFolderName(6).Split(CChar("|"))
+                            Dim strBuf As String() = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.ExterPGM).Split(CChar("|"))
                             txtExternalProgramName.Text = strBuf(0)
                             txtExternalProgramPath.Text = strBuf(1)
                         End If
@@ -164,7 +164,7 @@ Public Class FrmEviroment
 
             ' Method 1 is registration order and any other value is random. Clearing the sequence
             ' radio leaves the random one checked.
-            If fMain.cSSConfig.SingleDisplayMethod = 1 Then
+            If fMain.cSSConfig.SingleDisplayMethod = CEnum.DisplayMethod.Seqence Then
                 radDirectorySequence.Checked = True
             Else
                 radDirectorySequence.Checked = False
@@ -179,7 +179,7 @@ Public Class FrmEviroment
                 chkUseMultiMonitorSingle.Visible = False
                 chkDifferentImageSingle.Visible = False
             End If
-            If fMain.cSSConfig.AllDisplayMethod = 1 Then
+            If fMain.cSSConfig.AllDisplayMethod = CEnum.DisplayMethod.Seqence Then
                 radAllFilesSequence.Checked = True
                 chkNextImage.Enabled = True
             Else
@@ -263,26 +263,26 @@ Public Class FrmEviroment
         End If
         lngUseMemory = CULng(Val(txtMaxUseMemory.Text))
         If cmbAuxUnit.Text = "MB" Then
-            lngUseMemory = lngUseMemory * CULng(1024 * 1024)
+            lngUseMemory = lngUseMemory * FrmMain.MB
         Else
-            lngUseMemory = lngUseMemory * CULng(1024 * 1024 * 1024)
+            lngUseMemory = lngUseMemory * FrmMain.GB
         End If
 
         ' A zero size means automatic, so the minimum, installed-memory and free-memory limits
         ' apply only to non-zero input.
         If lngUseMemory <> 0 Then
             If lngUseMemory < MinUseMemory Then
-                EProv.SetError(cmbAuxUnit, (MinUseMemory / (1024 * 1024)).ToString & "MBは必要")
+                EProv.SetError(cmbAuxUnit, (MinUseMemory / FrmMain.MB).ToString & "MBは必要")
                 CheckSystem = False
             End If
             Dim lngPhysical As ULong
             lngPhysical = My.Computer.Info.TotalPhysicalMemory
-            If CULng(lngUseMemory) > lngPhysical Then
+            If lngUseMemory > lngPhysical Then
                 EProv.SetError(cmbAuxUnit, "搭載メモリ量を超過")
                 CheckSystem = False
             End If
             Dim lngAvailable As ULong = My.Computer.Info.AvailablePhysicalMemory
-            If CULng(lngUseMemory) > lngAvailable Then
+            If lngUseMemory > lngAvailable Then
                 EProv.SetError(cmbAuxUnit, "現在の空きメモリ量を超過")
                 CheckSystem = False
             End If
@@ -437,12 +437,12 @@ Public Class FrmEviroment
         End If
 
         '値設定/更新
-        fMain.cMoveFolder._Set(0, True, txtSmallImageWidth.Text & "," & txtSmallImageHeight.Text & "," & (CInt(txtSmallImage_FileSize.Text) * 1024).ToString)
-        fMain.cMoveFolder._Set(1, chkOtherFile_Move.Checked, txtOtherFile_Path.Text)
-        fMain.cMoveFolder._Set(2, chkSmallFile.Checked, txtSmallFile_Path.Text)
-        fMain.cMoveFolder._Set(3, chkNotReadFile_Move.Checked, txtNotRead_Path.Text)
-        fMain.cMoveFolder._Set(4, True, txtDeleteFile_Path.Text)
-        fMain.cMoveFolder._Set(5, True, txtDuplicate_Path.Text)
+        fMain.cMoveFolder._Set(CEnum.MoveKind.SmallPara, True, txtSmallImageWidth.Text & "," & txtSmallImageHeight.Text & "," & (CInt(txtSmallImage_FileSize.Text) * FrmMain.KB).ToString)
+        fMain.cMoveFolder._Set(CEnum.MoveKind.NotImage, chkOtherFile_Move.Checked, txtOtherFile_Path.Text)
+        fMain.cMoveFolder._Set(CEnum.MoveKind.Small, chkSmallFile.Checked, txtSmallFile_Path.Text)
+        fMain.cMoveFolder._Set(CEnum.MoveKind.NotRead, chkNotReadFile_Move.Checked, txtNotRead_Path.Text)
+        fMain.cMoveFolder._Set(CEnum.MoveKind.TrashBox, True, txtDeleteFile_Path.Text)
+        fMain.cMoveFolder._Set(CEnum.MoveKind.Duplex, True, txtDuplicate_Path.Text)
 
         'フォルダー作成
         Dim strErr As String = ""
@@ -454,35 +454,35 @@ Public Class FrmEviroment
             MessageBox.Show("画像以外ファイルの移動先フォルダの作成失敗" & vbCrLf & strErr, "フォルダの作成", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
-        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", 0)
+        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", CEnum.LogLvl.Outline)
         strfolder = txtSmallFile_Path.Text & fMain.cGolbalContant.DeleteSubFolderName("small")
         If Not fMain.cDirectoryIO.CreateDirectory(strfolder, strErr) Then
             MessageBox.Show("小さいファイルの移動先フォルダの作成失敗" & vbCrLf & strErr, "フォルダの作成", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
-        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", 0)
+        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", CEnum.LogLvl.Outline)
         strfolder = txtNotRead_Path.Text & fMain.cGolbalContant.DeleteSubFolderName("notread")
         If Not fMain.cDirectoryIO.CreateDirectory(strfolder, strErr) Then
             MessageBox.Show("読み込めないファイルの移動先フォルダの作成失敗" & vbCrLf & strErr, "フォルダの作成", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
-        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", 0)
+        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", CEnum.LogLvl.Outline)
         strfolder = txtDeleteFile_Path.Text & fMain.cGolbalContant.DeleteSubFolderName("trashbox")
         If Not fMain.cDirectoryIO.CreateDirectory(strfolder, strErr) Then
             MessageBox.Show("手動削除ファイルの移動先フォルダの作成失敗" & vbCrLf & strErr, "フォルダの作成", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
-        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", 0)
+        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", CEnum.LogLvl.Outline)
         strfolder = txtDuplicate_Path.Text & fMain.cGolbalContant.DeleteSubFolderName("duplex")
         If Not fMain.cDirectoryIO.CreateDirectory(strfolder, strErr) Then
             MessageBox.Show("重複画像ファイルの移動先フォルダの作成失敗" & vbCrLf & strErr, "フォルダの作成", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
-        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", 0)
+        fMain.cCommon.LogWrite("フォルダ " & strfolder & " を作成", CEnum.LogLvl.Outline)
 
         ' This is reached only after all five folders exist.
         fMain.cDB.SetMoveFolder()
-        fMain.cCommon.LogWrite("SystemConfigを更新", 0)
+        fMain.cCommon.LogWrite("SystemConfigを更新", CEnum.LogLvl.Outline)
 
         MessageBox.Show("保存しました。", "システム", MessageBoxButtons.OK, MessageBoxIcon.Information)
         NeedInput(1) = True
@@ -587,18 +587,18 @@ Public Class FrmEviroment
         ' 1 is registration order and 2 is random. Intervals come from NumericUpDowns limited to
         ' 3–3600 seconds.
         If radDirectorySequence.Checked Then
-            fMain.cSSConfig.SingleDisplayMethod = 1
+            fMain.cSSConfig.SingleDisplayMethod = CEnum.DisplayMethod.Seqence
         Else
-            fMain.cSSConfig.SingleDisplayMethod = 2
+            fMain.cSSConfig.SingleDisplayMethod = CEnum.DisplayMethod.Random
         End If
         fMain.cSSConfig.SingleDisplayInterval = CInt(numDirectoryDisplayInterval.Value)
         fMain.cSSConfig.SingleMultiMonitor = chkUseMultiMonitorSingle.Checked
         fMain.cSSConfig.SingleDifferentImage = chkDifferentImageSingle.Checked
 
         If radAllFilesSequence.Checked Then
-            fMain.cSSConfig.AllDisplayMethod = 1
+            fMain.cSSConfig.AllDisplayMethod = CEnum.DisplayMethod.Seqence
         Else
-            fMain.cSSConfig.AllDisplayMethod = 2
+            fMain.cSSConfig.AllDisplayMethod = CEnum.DisplayMethod.Random
         End If
         fMain.cSSConfig.FollowedNextImage = chkNextImage.Checked
         fMain.cSSConfig.AllDisplayInterval = CInt(numAllFilesDisplayInterval.Value)
@@ -658,9 +658,9 @@ Public Class FrmEviroment
             Else
                 strBuf = txtExternalProgramName.Text & "|" & txtExternalProgramPath.Text
             End If
-            fMain.cMoveFolder._Set(6, True, strBuf)
+            fMain.cMoveFolder._Set(CEnum.MoveKind.ExterPGM, True, strBuf)
             fMain.cDB.SetMoveFolder()
-            fMain.cCommon.LogWrite("SystemConfigを更新", 0)
+            fMain.cCommon.LogWrite("SystemConfigを更新", CEnum.LogLvl.Outline)
 
             MessageBox.Show("保存しました。", "システム", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
@@ -672,7 +672,7 @@ Public Class FrmEviroment
     ''' One handler serves the close button on every tab.
     ''' </summary>
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnSystemCancel.Click, btnDelete_Cancel.Click, btnSlidshow_Cancel.Click, btnExternalProgramCancel.Click
-        fMain.cCommon.LogWrite("FrmEviromentが閉じた", 0)
+        fMain.cCommon.LogWrite("FrmEviromentが閉じた", CEnum.LogLvl.Outline)
         Close()
     End Sub
 

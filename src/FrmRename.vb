@@ -159,7 +159,7 @@ Public Class FrmRename
                                 "ファイル名の連番化",
                                 MessageBoxButtons.OK,
                                 MessageBoxIcon.Error)
-                fMain.cCommon.LogWrite("ファイル名の変更に失敗" & ex.ToString, 0)
+                fMain.cCommon.LogWrite("ファイル名の変更に失敗" & ex.ToString, CEnum.LogLvl.Outline)
                 ' 仮の名前にした分を元の名前に戻す
                 For Back = ThumbnailCount - 1 To 0 Step -1
                     File.Move(fMain.cCommon.PathForming(fMain.CurrentPath) & FileList(Back).IntermediateFileName, fMain.cCommon.PathForming(fMain.CurrentPath) & FileList(Back).CurrentFileName)
@@ -192,7 +192,7 @@ Public Class FrmRename
                                     "ファイル名の連番化",
                                     MessageBoxButtons.OK,
                                     MessageBoxIcon.Error)
-                    fMain.cCommon.LogWrite("ファイル名の変更に失敗" & ex.ToString, 0)
+                    fMain.cCommon.LogWrite("ファイル名の変更に失敗" & ex.ToString, CEnum.LogLvl.Outline)
 
                     btnEnd.Enabled = True
                     Exit Sub
@@ -215,8 +215,7 @@ Public Class FrmRename
         lblMessage.Text = "データベース更新中"
         ' The database is updated only if at least one file was actually renamed.
         If NameChanged Then
-            Dim Ret As Boolean = fMain.cDB.ChangeNameByImage(fMain.CurrentPathNumber)
-            If Not Ret Then
+            If Not fMain.cDB.ChangeNameByImage(fMain.CurrentPathNumber) Then
                 MessageBox.Show("ファイル名の変更に失敗しました。",
                                 "ファイル名連番付与",
                                 MessageBoxButtons.OK,
@@ -254,18 +253,18 @@ Public Class FrmRename
             Exit Sub
         End If
 
-        Dim FNo As Integer = 0
-        If Not NumberAsked(FNo) Then
-            MessageBox.Show("桁数が足りません。" & vbCrLf & vbCrLf & "最低" & FNo.ToString & "桁必要です。",
+        Dim FileDigits As Integer = 0
+        If Not NumberAsked(FileDigits) Then
+            MessageBox.Show("桁数が足りません。" & vbCrLf & vbCrLf & "最低" & FileDigits.ToString & "桁必要です。",
                             "警告",
                             MessageBoxButtons.OK,
                             MessageBoxIcon.Warning)
             Exit Sub
         End If
 
-        Dim Conectlen As String = ConvertConnect()
-        Dim TempFileNameLength As Integer = txtHeader.Text.Length + Conectlen.Length
-        TempFileNameLength = TempFileNameLength + FNo + MaxExtentionLength
+        Dim Connect As String = ConvertConnect()
+        Dim TempFileNameLength As Integer = txtHeader.Text.Length + Connect.Length
+        TempFileNameLength = TempFileNameLength + FileDigits + MaxExtentionLength
 
         ' 260 is the Windows full-path limit and 255 the limit for one file name. The name length
         ' combines the prefix, separator, digits and longest extension.
@@ -324,7 +323,7 @@ Public Class FrmRename
 
     End Sub
 
-    Private Sub FileListDisplay(ByVal Flag As Boolean)
+    Private Sub FileListDisplay(ByVal ShowNewNames As Boolean)
         Dim NewName As String
 
 
@@ -354,7 +353,7 @@ Public Class FrmRename
             LstViewItem.Text = TmpThumbnailRecord.FileName
             ' Without a preview FileList stays empty and only current names are shown. Execution
             ' therefore depends on a preview having filled FileList.
-            If Flag Then
+            If ShowNewNames Then
                 NewName = MakeNewFileName(Count)
                 If NewName = "" Then
                     Exit Sub
@@ -429,24 +428,24 @@ Public Class FrmRename
 
 
     Private Function NumberAsked(ByRef Len As Integer) As Boolean
-        Dim smax As Integer
+        Dim NeededDigits As Integer
 
         If chkZeroStart.Checked Then
             ' Digits needed for the largest sequence number. With 100 files starting at 0 the
             ' largest is 99, so Log10 gives 1.99, floored to 1, plus 1 is 2. Starting at 1 the
             ' largest is 100, which needs 3 digits. Math.Max keeps Log10 from getting 0 or a
             ' negative value when the list is empty.
-            smax = Math.Floor(Math.Log10(Math.Max(fMain.cThbnail.ThumbnailList.Count - 1, 1))) + 1
+            NeededDigits = Math.Floor(Math.Log10(Math.Max(fMain.cThbnail.ThumbnailList.Count - 1, 1))) + 1
         Else
-            smax = Math.Floor(Math.Log10(Math.Max(fMain.cThbnail.ThumbnailList.Count, 1))) + 1
+            NeededDigits = Math.Floor(Math.Log10(Math.Max(fMain.cThbnail.ThumbnailList.Count, 1))) + 1
         End If
 
         If radAutoNumber.Checked Then
-            Len = smax
+            Len = NeededDigits
             NumberAsked = True
         ElseIf radFixLength.Checked Then
-            If numFixLength.Value < smax Then
-                Len = smax
+            If numFixLength.Value < NeededDigits Then
+                Len = NeededDigits
                 NumberAsked = False
             Else
                 Len = numFixLength.Value
@@ -461,10 +460,10 @@ Public Class FrmRename
             If Not chkZeroStart.Checked Then
                 MaxSerialNo = MaxSerialNo + 1
             End If
-            Dim smaxc As Integer = Math.Floor(Math.Log10(Math.Max(MaxSerialNo, 1))) + 1
+            Dim NeededCustomDigits As Integer = Math.Floor(Math.Log10(Math.Max(MaxSerialNo, 1))) + 1
 
-            If smaxc > len_c Then
-                Len = smaxc
+            If NeededCustomDigits > len_c Then
+                Len = NeededCustomDigits
                 NumberAsked = False
             Else
                 Len = numUserFixLength.Value
