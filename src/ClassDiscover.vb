@@ -286,7 +286,7 @@ Public Class ClassDiscover
                                 End If
                             Next
                             fMain.TotalImageFileAddDelete = -DelFileList.Count
-                            fMain.cCommon.LogWrite("実ファイル削除により、データベースから" & DelFileList.Count.ToString("#,##0") & "を削除", 0)
+                            fMain.cCommon.LogWrite("実ファイル削除により、データベースから" & DelFileList.Count.ToString("#,##0") & "を削除", CEnum.LogLvl.Outline)
                         End If
                         If Not IsNothing(IfileList) Then
                             For Each obj As AddFileList In AddMoveFileList
@@ -534,13 +534,13 @@ Public Class ClassDiscover
             Dim retv As Integer
             retv = fMain.cDB.ImageDeleteByFullPath(FullPath)
             If retv = 0 Then
-                fMain.cCommon.LogWrite(FullPath & "の削除に失敗", 0)
+                fMain.cCommon.LogWrite(FullPath & "の削除に失敗", CEnum.LogLvl.Outline)
             Else
                 fMain.TotalImageFileAddDelete = -retv
-                fMain.cCommon.LogWrite(FullPath & "を削除", 0)
+                fMain.cCommon.LogWrite(FullPath & "を削除", CEnum.LogLvl.Outline)
             End If
         Else
-            fMain.cCommon.LogWrite(FullPath & "の削除に失敗", 0)
+            fMain.cCommon.LogWrite(FullPath & "の削除に失敗", CEnum.LogLvl.Outline)
 
         End If
         Threading.Monitor.Exit(syncObject5)
@@ -655,7 +655,7 @@ Public Class ClassDiscover
         Else
             fMain.cThbnail.EraseImage(True)
             fMain.MessageDisplay("", False)
-            fMain.cCommon.LogWrite(statRtn.Replace("|", ""), 0)
+            fMain.cCommon.LogWrite(statRtn.Replace("|", ""), CEnum.LogLvl.Outline)
             If FourceCancel = False Then
                 ' 0 shows the statistics, 2 exits the program, and 3 starts a forced shutdown in
                 ' 120 seconds and closes the form. Other values do nothing here.
@@ -671,7 +671,7 @@ Public Class ClassDiscover
 
                     Case 2
                         isRun = False
-                        fMain.cCommon.LogWrite("指定によりプログラムを停止します", 0)
+                        fMain.cCommon.LogWrite("指定によりプログラムを停止します", CEnum.LogLvl.Outline)
                         Application.Exit()
                     Case 3
                         Dim hsutdownHandle As New ProcessStartInfo
@@ -680,12 +680,12 @@ Public Class ClassDiscover
                         hsutdownHandle.UseShellExecute = False
                         hsutdownHandle.CreateNoWindow = True
                         Dim p As Process = Process.Start(hsutdownHandle)
-                        fMain.cCommon.LogWrite("指定によりコンピュータを停止します", 0)
+                        fMain.cCommon.LogWrite("指定によりコンピュータを停止します", CEnum.LogLvl.Outline)
                         isRun = False
                         fMain.Close()
                 End Select
             Else
-                fMain.cCommon.LogWrite("OS停止より画像取込みをキャンセルしました", 0)
+                fMain.cCommon.LogWrite("OS停止より画像取込みをキャンセルしました", CEnum.LogLvl.Outline)
             End If
         End If
         ' Each pair of order names shares one comparer.

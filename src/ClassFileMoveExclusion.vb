@@ -23,11 +23,11 @@ Public Class ClassFileMoveExclusion
     Public Exclusion As New List(Of CandidatesRecord)
     Public Sub Load()
         fMain.cDB.GetFilleMoveExclusion()
-        fMain.cCommon.LogWrite("file_move_exclusion_listテーブルからデータを取得", 2)
+        fMain.cCommon.LogWrite("file_move_exclusion_listテーブルからデータを取得", CEnum.LogLvl.Detail)
     End Sub
     Public Sub Save()
         fMain.cDB.RewriteFilleMoveExclusion()
-        fMain.cCommon.LogWrite("file_move_exclusion_listテーブルにデータを登録", 2)
+        fMain.cCommon.LogWrite("file_move_exclusion_listテーブルにデータを登録", CEnum.LogLvl.Detail)
 
     End Sub
 

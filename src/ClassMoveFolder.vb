@@ -144,12 +144,12 @@ Public Class ClassMoveFolder
 
   Public Sub Load()
     fMain.cDB.GetMoveFolder()
-    fMain.cCommon.LogWrite("MoveFolderテーブルからデータを取得", 2)
+    fMain.cCommon.LogWrite("MoveFolderテーブルからデータを取得", CEnum.LogLvl.Detail)
   End Sub
 
   Public Sub Save()
     fMain.cDB.SetMoveFolder()
-    fMain.cCommon.LogWrite("MoveFolderテーブルのデータを更新", 2)
+    fMain.cCommon.LogWrite("MoveFolderテーブルのデータを更新", CEnum.LogLvl.Detail)
   End Sub
 
 End Class
