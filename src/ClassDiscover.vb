@@ -923,9 +923,9 @@ Public Class ClassDiscover
                                 ' second, then completes the add and display queues, so all tasks
                                 ' wind down.
                                 CancelAction = True         '強制キャンセル
-                                fMain.PlaySound(5)
+                                fMain.PlaySound(CEnum.SoundEffect.Warning)
                                 fMain.MessageDisplay("ライセンスで許諾された最大ファイル数に到達しています。これ以上、画像ファイルを登録できません。", True)
-                                fMain.PlaySound(5)
+                                fMain.PlaySound(CEnum.SoundEffect.Warning)
                                 SyncLock syncObject2
                                     ImageGetTaskCompelte(TaskNo) = True
 
