@@ -361,16 +361,16 @@ Public Class ClassDiscover
             ' With move folder 1 in use, an image that fails validation is moved unless
             ' InvalidFile comes back True. Files smaller than SmallFileSize go to folder 2. The
             ' rest are listed only if valid.
-            If fMain.cMoveFolder.InUse(1) AndAlso
+            If fMain.cMoveFolder.InUse(CEnum.MoveKind.NotImage) AndAlso
                         ValidImage = False Then
                 If Not InvalidFile Then
-                    FileDelete(1, FileItem.FullName)
+                    FileDelete(CEnum.MoveKind.NotImage, FileItem.FullName)
                 End If
 
 
-            ElseIf fMain.cMoveFolder.InUse(2) AndAlso
+            ElseIf fMain.cMoveFolder.InUse(CEnum.MoveKind.Small) AndAlso
                         FileItem.Length < fMain.cMoveFolder.SmallFileSize Then
-                FileDelete(2, FileItem.FullName)
+                FileDelete(CEnum.MoveKind.Small, FileItem.FullName)
             Else
                 '画像ファイルや不正画像ファイルでない場合
                 If ValidImage Then
@@ -828,7 +828,7 @@ Public Class ClassDiscover
                 Dim FilePath As String = ""
                 Dim fitem As AddFileList
                 Dim bname As String
-                bname = fMain.cMoveFolder.MoveFolderName(0)
+                bname = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.SmallPara)
                 Dim sb() As String
                 sb = bname.Split(",")
                 ' MoveFolderName(0) must hold at least three comma-separated numbers. The first
@@ -888,22 +888,22 @@ Public Class ClassDiscover
                     FilePath = fitem.FileName
                     bm = fMain.cFileOpe.GetImage(FilePath)      'ファイルパスからイメージを取得する
                     '読み込めそうなURLファイル を取得できない場合の処理
-                    If fMain.cMoveFolder.InUse(3) = True _
+                    If fMain.cMoveFolder.InUse(CEnum.MoveKind.NotRead) = True _
                             AndAlso bm Is Nothing Then
-                        FileDelete(3, FilePath)
+                        FileDelete(CEnum.MoveKind.NotRead, FilePath)
                     ElseIf bm IsNot Nothing Then
                         ' With move folder 2 in use, an image under 16 pixels on a side is moved
                         ' when its area is below CollectSize. It is also moved when a minimum file
                         ' size is set and the file is smaller than that. Otherwise it is neither
                         ' moved nor imported.
-                        If fMain.cMoveFolder.InUse(2) AndAlso
+                        If fMain.cMoveFolder.InUse(CEnum.MoveKind.Small) AndAlso
                             (bm.Height < 16 OrElse bm.Width < 16) Then     '設定域を超えて縦もしくは横が16以下ならば
                             '画像平均が最小収集画像平均以上(面積が大きい場合)
                             '(最小収集面積と面積画像同じakpn画像が全く出ないのも扱いにくいため)
                             If bm.Height * bm.Width < CollectSize Then
-                                FileDelete(2, FilePath)         'そうでない場合、移動対象とする
+                                FileDelete(CEnum.MoveKind.Small, FilePath)         'そうでない場合、移動対象とする
                             ElseIf CollectFileSize > 0 AndAlso fitem.FileSize < CollectFileSize Then 'ファイルサイズしちが設定されており
-                                FileDelete(2, FilePath)                                             'ファイルサイズと最小収集ファイルサイズが
+                                FileDelete(CEnum.MoveKind.Small, FilePath)                                             'ファイルサイズと最小収集ファイルサイズが
                                 '-1または設定サイズより小さい場合、削除対象とする
                                 '収まる方の画像であっても小さすぎるファイルだと対象としない
                             End If
@@ -1024,9 +1024,9 @@ Public Class ClassDiscover
                                     End If
                                 Else
                                     '計算負荷のかかる処理側で画像後処理がセーフ
-                                    If fMain.cMoveFolder.InUse(3) Then
+                                    If fMain.cMoveFolder.InUse(CEnum.MoveKind.NotRead) Then
                                         NotReadFlag = True
-                                        fMain.cFileOpe.FileDelete(3, FilePath)
+                                        fMain.cFileOpe.FileDelete(CEnum.MoveKind.NotRead, FilePath)
                                     End If
                                 End If
                             End If

@@ -23,8 +23,8 @@ Public Class ClassMoveFolder
     Get
       ' Returns Nothing while this kind is switched off, so callers must check for Nothing before
       ' moving files.
-      If InUse(3) = True Then
-        Return MoveFolderName(3) & fMain.cGolbalContant.DeleteSubFolderName("notread")
+      If InUse(CEnum.MoveKind.NotRead) = True Then
+        Return MoveFolderName(CEnum.MoveKind.NotRead) & fMain.cGolbalContant.DeleteSubFolderName("notread")
       Else
         Return Nothing
       End If
@@ -33,8 +33,8 @@ Public Class ClassMoveFolder
 
   Public ReadOnly Property NotImageFolder As String
     Get
-      If InUse(1) = True Then
-        Return MoveFolderName(1) & fMain.cGolbalContant.DeleteSubFolderName("notimage")
+      If InUse(CEnum.MoveKind.NotImage) = True Then
+        Return MoveFolderName(CEnum.MoveKind.NotImage) & fMain.cGolbalContant.DeleteSubFolderName("notimage")
       Else
         Return Nothing
       End If
@@ -43,8 +43,8 @@ Public Class ClassMoveFolder
 
   Public ReadOnly Property SmallFileFolder As String
     Get
-      If InUse(2) = True Then
-        Return MoveFolderName(2) & fMain.cGolbalContant.DeleteSubFolderName("small")
+      If InUse(CEnum.MoveKind.Small) = True Then
+        Return MoveFolderName(CEnum.MoveKind.Small) & fMain.cGolbalContant.DeleteSubFolderName("small")
       Else
         Return Nothing
       End If
@@ -53,10 +53,10 @@ Public Class ClassMoveFolder
 
   Public ReadOnly Property SmallFileSize As Integer
     Get
-      If InUse(2) = True Then
+      If InUse(CEnum.MoveKind.Small) = True Then
         ' Slot 0 holds comma-separated numbers; with "100,80,2048" this returns 2048. Fewer than
         ' three fields makes the indexing throw.
-        Dim s() As String = MoveFolderName(0).Split(",")
+        Dim s() As String = MoveFolderName(CEnum.MoveKind.SmallPara).Split(",")
         Return s(2)
       Else
         Return 0
@@ -68,8 +68,8 @@ Public Class ClassMoveFolder
 
   Public ReadOnly Property SmallFilePixcelCount As Integer
     Get
-      If InUse(2) = True Then
-        Dim s() As String = MoveFolderName(0).Split(",")
+      If InUse(CEnum.MoveKind.Small) = True Then
+        Dim s() As String = MoveFolderName(CEnum.MoveKind.SmallPara).Split(",")
         ' With "100,80,2048" the limit is 100 * 80 = 8000 pixels.
         Return CInt(s(0)) * CInt(s(1))
       Else
@@ -81,19 +81,19 @@ Public Class ClassMoveFolder
   Public ReadOnly Property DeleteFileFolder As String
     Get
       ' Unlike the three folders above, this and the next two ignore InUse.
-      Return MoveFolderName(4) & fMain.cGolbalContant.DeleteSubFolderName("trashbox")
+      Return MoveFolderName(CEnum.MoveKind.TrashBox) & fMain.cGolbalContant.DeleteSubFolderName("trashbox")
     End Get
   End Property
 
   Public ReadOnly Property DuplexImageFolder As String
     Get
-      Return MoveFolderName(5) & fMain.cGolbalContant.DeleteSubFolderName("duplex")
+      Return MoveFolderName(CEnum.MoveKind.Duplex) & fMain.cGolbalContant.DeleteSubFolderName("duplex")
     End Get
   End Property
 
   Public ReadOnly Property ExternalProgramPath As String
     Get
-      Return MoveFolderName(6)
+      Return MoveFolderName(CEnum.MoveKind.ExterPGM)
     End Get
   End Property
 
