@@ -660,7 +660,7 @@ Public Class ClassDiscover
                 ' 0 shows the statistics, 2 exits the program, and 3 starts a forced shutdown in
                 ' 120 seconds and closes the form. Other values do nothing here.
                 Select Case fMain.DiscoverAfterDisposal
-                    Case 0
+                    Case CEnum.AfterDisposal.None
                         If NotReadFlag = False Then
                             MessageBox.Show(statRtn.Replace("|", vbCrLf), "画像読り込み統計",
                                             MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
@@ -669,11 +669,11 @@ Public Class ClassDiscover
                                             MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                         End If
 
-                    Case 2
+                    Case CEnum.AfterDisposal.ApplicationTerminate
                         isRun = False
                         fMain.cCommon.LogWrite("指定によりプログラムを停止します", CEnum.LogLvl.Outline)
                         Application.Exit()
-                    Case 3
+                    Case CEnum.AfterDisposal.Shutdown
                         Dim hsutdownHandle As New ProcessStartInfo
                         hsutdownHandle.FileName = "SHUTDOWN.EXE"
                         hsutdownHandle.Arguments = "/S /F /T 120"

@@ -50,11 +50,11 @@ Public Class FrmAfterDiscover
     ''' </summary>
     Private Sub btnSetting_Click(sender As Object, e As EventArgs) Handles btnSetting.Click
         If radNone.Checked Then
-            fMain.DiscoverAfterDisposal = 0
+            fMain.DiscoverAfterDisposal = CEnum.AfterDisposal.None
         ElseIf radApplTerminate.Checked Then
-            fMain.DiscoverAfterDisposal = 2
+            fMain.DiscoverAfterDisposal = CEnum.AfterDisposal.ApplicationTerminate
         ElseIf radShutdown.Checked Then
-            fMain.DiscoverAfterDisposal = 3
+            fMain.DiscoverAfterDisposal = CEnum.AfterDisposal.Shutdown
         End If
         CancelAction = False
         Me.Close()
