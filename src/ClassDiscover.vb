@@ -619,7 +619,7 @@ Public Class ClassDiscover
             statOutput = "画像の取り込み終了 |終了時刻:"
         End If
 
-        statOutput = statOutput & Now().ToString(fMain.DateFormat(0)) & " |"
+        statOutput = statOutput & Now().ToString(fMain.DateFormat(CEnum.DateTimeFormat.yyyyMMdd_HHmmss)) & " |"
         If fMain.stsSearchMode.Text = "Multi" Then
             fMain.menuSetting_Picture_Import_Range.PerformClick()
         End If
