@@ -692,19 +692,19 @@ Public Class ClassDiscover
         If fMain.cThbnail.ThumbnailList.Count > 0 Then
             fMain.menuDisplaySort.Enabled = True
             Select Case fMain.SortOrderKind
-                Case fMain.cThbnail.OrderName(0), fMain.cThbnail.OrderName(1)
+                Case fMain.cThbnail.OrderName(CEnum.OderNo.NameAsc), fMain.cThbnail.OrderName(CEnum.OderNo.NameDes)
                     fMain.cThbnail.ThumbnailList.Sort(AddressOf fMain.cSort.SortFileName)
-                Case fMain.cThbnail.OrderName(2), fMain.cThbnail.OrderName(3)
+                Case fMain.cThbnail.OrderName(CEnum.OderNo.HeightAsc), fMain.cThbnail.OrderName(CEnum.OderNo.HeightDes)
                     fMain.cThbnail.ThumbnailList.Sort(AddressOf fMain.cSort.SortImageHeight)
-                Case fMain.cThbnail.OrderName(4), fMain.cThbnail.OrderName(5)
+                Case fMain.cThbnail.OrderName(CEnum.OderNo.WidthAsc), fMain.cThbnail.OrderName(CEnum.OderNo.WidthDsc)
                     fMain.cThbnail.ThumbnailList.Sort(AddressOf fMain.cSort.SortImageWidth)
-                Case fMain.cThbnail.OrderName(6), fMain.cThbnail.OrderName(7)
+                Case fMain.cThbnail.OrderName(CEnum.OderNo.SizeAsc), fMain.cThbnail.OrderName(CEnum.OderNo.SizeDsc)
                     fMain.cThbnail.ThumbnailList.Sort(AddressOf fMain.cSort.SortFileSize)
-                Case fMain.cThbnail.OrderName(8), fMain.cThbnail.OrderName(9)
+                Case fMain.cThbnail.OrderName(CEnum.OderNo.CreateAsc), fMain.cThbnail.OrderName(CEnum.OderNo.CreateDsc)
                     fMain.cThbnail.ThumbnailList.Sort(AddressOf fMain.cSort.SortFileCreeate)
-                Case fMain.cThbnail.OrderName(10), fMain.cThbnail.OrderName(11)
+                Case fMain.cThbnail.OrderName(CEnum.OderNo.UpdateAsc), fMain.cThbnail.OrderName(CEnum.OderNo.UpdateDsc)
                     fMain.cThbnail.ThumbnailList.Sort(AddressOf fMain.cSort.SortFileUpdate)
-                Case fMain.cThbnail.OrderName(12), fMain.cThbnail.OrderName(13)
+                Case fMain.cThbnail.OrderName(CEnum.OderNo.SpecalAsc), fMain.cThbnail.OrderName(CEnum.OderNo.SpecalDsc)
                     fMain.cThbnail.ThumbnailList.Sort(AddressOf fMain.cSort.SortUserSpecial)
             End Select
 
