@@ -16,9 +16,9 @@ Public Class ClassDiscover
     End Property
     Private ReadOnly syncObject0 As New Object
     Private ReadOnly syncObject1 As New Object
-    Private ReadOnly syncObject2 As New Object
-    Private ReadOnly syncObject4 As New Object
-    Private ReadOnly syncObject5 As New Object
+    Private ReadOnly TaskCompleteLock As New Object
+    Private ReadOnly ReadTotalsLock As New Object
+    Private ReadOnly FileDeleteLock As New Object
     Public StartTime As Date
     Public FinishTime As Date
 
@@ -528,7 +528,7 @@ Public Class ClassDiscover
     ''' file operation succeeded.
     ''' </summary>
     Public Sub FileDelete(Kind As Integer, ByVal FullPath As String)
-        System.Threading.Monitor.Enter(syncObject5)
+        System.Threading.Monitor.Enter(FileDeleteLock)
         Dim rtn = fMain.cFileOpe.FileDelete(Kind, FullPath)
         If rtn = True Then
             Dim retv As Integer
@@ -543,7 +543,7 @@ Public Class ClassDiscover
             fMain.cCommon.LogWrite(FullPath & "の削除に失敗", CEnum.LogLvl.Outline)
 
         End If
-        Threading.Monitor.Exit(syncObject5)
+        Threading.Monitor.Exit(FileDeleteLock)
     End Sub
 
     Public Sub New(f As FrmMain)
@@ -838,7 +838,7 @@ Public Class ClassDiscover
                 Dim CollectSize As Long = CType(sb(0), Integer) * CType(sb(1), Integer)
                 Dim CollectFileSize As Long = CType(sb(2), Long)
                 Dim CounterFlag As Boolean = False
-                SyncLock syncObject2
+                SyncLock TaskCompleteLock
                     '初期値として未完成をセットする
                     ImageGetTaskCompelte(TaskNo) = False
 
@@ -926,7 +926,7 @@ Public Class ClassDiscover
                                 fMain.PlaySound(CEnum.SoundEffect.Warning)
                                 fMain.MessageDisplay("ライセンスで許諾された最大ファイル数に到達しています。これ以上、画像ファイルを登録できません。", True)
                                 fMain.PlaySound(CEnum.SoundEffect.Warning)
-                                SyncLock syncObject2
+                                SyncLock TaskCompleteLock
                                     ImageGetTaskCompelte(TaskNo) = True
 
                                 End SyncLock
@@ -989,7 +989,7 @@ Public Class ClassDiscover
                                     Try
                                         DisplayQ.TryAdd(Disp, -1)
                                     Catch ex As InvalidOperationException
-                                        SyncLock syncObject2
+                                        SyncLock TaskCompleteLock
                                             ImageGetTaskCompelte(TaskNo) = True
 
                                         End SyncLock
@@ -999,9 +999,9 @@ Public Class ClassDiscover
                                     End Try
 
                                     '画像ファイルの総バイト数
-                                    SyncLock syncObject4
+                                    SyncLock ReadTotalsLock
                                         ' Several image tasks update these totals, so they change
-                                        ' only under syncObject4.
+                                        ' only under ReadTotalsLock.
                                         ReadFileCount += 1
                                         ReadFileByes += fitem.FileSize
                                     End SyncLock
@@ -1042,7 +1042,7 @@ Public Class ClassDiscover
                     ElseIf TaskNo = 0 And CounterFlag = False Then
                         CounterFlag = True
                     ElseIf TaskNo <> 0 And OtherThreadStopFlag = True Then
-                        SyncLock syncObject2
+                        SyncLock TaskCompleteLock
                             ImageGetTaskCompelte(TaskNo) = True
 
                         End SyncLock
@@ -1058,7 +1058,7 @@ Public Class ClassDiscover
                 ' Each task marks itself done. The task that finds all Read_Parallel flags set
                 ' cancels the shared token, which also ends DisplayThumbnail. It then completes
                 ' the display and write queues once.
-                SyncLock syncObject2
+                SyncLock TaskCompleteLock
                     ImageGetTaskCompelte(TaskNo) = True
                     Dim CompleteFlag As Boolean = True
                     For n = 0 To fMain.cSysConfig.Read_Parallel - 1

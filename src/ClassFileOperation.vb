@@ -99,7 +99,7 @@ Public Class ClassFileOperation
     ''' <remarks>
     ''' メモ:MakeCacheFile
     ''' </remarks>
-    Private ReadOnly syncObject0 As New Object
+    Private ReadOnly HoldingMoveLock As New Object
 
     ''' <summary>
     ''' イニシャライズ
@@ -268,7 +268,7 @@ Public Class ClassFileOperation
             End If
 
             'SyncLockステートメントはオブジェクトを１つしか受け取れません。
-            Monitor.Enter(syncObject0)
+            Monitor.Enter(HoldingMoveLock)
 
             ' ファイル名の重複チェック
             If File.Exists(FolderPath & "\" & newDeleteFileName) = True Then
@@ -304,7 +304,7 @@ Public Class ClassFileOperation
             Catch ex As Exception
                 Throw
             Finally
-                Monitor.Exit(syncObject0)
+                Monitor.Exit(HoldingMoveLock)
             End Try
 
         End If
