@@ -326,10 +326,10 @@ Public Class ClassDiscover
     End Sub
     Private Function GetFileList(ByVal FolderName As String, token As CancellationToken) As List(Of FileList)
         Dim dirInfo As New System.IO.DirectoryInfo(FolderName)
-        Dim dirs As IO.FileInfo() = Nothing
+        Dim FileInfos As IO.FileInfo() = Nothing
         Dim ListOfFiles As New List(Of FileList)
         Try
-            dirs = dirInfo.GetFiles("*", System.IO.SearchOption.TopDirectoryOnly)
+            FileInfos = dirInfo.GetFiles("*", System.IO.SearchOption.TopDirectoryOnly)
         Catch ex As Security.SecurityException
             Return Nothing
         Catch ex As UnauthorizedAccessException
@@ -346,11 +346,11 @@ Public Class ClassDiscover
         Catch ex As Exception
             Throw
         End Try
-        ' dirs is still Nothing when the folder is gone, which gives an empty list.
-        If dirs Is Nothing OrElse dirs.Count = 0 Then
+        ' FileInfos is still Nothing when the folder is gone, which gives an empty list.
+        If FileInfos Is Nothing OrElse FileInfos.Count = 0 Then
             Return ListOfFiles
         End If
-        For Each FileItem As IO.FileInfo In dirs
+        For Each FileItem As IO.FileInfo In FileInfos
             If token.IsCancellationRequested Then
                 ' Nothing is returned on cancellation and when the folder cannot be listed.
                 Return Nothing
@@ -480,10 +480,10 @@ Public Class ClassDiscover
                                  ByRef AHASH() As Byte, ByRef PHASH() As Byte,
                                  ByRef RHASH() As Byte, ByRef GHASH() As Byte,
                                  ByRef BHASH() As Byte, ByRef CHASH() As Byte) As Boolean
-        Dim ab As New ClassMakeHash(fMain)
-        Dim aq As Bitmap
-        Dim ac As Bitmap
-        Dim cc As Bitmap
+        Dim HashMaker As New ClassMakeHash(fMain)
+        Dim AverageGray As Bitmap
+        Dim PerceptualGray As Bitmap
+        Dim CompactColor As Bitmap
 
         Dim ImageConverter As New ImageConverter
 
@@ -492,23 +492,23 @@ Public Class ClassDiscover
 
         ' The last argument picks the grayscale variant: False feeds the average hash and True
         ' feeds the perceptual hash.
-        aq = ab.TryGlayScale(Img, Path, AddRec, False)
-        If IsNothing(aq) Then Return False
-        ac = ab.TryGlayScale(Img, Path, AddRec, True)
-        If IsNothing(ac) Then Return False
-        cc = ab.CompactImage(Img, False)
-        If IsNothing(cc) Then
+        AverageGray = HashMaker.TryGlayScale(Img, Path, AddRec, False)
+        If IsNothing(AverageGray) Then Return False
+        PerceptualGray = HashMaker.TryGlayScale(Img, Path, AddRec, True)
+        If IsNothing(PerceptualGray) Then Return False
+        CompactColor = HashMaker.CompactImage(Img, False)
+        If IsNothing(CompactColor) Then
             Return False
         Else
-            AHASH = ab.MakeAverageHash(aq, "GS")
-            RHASH = ab.MakeAverageHash(CType(cc, Bitmap), "R")
-            GHASH = ab.MakeAverageHash(CType(cc, Bitmap), "G")
-            BHASH = ab.MakeAverageHash(CType(cc, Bitmap), "B")
-            PHASH = ab.MakePerceptualHash(ac)
-            CHASH = ab.MakeContour(Img, Path)
-            aq.Dispose()
-            ac.Dispose()
-            cc.Dispose()
+            AHASH = HashMaker.MakeAverageHash(AverageGray, "GS")
+            RHASH = HashMaker.MakeAverageHash(CType(CompactColor, Bitmap), "R")
+            GHASH = HashMaker.MakeAverageHash(CType(CompactColor, Bitmap), "G")
+            BHASH = HashMaker.MakeAverageHash(CType(CompactColor, Bitmap), "B")
+            PHASH = HashMaker.MakePerceptualHash(PerceptualGray)
+            CHASH = HashMaker.MakeContour(Img, Path)
+            AverageGray.Dispose()
+            PerceptualGray.Dispose()
+            CompactColor.Dispose()
 
             ' The five colour and perceptual hashes must be 32 bytes each. Otherwise the exception
             ' propagates out of the GetImage task.
@@ -674,12 +674,12 @@ Public Class ClassDiscover
                         fMain.cCommon.LogWrite("指定によりプログラムを停止します", CEnum.LogLvl.Outline)
                         Application.Exit()
                     Case CEnum.AfterDisposal.Shutdown
-                        Dim hsutdownHandle As New ProcessStartInfo
-                        hsutdownHandle.FileName = "SHUTDOWN.EXE"
-                        hsutdownHandle.Arguments = "/S /F /T 120"
-                        hsutdownHandle.UseShellExecute = False
-                        hsutdownHandle.CreateNoWindow = True
-                        Dim p As Process = Process.Start(hsutdownHandle)
+                        Dim ShutdownStartInfo As New ProcessStartInfo
+                        ShutdownStartInfo.FileName = "SHUTDOWN.EXE"
+                        ShutdownStartInfo.Arguments = "/S /F /T 120"
+                        ShutdownStartInfo.UseShellExecute = False
+                        ShutdownStartInfo.CreateNoWindow = True
+                        Dim p As Process = Process.Start(ShutdownStartInfo)
                         fMain.cCommon.LogWrite("指定によりコンピュータを停止します", CEnum.LogLvl.Outline)
                         isRun = False
                         fMain.Close()
@@ -742,22 +742,22 @@ Public Class ClassDiscover
                fMain.cDB.DeleteFileRecordDelete(SessNo_DelRec, cts.Token), 'データベースから削除されたレコードを削除(本処理はタスク))
                fMain.cDB.SaveImageMother(SessNo_EntryImage, cts.Token)     'データベースに必要情報を書き込む(本処理は)
            }
-        Dim GetImageStartNo As Integer
+        Dim LastImageTaskNo As Integer
         Dim UserReadParallel As Integer = fMain.cSysConfig.Read_Parallel
         ' In Single mode Read_Parallel is 3 for this run (the user's value is put back at the end)
         ' and tasks 0 to 2 start. Otherwise Read_Parallel tasks start. SetTaskInfo runs after this
         ' so the completion array matches the task count.
         If fMain.stsSearchMode.Text = "Single" Then
-            GetImageStartNo = 2
+            LastImageTaskNo = 2
             fMain.cSysConfig.Read_Parallel = 3
         Else
-            GetImageStartNo = fMain.cSysConfig.Read_Parallel - 1
+            LastImageTaskNo = fMain.cSysConfig.Read_Parallel - 1
         End If
         '我ながらさすがと思うアイデア
         '同一フォルダ右並列にすると、フォルダデータが時系列に完成しない)
         '同一フォルダのは、空きスレッドを使って並列に取得する
         SetTaskInfo()
-        For n = 0 To GetImageStartNo
+        For n = 0 To LastImageTaskNo
             TaskList.Add(GetImage(n, cts.Token))                                '実ファイルおデータを読みだし、イメージを読込みバイナリ化しHASH計算(本処理は単独タスク)
         Next
         For Each tsk As Task In TaskList
@@ -824,19 +824,19 @@ Public Class ClassDiscover
                 ' ThinningFlag turns on when DisplayQ reaches Read_Buffer and turns off only once
                 ' it falls below 60% of that. For example, with a buffer of 100 it goes on at 100
                 ' and off below 60, so it does not flip on every item.
-                Dim Thres1 As Integer = fMain.cSysConfig.Read_Buffer * 0.6
+                Dim ThinningOffThreshold As Integer = fMain.cSysConfig.Read_Buffer * 0.6
                 Dim FilePath As String = ""
                 Dim fitem As AddFileList
-                Dim bname As String
-                bname = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.SmallPara)
-                Dim sb() As String
-                sb = bname.Split(",")
+                Dim SmallParam As String
+                SmallParam = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.SmallPara)
+                Dim SmallParamFields() As String
+                SmallParamFields = SmallParam.Split(",")
                 ' MoveFolderName(0) must hold at least three comma-separated numbers. The first
                 ' two multiply into a minimum pixel area, for example 32 and 32 give 1024. The
                 ' third is a minimum file size in bytes. A field that is not a number throws
                 ' inside this task.
-                Dim CollectSize As Long = CType(sb(0), Integer) * CType(sb(1), Integer)
-                Dim CollectFileSize As Long = CType(sb(2), Long)
+                Dim CollectSize As Long = CType(SmallParamFields(0), Integer) * CType(SmallParamFields(1), Integer)
+                Dim CollectFileSize As Long = CType(SmallParamFields(2), Long)
                 Dim CounterFlag As Boolean = False
                 SyncLock TaskCompleteLock
                     '初期値として未完成をセットする
@@ -1011,7 +1011,7 @@ Public Class ClassDiscover
                                         fMain.WriteBufferCount = DatabaseWriteListQ.Count
                                         If DisplayQ.Count >= fMain.cSysConfig.Read_Buffer Then
                                             ThinningFlag = True
-                                        ElseIf ThinningFlag = True AndAlso DisplayQ.Count < Thres1 Then
+                                        ElseIf ThinningFlag = True AndAlso DisplayQ.Count < ThinningOffThreshold Then
                                             ThinningFlag = False
                                         End If
                                         ' Within 150 files of the license volume (for example,

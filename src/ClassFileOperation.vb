@@ -233,12 +233,12 @@ Public Class ClassFileOperation
         ' 「C:\」を「C;」に変更
         dirName = dirName.Replace(":", ";")
 
-        Dim tmp As String = System.IO.Path.GetDirectoryName(FullPath)
-        Dim tmp2 As String = System.IO.Path.GetDirectoryName(FolderPath)
+        Dim sourceDir As String = System.IO.Path.GetDirectoryName(FullPath)
+        Dim holdingParentDir As String = System.IO.Path.GetDirectoryName(FolderPath)
 
         ' GetDirectoryName of the holding folder gives its parent. When the file's own folder
         ' equals that parent, nothing is moved and True is returned.
-        If tmp.ToUpper <> tmp2.ToUpper Then
+        If sourceDir.ToUpper <> holdingParentDir.ToUpper Then
 
             'サブフォルダが存在しない場合は生成する
             FolderPath = FolderPath & "\" & dirName
@@ -397,7 +397,7 @@ Public Class ClassFileOperation
     ''' <remarks></remarks>
     Public Sub FileMoveWithDrop()
 
-        Dim S As String = fMain.cCommon.PathForming(fMain.cCommon.GetPathWithTreeView(fMain.CurrentPath))
+        Dim dropFolder As String = fMain.cCommon.PathForming(fMain.cCommon.GetPathWithTreeView(fMain.CurrentPath))
 
         If Not fMain.cThbnail.URLFlag Then
             ' ドロップされた物はファイル
@@ -414,7 +414,7 @@ Public Class ClassFileOperation
                     Dim fExt As String = Path.GetExtension(Str).ToUpper
 
                     '同一フォルダへのドラッグアンドドロップは許さない
-                    If Path.GetFullPath(fMain.cCommon.PathForming(Path.GetDirectoryName(Str))).ToUpper = Path.GetFullPath(S).ToUpper Then   'Mono では区切りが / と \ で異なる
+                    If Path.GetFullPath(fMain.cCommon.PathForming(Path.GetDirectoryName(Str))).ToUpper = Path.GetFullPath(dropFolder).ToUpper Then   'Mono では区切りが / と \ で異なる
                         fMain.MessageDisplay("同一フォルダでのドラッグアンドドロップは、処理できません。", False)
                         fMain.PlaySound(CEnum.SoundEffect.Warning)
                         Exit Sub
@@ -424,11 +424,11 @@ Public Class ClassFileOperation
                         If fExt = v Then
                             ' The first failed move stops processing of the remaining dropped
                             ' files.
-                            If FileMove(Str, S) = False Then
+                            If FileMove(Str, dropFolder) = False Then
                                 Exit Sub
                             End If
 
-                            Do Until File.Exists(S) = False
+                            Do Until File.Exists(dropFolder) = False
                                 fMain.cCommon.Sleep(10)
                             Loop
 
@@ -532,17 +532,17 @@ Public Class ClassFileOperation
             fn = "CompareImage" & e
         End If
 
-        Dim worn As String = fMain.WorkDir & fn
+        Dim workFile As String = fMain.WorkDir & fn
         ' DownloadFile is set before the download, so the caller gets the path even when the
         ' download fails.
-        DownloadFile = worn
+        DownloadFile = workFile
 
-        If System.IO.File.Exists(worn) Then
-            System.IO.File.Delete(worn)
+        If System.IO.File.Exists(workFile) Then
+            System.IO.File.Delete(workFile)
         End If
 
         fMain.cWebClient.url = New Uri(URL)
-        fMain.cWebClient.DestinationPath = worn
+        fMain.cWebClient.DestinationPath = workFile
 
         If fMain.cWebClient.Start Then
             Do While (fMain.cWebClient.isRun)
@@ -566,7 +566,7 @@ Public Class ClassFileOperation
 
         Try
 
-            Using fs As New FileStream(worn, FileMode.Open, FileAccess.Read)
+            Using fs As New FileStream(workFile, FileMode.Open, FileAccess.Read)
                 ' Image.FromStream throws for data GDI+ cannot decode, and that is what rejects a
                 ' bad download. The format loop does not change the outcome.
                 Using img As Image = Image.FromStream(fs)
@@ -587,7 +587,7 @@ Public Class ClassFileOperation
         If MoveFlag = True Then
             ' ファイルの移動(DBは直に更新される)
             Dim f As String = fMain.cCommon.PathForming(fMain.CurrentPath)
-            If FileMove(worn, f) = False Then
+            If FileMove(workFile, f) = False Then
                 fMain.PlaySound(CEnum.SoundEffect.Warning)
                 fMain.MessageDisplay("ファイルの取込に失敗しました。", True)
                 Exit Sub

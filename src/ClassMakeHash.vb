@@ -270,15 +270,15 @@ Public Class ClassMakeHash
             Dim encparam As New EncoderParameter(Encoder.Quality, quality)
             encparams.Param(0) = encparam
 
-            Dim ii As ImageCodecInfo = GetEncoderInfo("image/jpeg")
+            Dim jpegCodec As ImageCodecInfo = GetEncoderInfo("image/jpeg")
             ' The JPEG codec lists several patterns separated by ";". The first one gives ".jpg".
-            Dim e As String = ii.FilenameExtension.Split(";"c)(0)
+            Dim e As String = jpegCodec.FilenameExtension.Split(";"c)(0)
             e = IO.Path.GetExtension(e).ToLower()
             newFileName = IO.Path.ChangeExtension(Path, e)
-            Dim ExteName As String = IO.Path.GetFileName(newFileName)
-            newFileName = fMain.WorkDir & ExteName
+            Dim jpegName As String = IO.Path.GetFileName(newFileName)
+            newFileName = fMain.WorkDir & jpegName
 
-            covertimage.Save(newFileName, ii, encparams)
+            covertimage.Save(newFileName, jpegCodec, encparams)
 
             ' A Bitmap opened from a path keeps the file locked, so it is disposed before the
             ' original is deleted.
@@ -319,9 +319,9 @@ Public Class ClassMakeHash
         Dim i As Integer
         Dim Info As ImageCodecInfo
 
-        Dim j As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()
-        For i = 0 To j.Length - 1
-            Info = j(i)
+        Dim CodecInfo As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()
+        For i = 0 To CodecInfo.Length - 1
+            Info = CodecInfo(i)
             If Info.MimeType = mineType Then
                 Return Info
             End If
