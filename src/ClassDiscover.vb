@@ -501,9 +501,9 @@ Public Class ClassDiscover
             Return False
         Else
             AHASH = HashMaker.MakeAverageHash(AverageGray, "GS")
-            RHASH = HashMaker.MakeAverageHash(CType(CompactColor, Bitmap), "R")
-            GHASH = HashMaker.MakeAverageHash(CType(CompactColor, Bitmap), "G")
-            BHASH = HashMaker.MakeAverageHash(CType(CompactColor, Bitmap), "B")
+            RHASH = HashMaker.MakeAverageHash(CompactColor, "R")
+            GHASH = HashMaker.MakeAverageHash(CompactColor, "G")
+            BHASH = HashMaker.MakeAverageHash(CompactColor, "B")
             PHASH = HashMaker.MakePerceptualHash(PerceptualGray)
             CHASH = HashMaker.MakeContour(Img, Path)
             AverageGray.Dispose()
@@ -529,8 +529,7 @@ Public Class ClassDiscover
     ''' </summary>
     Public Sub FileDelete(Kind As Integer, ByVal FullPath As String)
         System.Threading.Monitor.Enter(FileDeleteLock)
-        Dim rtn = fMain.cFileOpe.FileDelete(Kind, FullPath)
-        If rtn = True Then
+        If fMain.cFileOpe.FileDelete(Kind, FullPath) = True Then
             Dim retv As Integer
             retv = fMain.cDB.ImageDeleteByFullPath(FullPath)
             If retv = 0 Then

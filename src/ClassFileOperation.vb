@@ -154,8 +154,7 @@ Public Class ClassFileOperation
                 If FullPath IsNot Nothing Then
                     ' ファイルを削除
                     If File.Exists(FullPath) = True Then
-                        Dim result As Boolean = FileDelete(DELETEFILE, FullPath)
-                        If result = True Then
+                        If FileDelete(DELETEFILE, FullPath) = True Then
                             ' 削除されたので数を増やす 
                             rCount += 1
                             ' データベースから該当レコードを削除
@@ -684,7 +683,7 @@ Public Class ClassFileOperation
                 SQL = SQL.Replace("$TARGET$", folders)
 
                 dumpCount += 1
-                Dim fname As String = fMain.ExecPath + "Temp\" & "Cache" & dumpCount.ToString.PadLeft(4, CType("0"c, Char)) & ".wk"
+                Dim fname As String = fMain.ExecPath + "Temp\" & "Cache" & dumpCount.ToString.PadLeft(4, "0"c) & ".wk"
                 SQL = SQL.Replace("$CACHEWORK$", fname.Replace("'", "''"))
 
                 If MakeDump(SQL) = False Then
@@ -928,9 +927,7 @@ Public Class ClassFileOperation
         ' For example, a 4,400,000-byte cache holds 100,000 records. A length that is not a
         ' multiple of 44 is rounded by CLng, not truncated. FileInfo.Length throws
         ' FileNotFoundException when the cache is absent.
-        Dim count As Long = CLng(fi.Length / 44)
-
-        Return count
+        Return CLng(fi.Length / 44)
 
     End Function
 
