@@ -16,9 +16,9 @@ Public Class ClassDiscover
     End Property
     Private ReadOnly syncObject0 As New Object
     Private ReadOnly syncObject1 As New Object
-    Private ReadOnly syncObject2 As New Object
-    Private ReadOnly syncObject4 As New Object
-    Private ReadOnly syncObject5 As New Object
+    Private ReadOnly TaskCompleteLock As New Object
+    Private ReadOnly ReadTotalsLock As New Object
+    Private ReadOnly FileDeleteLock As New Object
     Public StartTime As Date
     Public FinishTime As Date
 
@@ -286,7 +286,7 @@ Public Class ClassDiscover
                                 End If
                             Next
                             fMain.TotalImageFileAddDelete = -DelFileList.Count
-                            fMain.cCommon.LogWrite("実ファイル削除により、データベースから" & DelFileList.Count.ToString("#,##0") & "を削除", 0)
+                            fMain.cCommon.LogWrite("実ファイル削除により、データベースから" & DelFileList.Count.ToString("#,##0") & "を削除", CEnum.LogLvl.Outline)
                         End If
                         If Not IsNothing(IfileList) Then
                             For Each obj As AddFileList In AddMoveFileList
@@ -326,10 +326,10 @@ Public Class ClassDiscover
     End Sub
     Private Function GetFileList(ByVal FolderName As String, token As CancellationToken) As List(Of FileList)
         Dim dirInfo As New System.IO.DirectoryInfo(FolderName)
-        Dim dirs As IO.FileInfo() = Nothing
+        Dim FileInfos As IO.FileInfo() = Nothing
         Dim ListOfFiles As New List(Of FileList)
         Try
-            dirs = dirInfo.GetFiles("*", System.IO.SearchOption.TopDirectoryOnly)
+            FileInfos = dirInfo.GetFiles("*", System.IO.SearchOption.TopDirectoryOnly)
         Catch ex As Security.SecurityException
             Return Nothing
         Catch ex As UnauthorizedAccessException
@@ -346,11 +346,11 @@ Public Class ClassDiscover
         Catch ex As Exception
             Throw
         End Try
-        ' dirs is still Nothing when the folder is gone, which gives an empty list.
-        If dirs Is Nothing OrElse dirs.Count = 0 Then
+        ' FileInfos is still Nothing when the folder is gone, which gives an empty list.
+        If FileInfos Is Nothing OrElse FileInfos.Count = 0 Then
             Return ListOfFiles
         End If
-        For Each FileItem As IO.FileInfo In dirs
+        For Each FileItem As IO.FileInfo In FileInfos
             If token.IsCancellationRequested Then
                 ' Nothing is returned on cancellation and when the folder cannot be listed.
                 Return Nothing
@@ -361,16 +361,16 @@ Public Class ClassDiscover
             ' With move folder 1 in use, an image that fails validation is moved unless
             ' InvalidFile comes back True. Files smaller than SmallFileSize go to folder 2. The
             ' rest are listed only if valid.
-            If fMain.cMoveFolder.InUse(1) AndAlso
+            If fMain.cMoveFolder.InUse(CEnum.MoveKind.NotImage) AndAlso
                         ValidImage = False Then
                 If Not InvalidFile Then
-                    FileDelete(1, FileItem.FullName)
+                    FileDelete(CEnum.MoveKind.NotImage, FileItem.FullName)
                 End If
 
 
-            ElseIf fMain.cMoveFolder.InUse(2) AndAlso
+            ElseIf fMain.cMoveFolder.InUse(CEnum.MoveKind.Small) AndAlso
                         FileItem.Length < fMain.cMoveFolder.SmallFileSize Then
-                FileDelete(2, FileItem.FullName)
+                FileDelete(CEnum.MoveKind.Small, FileItem.FullName)
             Else
                 '画像ファイルや不正画像ファイルでない場合
                 If ValidImage Then
@@ -480,10 +480,10 @@ Public Class ClassDiscover
                                  ByRef AHASH() As Byte, ByRef PHASH() As Byte,
                                  ByRef RHASH() As Byte, ByRef GHASH() As Byte,
                                  ByRef BHASH() As Byte, ByRef CHASH() As Byte) As Boolean
-        Dim ab As New ClassMakeHash(fMain)
-        Dim aq As Bitmap
-        Dim ac As Bitmap
-        Dim cc As Bitmap
+        Dim HashMaker As New ClassMakeHash(fMain)
+        Dim AverageGray As Bitmap
+        Dim PerceptualGray As Bitmap
+        Dim CompactColor As Bitmap
 
         Dim ImageConverter As New ImageConverter
 
@@ -492,23 +492,23 @@ Public Class ClassDiscover
 
         ' The last argument picks the grayscale variant: False feeds the average hash and True
         ' feeds the perceptual hash.
-        aq = ab.TryGlayScale(Img, Path, AddRec, False)
-        If IsNothing(aq) Then Return False
-        ac = ab.TryGlayScale(Img, Path, AddRec, True)
-        If IsNothing(ac) Then Return False
-        cc = ab.CompactImage(Img, False)
-        If IsNothing(cc) Then
+        AverageGray = HashMaker.TryGlayScale(Img, Path, AddRec, False)
+        If IsNothing(AverageGray) Then Return False
+        PerceptualGray = HashMaker.TryGlayScale(Img, Path, AddRec, True)
+        If IsNothing(PerceptualGray) Then Return False
+        CompactColor = HashMaker.CompactImage(Img, False)
+        If IsNothing(CompactColor) Then
             Return False
         Else
-            AHASH = ab.MakeAverageHash(aq, "GS")
-            RHASH = ab.MakeAverageHash(CType(cc, Bitmap), "R")
-            GHASH = ab.MakeAverageHash(CType(cc, Bitmap), "G")
-            BHASH = ab.MakeAverageHash(CType(cc, Bitmap), "B")
-            PHASH = ab.MakePerceptualHash(ac)
-            CHASH = ab.MakeContour(Img, Path)
-            aq.Dispose()
-            ac.Dispose()
-            cc.Dispose()
+            AHASH = HashMaker.MakeAverageHash(AverageGray, "GS")
+            RHASH = HashMaker.MakeAverageHash(CompactColor, "R")
+            GHASH = HashMaker.MakeAverageHash(CompactColor, "G")
+            BHASH = HashMaker.MakeAverageHash(CompactColor, "B")
+            PHASH = HashMaker.MakePerceptualHash(PerceptualGray)
+            CHASH = HashMaker.MakeContour(Img, Path)
+            AverageGray.Dispose()
+            PerceptualGray.Dispose()
+            CompactColor.Dispose()
 
             ' The five colour and perceptual hashes must be 32 bytes each. Otherwise the exception
             ' propagates out of the GetImage task.
@@ -528,22 +528,21 @@ Public Class ClassDiscover
     ''' file operation succeeded.
     ''' </summary>
     Public Sub FileDelete(Kind As Integer, ByVal FullPath As String)
-        System.Threading.Monitor.Enter(syncObject5)
-        Dim rtn = fMain.cFileOpe.FileDelete(Kind, FullPath)
-        If rtn = True Then
+        System.Threading.Monitor.Enter(FileDeleteLock)
+        If fMain.cFileOpe.FileDelete(Kind, FullPath) = True Then
             Dim retv As Integer
             retv = fMain.cDB.ImageDeleteByFullPath(FullPath)
             If retv = 0 Then
-                fMain.cCommon.LogWrite(FullPath & "の削除に失敗", 0)
+                fMain.cCommon.LogWrite(FullPath & "の削除に失敗", CEnum.LogLvl.Outline)
             Else
                 fMain.TotalImageFileAddDelete = -retv
-                fMain.cCommon.LogWrite(FullPath & "を削除", 0)
+                fMain.cCommon.LogWrite(FullPath & "を削除", CEnum.LogLvl.Outline)
             End If
         Else
-            fMain.cCommon.LogWrite(FullPath & "の削除に失敗", 0)
+            fMain.cCommon.LogWrite(FullPath & "の削除に失敗", CEnum.LogLvl.Outline)
 
         End If
-        Threading.Monitor.Exit(syncObject5)
+        Threading.Monitor.Exit(FileDeleteLock)
     End Sub
 
     Public Sub New(f As FrmMain)
@@ -619,7 +618,7 @@ Public Class ClassDiscover
             statOutput = "画像の取り込み終了 |終了時刻:"
         End If
 
-        statOutput = statOutput & Now().ToString(fMain.DateFormat(0)) & " |"
+        statOutput = statOutput & Now().ToString(fMain.DateFormat(CEnum.DateTimeFormat.yyyyMMdd_HHmmss)) & " |"
         If fMain.stsSearchMode.Text = "Multi" Then
             fMain.menuSetting_Picture_Import_Range.PerformClick()
         End If
@@ -655,12 +654,12 @@ Public Class ClassDiscover
         Else
             fMain.cThbnail.EraseImage(True)
             fMain.MessageDisplay("", False)
-            fMain.cCommon.LogWrite(statRtn.Replace("|", ""), 0)
+            fMain.cCommon.LogWrite(statRtn.Replace("|", ""), CEnum.LogLvl.Outline)
             If FourceCancel = False Then
                 ' 0 shows the statistics, 2 exits the program, and 3 starts a forced shutdown in
                 ' 120 seconds and closes the form. Other values do nothing here.
                 Select Case fMain.DiscoverAfterDisposal
-                    Case 0
+                    Case CEnum.AfterDisposal.None
                         If NotReadFlag = False Then
                             MessageBox.Show(statRtn.Replace("|", vbCrLf), "画像読り込み統計",
                                             MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
@@ -669,42 +668,42 @@ Public Class ClassDiscover
                                             MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                         End If
 
-                    Case 2
+                    Case CEnum.AfterDisposal.ApplicationTerminate
                         isRun = False
-                        fMain.cCommon.LogWrite("指定によりプログラムを停止します", 0)
+                        fMain.cCommon.LogWrite("指定によりプログラムを停止します", CEnum.LogLvl.Outline)
                         Application.Exit()
-                    Case 3
-                        Dim hsutdownHandle As New ProcessStartInfo
-                        hsutdownHandle.FileName = "SHUTDOWN.EXE"
-                        hsutdownHandle.Arguments = "/S /F /T 120"
-                        hsutdownHandle.UseShellExecute = False
-                        hsutdownHandle.CreateNoWindow = True
-                        Dim p As Process = Process.Start(hsutdownHandle)
-                        fMain.cCommon.LogWrite("指定によりコンピュータを停止します", 0)
+                    Case CEnum.AfterDisposal.Shutdown
+                        Dim ShutdownStartInfo As New ProcessStartInfo
+                        ShutdownStartInfo.FileName = "SHUTDOWN.EXE"
+                        ShutdownStartInfo.Arguments = "/S /F /T 120"
+                        ShutdownStartInfo.UseShellExecute = False
+                        ShutdownStartInfo.CreateNoWindow = True
+                        Dim p As Process = Process.Start(ShutdownStartInfo)
+                        fMain.cCommon.LogWrite("指定によりコンピュータを停止します", CEnum.LogLvl.Outline)
                         isRun = False
                         fMain.Close()
                 End Select
             Else
-                fMain.cCommon.LogWrite("OS停止より画像取込みをキャンセルしました", 0)
+                fMain.cCommon.LogWrite("OS停止より画像取込みをキャンセルしました", CEnum.LogLvl.Outline)
             End If
         End If
         ' Each pair of order names shares one comparer.
         If fMain.cThbnail.ThumbnailList.Count > 0 Then
             fMain.menuDisplaySort.Enabled = True
             Select Case fMain.SortOrderKind
-                Case fMain.cThbnail.OrderName(0), fMain.cThbnail.OrderName(1)
+                Case fMain.cThbnail.OrderName(CEnum.OderNo.NameAsc), fMain.cThbnail.OrderName(CEnum.OderNo.NameDes)
                     fMain.cThbnail.ThumbnailList.Sort(AddressOf fMain.cSort.SortFileName)
-                Case fMain.cThbnail.OrderName(2), fMain.cThbnail.OrderName(3)
+                Case fMain.cThbnail.OrderName(CEnum.OderNo.HeightAsc), fMain.cThbnail.OrderName(CEnum.OderNo.HeightDes)
                     fMain.cThbnail.ThumbnailList.Sort(AddressOf fMain.cSort.SortImageHeight)
-                Case fMain.cThbnail.OrderName(4), fMain.cThbnail.OrderName(5)
+                Case fMain.cThbnail.OrderName(CEnum.OderNo.WidthAsc), fMain.cThbnail.OrderName(CEnum.OderNo.WidthDsc)
                     fMain.cThbnail.ThumbnailList.Sort(AddressOf fMain.cSort.SortImageWidth)
-                Case fMain.cThbnail.OrderName(6), fMain.cThbnail.OrderName(7)
+                Case fMain.cThbnail.OrderName(CEnum.OderNo.SizeAsc), fMain.cThbnail.OrderName(CEnum.OderNo.SizeDsc)
                     fMain.cThbnail.ThumbnailList.Sort(AddressOf fMain.cSort.SortFileSize)
-                Case fMain.cThbnail.OrderName(8), fMain.cThbnail.OrderName(9)
+                Case fMain.cThbnail.OrderName(CEnum.OderNo.CreateAsc), fMain.cThbnail.OrderName(CEnum.OderNo.CreateDsc)
                     fMain.cThbnail.ThumbnailList.Sort(AddressOf fMain.cSort.SortFileCreeate)
-                Case fMain.cThbnail.OrderName(10), fMain.cThbnail.OrderName(11)
+                Case fMain.cThbnail.OrderName(CEnum.OderNo.UpdateAsc), fMain.cThbnail.OrderName(CEnum.OderNo.UpdateDsc)
                     fMain.cThbnail.ThumbnailList.Sort(AddressOf fMain.cSort.SortFileUpdate)
-                Case fMain.cThbnail.OrderName(12), fMain.cThbnail.OrderName(13)
+                Case fMain.cThbnail.OrderName(CEnum.OderNo.SpecalAsc), fMain.cThbnail.OrderName(CEnum.OderNo.SpecalDsc)
                     fMain.cThbnail.ThumbnailList.Sort(AddressOf fMain.cSort.SortUserSpecial)
             End Select
 
@@ -742,22 +741,22 @@ Public Class ClassDiscover
                fMain.cDB.DeleteFileRecordDelete(SessNo_DelRec, cts.Token), 'データベースから削除されたレコードを削除(本処理はタスク))
                fMain.cDB.SaveImageMother(SessNo_EntryImage, cts.Token)     'データベースに必要情報を書き込む(本処理は)
            }
-        Dim GetImageStartNo As Integer
+        Dim LastImageTaskNo As Integer
         Dim UserReadParallel As Integer = fMain.cSysConfig.Read_Parallel
         ' In Single mode Read_Parallel is 3 for this run (the user's value is put back at the end)
         ' and tasks 0 to 2 start. Otherwise Read_Parallel tasks start. SetTaskInfo runs after this
         ' so the completion array matches the task count.
         If fMain.stsSearchMode.Text = "Single" Then
-            GetImageStartNo = 2
+            LastImageTaskNo = 2
             fMain.cSysConfig.Read_Parallel = 3
         Else
-            GetImageStartNo = fMain.cSysConfig.Read_Parallel - 1
+            LastImageTaskNo = fMain.cSysConfig.Read_Parallel - 1
         End If
         '我ながらさすがと思うアイデア
         '同一フォルダ右並列にすると、フォルダデータが時系列に完成しない)
         '同一フォルダのは、空きスレッドを使って並列に取得する
         SetTaskInfo()
-        For n = 0 To GetImageStartNo
+        For n = 0 To LastImageTaskNo
             TaskList.Add(GetImage(n, cts.Token))                                '実ファイルおデータを読みだし、イメージを読込みバイナリ化しHASH計算(本処理は単独タスク)
         Next
         For Each tsk As Task In TaskList
@@ -824,21 +823,21 @@ Public Class ClassDiscover
                 ' ThinningFlag turns on when DisplayQ reaches Read_Buffer and turns off only once
                 ' it falls below 60% of that. For example, with a buffer of 100 it goes on at 100
                 ' and off below 60, so it does not flip on every item.
-                Dim Thres1 As Integer = fMain.cSysConfig.Read_Buffer * 0.6
+                Dim ThinningOffThreshold As Integer = fMain.cSysConfig.Read_Buffer * 0.6
                 Dim FilePath As String = ""
                 Dim fitem As AddFileList
-                Dim bname As String
-                bname = fMain.cMoveFolder.MoveFolderName(0)
-                Dim sb() As String
-                sb = bname.Split(",")
+                Dim SmallParam As String
+                SmallParam = fMain.cMoveFolder.MoveFolderName(CEnum.MoveKind.SmallPara)
+                Dim SmallParamFields() As String
+                SmallParamFields = SmallParam.Split(",")
                 ' MoveFolderName(0) must hold at least three comma-separated numbers. The first
                 ' two multiply into a minimum pixel area, for example 32 and 32 give 1024. The
                 ' third is a minimum file size in bytes. A field that is not a number throws
                 ' inside this task.
-                Dim CollectSize As Long = CType(sb(0), Integer) * CType(sb(1), Integer)
-                Dim CollectFileSize As Long = CType(sb(2), Long)
+                Dim CollectSize As Long = CType(SmallParamFields(0), Integer) * CType(SmallParamFields(1), Integer)
+                Dim CollectFileSize As Long = CType(SmallParamFields(2), Long)
                 Dim CounterFlag As Boolean = False
-                SyncLock syncObject2
+                SyncLock TaskCompleteLock
                     '初期値として未完成をセットする
                     ImageGetTaskCompelte(TaskNo) = False
 
@@ -888,22 +887,22 @@ Public Class ClassDiscover
                     FilePath = fitem.FileName
                     bm = fMain.cFileOpe.GetImage(FilePath)      'ファイルパスからイメージを取得する
                     '読み込めそうなURLファイル を取得できない場合の処理
-                    If fMain.cMoveFolder.InUse(3) = True _
+                    If fMain.cMoveFolder.InUse(CEnum.MoveKind.NotRead) = True _
                             AndAlso bm Is Nothing Then
-                        FileDelete(3, FilePath)
+                        FileDelete(CEnum.MoveKind.NotRead, FilePath)
                     ElseIf bm IsNot Nothing Then
                         ' With move folder 2 in use, an image under 16 pixels on a side is moved
                         ' when its area is below CollectSize. It is also moved when a minimum file
                         ' size is set and the file is smaller than that. Otherwise it is neither
                         ' moved nor imported.
-                        If fMain.cMoveFolder.InUse(2) AndAlso
+                        If fMain.cMoveFolder.InUse(CEnum.MoveKind.Small) AndAlso
                             (bm.Height < 16 OrElse bm.Width < 16) Then     '設定域を超えて縦もしくは横が16以下ならば
                             '画像平均が最小収集画像平均以上(面積が大きい場合)
                             '(最小収集面積と面積画像同じakpn画像が全く出ないのも扱いにくいため)
                             If bm.Height * bm.Width < CollectSize Then
-                                FileDelete(2, FilePath)         'そうでない場合、移動対象とする
+                                FileDelete(CEnum.MoveKind.Small, FilePath)         'そうでない場合、移動対象とする
                             ElseIf CollectFileSize > 0 AndAlso fitem.FileSize < CollectFileSize Then 'ファイルサイズしちが設定されており
-                                FileDelete(2, FilePath)                                             'ファイルサイズと最小収集ファイルサイズが
+                                FileDelete(CEnum.MoveKind.Small, FilePath)                                             'ファイルサイズと最小収集ファイルサイズが
                                 '-1または設定サイズより小さい場合、削除対象とする
                                 '収まる方の画像であっても小さすぎるファイルだと対象としない
                             End If
@@ -923,10 +922,10 @@ Public Class ClassDiscover
                                 ' second, then completes the add and display queues, so all tasks
                                 ' wind down.
                                 CancelAction = True         '強制キャンセル
-                                fMain.PlaySound(5)
+                                fMain.PlaySound(CEnum.SoundEffect.Warning)
                                 fMain.MessageDisplay("ライセンスで許諾された最大ファイル数に到達しています。これ以上、画像ファイルを登録できません。", True)
-                                fMain.PlaySound(5)
-                                SyncLock syncObject2
+                                fMain.PlaySound(CEnum.SoundEffect.Warning)
+                                SyncLock TaskCompleteLock
                                     ImageGetTaskCompelte(TaskNo) = True
 
                                 End SyncLock
@@ -989,7 +988,7 @@ Public Class ClassDiscover
                                     Try
                                         DisplayQ.TryAdd(Disp, -1)
                                     Catch ex As InvalidOperationException
-                                        SyncLock syncObject2
+                                        SyncLock TaskCompleteLock
                                             ImageGetTaskCompelte(TaskNo) = True
 
                                         End SyncLock
@@ -999,9 +998,9 @@ Public Class ClassDiscover
                                     End Try
 
                                     '画像ファイルの総バイト数
-                                    SyncLock syncObject4
+                                    SyncLock ReadTotalsLock
                                         ' Several image tasks update these totals, so they change
-                                        ' only under syncObject4.
+                                        ' only under ReadTotalsLock.
                                         ReadFileCount += 1
                                         ReadFileByes += fitem.FileSize
                                     End SyncLock
@@ -1011,7 +1010,7 @@ Public Class ClassDiscover
                                         fMain.WriteBufferCount = DatabaseWriteListQ.Count
                                         If DisplayQ.Count >= fMain.cSysConfig.Read_Buffer Then
                                             ThinningFlag = True
-                                        ElseIf ThinningFlag = True AndAlso DisplayQ.Count < Thres1 Then
+                                        ElseIf ThinningFlag = True AndAlso DisplayQ.Count < ThinningOffThreshold Then
                                             ThinningFlag = False
                                         End If
                                         ' Within 150 files of the license volume (for example,
@@ -1024,9 +1023,9 @@ Public Class ClassDiscover
                                     End If
                                 Else
                                     '計算負荷のかかる処理側で画像後処理がセーフ
-                                    If fMain.cMoveFolder.InUse(3) Then
+                                    If fMain.cMoveFolder.InUse(CEnum.MoveKind.NotRead) Then
                                         NotReadFlag = True
-                                        fMain.cFileOpe.FileDelete(3, FilePath)
+                                        fMain.cFileOpe.FileDelete(CEnum.MoveKind.NotRead, FilePath)
                                     End If
                                 End If
                             End If
@@ -1042,7 +1041,7 @@ Public Class ClassDiscover
                     ElseIf TaskNo = 0 And CounterFlag = False Then
                         CounterFlag = True
                     ElseIf TaskNo <> 0 And OtherThreadStopFlag = True Then
-                        SyncLock syncObject2
+                        SyncLock TaskCompleteLock
                             ImageGetTaskCompelte(TaskNo) = True
 
                         End SyncLock
@@ -1058,7 +1057,7 @@ Public Class ClassDiscover
                 ' Each task marks itself done. The task that finds all Read_Parallel flags set
                 ' cancels the shared token, which also ends DisplayThumbnail. It then completes
                 ' the display and write queues once.
-                SyncLock syncObject2
+                SyncLock TaskCompleteLock
                     ImageGetTaskCompelte(TaskNo) = True
                     Dim CompleteFlag As Boolean = True
                     For n = 0 To fMain.cSysConfig.Read_Parallel - 1

@@ -99,7 +99,7 @@ Public Class ClassFileOperation
     ''' <remarks>
     ''' メモ:MakeCacheFile
     ''' </remarks>
-    Private ReadOnly syncObject0 As New Object
+    Private ReadOnly HoldingMoveLock As New Object
 
     ''' <summary>
     ''' イニシャライズ
@@ -154,8 +154,7 @@ Public Class ClassFileOperation
                 If FullPath IsNot Nothing Then
                     ' ファイルを削除
                     If File.Exists(FullPath) = True Then
-                        Dim result As Boolean = FileDelete(DELETEFILE, FullPath)
-                        If result = True Then
+                        If FileDelete(DELETEFILE, FullPath) = True Then
                             ' 削除されたので数を増やす 
                             rCount += 1
                             ' データベースから該当レコードを削除
@@ -233,12 +232,12 @@ Public Class ClassFileOperation
         ' 「C:\」を「C;」に変更
         dirName = dirName.Replace(":", ";")
 
-        Dim tmp As String = System.IO.Path.GetDirectoryName(FullPath)
-        Dim tmp2 As String = System.IO.Path.GetDirectoryName(FolderPath)
+        Dim sourceDir As String = System.IO.Path.GetDirectoryName(FullPath)
+        Dim holdingParentDir As String = System.IO.Path.GetDirectoryName(FolderPath)
 
         ' GetDirectoryName of the holding folder gives its parent. When the file's own folder
         ' equals that parent, nothing is moved and True is returned.
-        If tmp.ToUpper <> tmp2.ToUpper Then
+        If sourceDir.ToUpper <> holdingParentDir.ToUpper Then
 
             'サブフォルダが存在しない場合は生成する
             FolderPath = FolderPath & "\" & dirName
@@ -268,7 +267,7 @@ Public Class ClassFileOperation
             End If
 
             'SyncLockステートメントはオブジェクトを１つしか受け取れません。
-            Monitor.Enter(syncObject0)
+            Monitor.Enter(HoldingMoveLock)
 
             ' ファイル名の重複チェック
             If File.Exists(FolderPath & "\" & newDeleteFileName) = True Then
@@ -304,7 +303,7 @@ Public Class ClassFileOperation
             Catch ex As Exception
                 Throw
             Finally
-                Monitor.Exit(syncObject0)
+                Monitor.Exit(HoldingMoveLock)
             End Try
 
         End If
@@ -397,7 +396,7 @@ Public Class ClassFileOperation
     ''' <remarks></remarks>
     Public Sub FileMoveWithDrop()
 
-        Dim S As String = fMain.cCommon.PathForming(fMain.cCommon.GetPathWithTreeView(fMain.CurrentPath))
+        Dim dropFolder As String = fMain.cCommon.PathForming(fMain.cCommon.GetPathWithTreeView(fMain.CurrentPath))
 
         If Not fMain.cThbnail.URLFlag Then
             ' ドロップされた物はファイル
@@ -414,7 +413,7 @@ Public Class ClassFileOperation
                     Dim fExt As String = Path.GetExtension(Str).ToUpper
 
                     '同一フォルダへのドラッグアンドドロップは許さない
-                    If Path.GetFullPath(fMain.cCommon.PathForming(Path.GetDirectoryName(Str))).ToUpper = Path.GetFullPath(S).ToUpper Then   'Mono では区切りが / と \ で異なる
+                    If Path.GetFullPath(fMain.cCommon.PathForming(Path.GetDirectoryName(Str))).ToUpper = Path.GetFullPath(dropFolder).ToUpper Then   'Mono では区切りが / と \ で異なる
                         fMain.MessageDisplay("同一フォルダでのドラッグアンドドロップは、処理できません。", False)
                         fMain.PlaySound(CEnum.SoundEffect.Warning)
                         Exit Sub
@@ -424,11 +423,11 @@ Public Class ClassFileOperation
                         If fExt = v Then
                             ' The first failed move stops processing of the remaining dropped
                             ' files.
-                            If FileMove(Str, S) = False Then
+                            If FileMove(Str, dropFolder) = False Then
                                 Exit Sub
                             End If
 
-                            Do Until File.Exists(S) = False
+                            Do Until File.Exists(dropFolder) = False
                                 fMain.cCommon.Sleep(10)
                             Loop
 
@@ -532,17 +531,17 @@ Public Class ClassFileOperation
             fn = "CompareImage" & e
         End If
 
-        Dim worn As String = fMain.WorkDir & fn
+        Dim workFile As String = fMain.WorkDir & fn
         ' DownloadFile is set before the download, so the caller gets the path even when the
         ' download fails.
-        DownloadFile = worn
+        DownloadFile = workFile
 
-        If System.IO.File.Exists(worn) Then
-            System.IO.File.Delete(worn)
+        If System.IO.File.Exists(workFile) Then
+            System.IO.File.Delete(workFile)
         End If
 
         fMain.cWebClient.url = New Uri(URL)
-        fMain.cWebClient.DestinationPath = worn
+        fMain.cWebClient.DestinationPath = workFile
 
         If fMain.cWebClient.Start Then
             Do While (fMain.cWebClient.isRun)
@@ -566,7 +565,7 @@ Public Class ClassFileOperation
 
         Try
 
-            Using fs As New FileStream(worn, FileMode.Open, FileAccess.Read)
+            Using fs As New FileStream(workFile, FileMode.Open, FileAccess.Read)
                 ' Image.FromStream throws for data GDI+ cannot decode, and that is what rejects a
                 ' bad download. The format loop does not change the outcome.
                 Using img As Image = Image.FromStream(fs)
@@ -587,7 +586,7 @@ Public Class ClassFileOperation
         If MoveFlag = True Then
             ' ファイルの移動(DBは直に更新される)
             Dim f As String = fMain.cCommon.PathForming(fMain.CurrentPath)
-            If FileMove(worn, f) = False Then
+            If FileMove(workFile, f) = False Then
                 fMain.PlaySound(CEnum.SoundEffect.Warning)
                 fMain.MessageDisplay("ファイルの取込に失敗しました。", True)
                 Exit Sub
@@ -684,7 +683,7 @@ Public Class ClassFileOperation
                 SQL = SQL.Replace("$TARGET$", folders)
 
                 dumpCount += 1
-                Dim fname As String = fMain.ExecPath + "Temp\" & "Cache" & dumpCount.ToString.PadLeft(4, CType("0"c, Char)) & ".wk"
+                Dim fname As String = fMain.ExecPath + "Temp\" & "Cache" & dumpCount.ToString.PadLeft(4, "0"c) & ".wk"
                 SQL = SQL.Replace("$CACHEWORK$", fname.Replace("'", "''"))
 
                 If MakeDump(SQL) = False Then
@@ -928,9 +927,7 @@ Public Class ClassFileOperation
         ' For example, a 4,400,000-byte cache holds 100,000 records. A length that is not a
         ' multiple of 44 is rounded by CLng, not truncated. FileInfo.Length throws
         ' FileNotFoundException when the cache is absent.
-        Dim count As Long = CLng(fi.Length / 44)
-
-        Return count
+        Return CLng(fi.Length / 44)
 
     End Function
 
