@@ -78,20 +78,20 @@ Public Class CMain
         ' The message and stack are split so that each line becomes its own indented log entry.
         cos = Split(ex.Message, vbNewLine)
         ss = Split(ex.StackTrace, vbNewLine)
-        fMain.cCommon.LogWrite(extraMessage, 0)
-        fMain.cCommon.LogWrite("エラーが発生しました。", 0)
-        fMain.cCommon.LogWrite("【エラー内容】", 0)
+        fMain.cCommon.LogWrite(extraMessage, CEnum.LogLvl.Outline)
+        fMain.cCommon.LogWrite("エラーが発生しました。", CEnum.LogLvl.Outline)
+        fMain.cCommon.LogWrite("【エラー内容】", CEnum.LogLvl.Outline)
         For Each s As String In cos
-            fMain.cCommon.LogWrite("   " & s, 0)
+            fMain.cCommon.LogWrite("   " & s, CEnum.LogLvl.Outline)
         Next
-        fMain.cCommon.LogWrite("【スタックトレース】", 0)
+        fMain.cCommon.LogWrite("【スタックトレース】", CEnum.LogLvl.Outline)
         For Each s As String In ss
-            fMain.cCommon.LogWrite("   " & s, 0)
+            fMain.cCommon.LogWrite("   " & s, CEnum.LogLvl.Outline)
         Next
         'MessageBoxを表示する
         MessageBox.Show(mes, "エラーが発生しました", MessageBoxButtons.OK, MessageBoxIcon.Error)
         fMain.FourceEndFlag = True
-        fMain.cCommon.LogWrite("異常終了しました。", 0)
+        fMain.cCommon.LogWrite("異常終了しました。", CEnum.LogLvl.Outline)
         End
     End Sub
 End Class

@@ -28,7 +28,7 @@ Partial Public Class FrmMain
         Dim DropToNode As TreeNode = Tv.GetNodeAt(Tv.PointToClient(New Point(e.X, e.Y)))
 
         If Not DropToNode Is Nothing Then
-            cCommon.LogWrite(cCommon.GetPathWithTreeView(DropToNode.FullPath) & "にドロップが発生", 0)
+            cCommon.LogWrite(cCommon.GetPathWithTreeView(DropToNode.FullPath) & "にドロップが発生", CEnum.LogLvl.Outline)
         End If
 
         ' The drag picture goes whether the drop is taken or refused.
@@ -76,7 +76,7 @@ Partial Public Class FrmMain
 
         If Not DropToNode Is Nothing Then
             'ドロップ先のTreeNodeのテキストを表示
-            cCommon.LogWrite(cCommon.GetPathWithTreeView(DropToNode.FullPath) & "でドラッグリーブが発生", 0)
+            cCommon.LogWrite(cCommon.GetPathWithTreeView(DropToNode.FullPath) & "でドラッグリーブが発生", CEnum.LogLvl.Outline)
         End If
 
         ' The highlight is cleared and the hover timer stopped only when a node was highlighted.
@@ -229,19 +229,19 @@ Partial Public Class FrmMain
                             End If
                         Case Keys.Home
                             If VScrollBar.Visible Then
-                                cCommon.LogWrite("キー操作 ページ先頭に移動", 0)
+                                cCommon.LogWrite("キー操作 ページ先頭に移動", CEnum.LogLvl.Outline)
                                 VScrollBar.Value = 0
                             End If
                         Case Keys.End
                             If VScrollBar.Visible Then
-                                cCommon.LogWrite("キー操作 ページ末尾に移動", 0)
+                                cCommon.LogWrite("キー操作 ページ末尾に移動", CEnum.LogLvl.Outline)
                                 ' Maximum - RowNum + 1 is the top row at which the last page is
                                 ' full. For example, Maximum 50 with RowNum 6 gives 45.
                                 VScrollBar.Value = VScrollBar.Maximum - cThbnail.RowNum + 1
                             End If
                         Case Keys.PageUp
                             If VScrollBar.Visible Then
-                                cCommon.LogWrite("キー操作 前ページに移動", 0)
+                                cCommon.LogWrite("キー操作 前ページに移動", CEnum.LogLvl.Outline)
                                 Dim cVal As Integer = VScrollBar.Value - cThbnail.RowNum
                                 ' Moving back a page from a row near the top is clamped to row 0.
                                 If cVal < 0 Then cVal = 0
@@ -249,7 +249,7 @@ Partial Public Class FrmMain
                             End If
                         Case Keys.PageDown
                             If VScrollBar.Visible = True AndAlso VScrollBar.Visible Then
-                                cCommon.LogWrite("キー操作 次のページに移動", 0)
+                                cCommon.LogWrite("キー操作 次のページに移動", CEnum.LogLvl.Outline)
                                 Dim MaxVal As Integer = VScrollBar.Maximum - cThbnail.RowNum + 1
                                 Dim cVal As Integer = VScrollBar.Value + cThbnail.RowNum
                                 ' Moving forward a page is clamped to the same last-page top row
@@ -258,7 +258,7 @@ Partial Public Class FrmMain
                                 VScrollBar.Value = cVal
                             End If
                         Case Keys.Pause
-                            cCommon.LogWrite("キー操作 画像比較", 0)
+                            cCommon.LogWrite("キー操作 画像比較", CEnum.LogLvl.Outline)
                             cFunDisp.FunctionValueDisplay(0)
                             menuImageSearch.PerformClick()
 
@@ -279,7 +279,7 @@ Partial Public Class FrmMain
 
 
                         Case Keys.F8
-                            cCommon.LogWrite("キー操作 画像比較", 0)
+                            cCommon.LogWrite("キー操作 画像比較", CEnum.LogLvl.Outline)
                             menuImageSearch.PerformClick()
 
                     End Select
@@ -313,7 +313,7 @@ Partial Public Class FrmMain
 
 
                             'ThumbnailListにあってイメージコントロールがある状態のものすべてを選択状態とする
-                            cCommon.LogWrite("キー操作 全選択", 0)
+                            cCommon.LogWrite("キー操作 全選択", CEnum.LogLvl.Outline)
 
                             ' Handled stops Ctrl+A from also reaching the focused control. Focus
                             ' moves to the thumbnail panel before every item is selected.
@@ -328,7 +328,7 @@ Partial Public Class FrmMain
                             End Using
 
                         Case Keys.F8 'クイック検索
-                            cCommon.LogWrite("キー操作 クイック検索", 0)
+                            cCommon.LogWrite("キー操作 クイック検索", CEnum.LogLvl.Outline)
                             menuImageQuickCompare.PerformClick()
                     End Select
                 Case 3
@@ -462,7 +462,7 @@ Partial Public Class FrmMain
 
     Private Sub menuDeleteFolder_Click(sender As Object, e As EventArgs) Handles menuDeleteFolder.Click
         cFunDisp.FunctionValueDisplay(0)
-        cCommon.LogWrite("TreeViewからフォルダ" & cCommon.GetPathWithTreeView(CurrentPath) & "の削除", 0)
+        cCommon.LogWrite("TreeViewからフォルダ" & cCommon.GetPathWithTreeView(CurrentPath) & "の削除", CEnum.LogLvl.Outline)
         cTView.menustripDeleteFolder()
     End Sub
 
@@ -719,14 +719,14 @@ Partial Public Class FrmMain
         Static SpliterSpace As Integer = cSetting.SplitSpace
 
         If SplitContainer.Panel1Collapsed = False Then
-            cCommon.LogWrite("左ペイン非表示", 0)
+            cCommon.LogWrite("左ペイン非表示", CEnum.LogLvl.Outline)
             ' The current distance is saved before the pane is hidden, and set again once it shows.
             SpliterSpace = SplitContainer.SplitterDistance
             SplitContainer.Panel1Collapsed = True
             SplitContainer.Panel2Collapsed = False
             menuDisplay_LeftPaint_Nodisplay.Text = "左ペインを表示(&L)"
         Else
-            cCommon.LogWrite("左ペイン表示", 0)
+            cCommon.LogWrite("左ペイン表示", CEnum.LogLvl.Outline)
             SplitContainer.Panel1Collapsed = False
             SplitContainer.Panel2Collapsed = False
             SplitContainer.SplitterDistance = SpliterSpace
@@ -810,11 +810,11 @@ Partial Public Class FrmMain
     Private Sub menuDisplay_FunctionHelp_Click(sender As Object, e As EventArgs) Handles menuDisplay_FunctionHelp.Click
 
         If cFunDisp.FunctionDisplayFlag = True Then
-            cCommon.LogWrite("メニュー→表示→ファンクションボタンヘルプ非表示", 0)
+            cCommon.LogWrite("メニュー→表示→ファンクションボタンヘルプ非表示", CEnum.LogLvl.Outline)
             cFunDisp.FunctionDisplayFlag = False
             cSetting.FunctionDisplay = False
         Else
-            cCommon.LogWrite("メニュー→表示→ファンクションボタンヘルプ表示", 0)
+            cCommon.LogWrite("メニュー→表示→ファンクションボタンヘルプ表示", CEnum.LogLvl.Outline)
             cFunDisp.FunctionDisplayFlag = True
             cSetting.FunctionDisplay = True
             cFunDisp.FunctionValueDisplay(0)
