@@ -574,7 +574,7 @@ Partial Public Class FrmMain
             MessageDisplay("★★★新しいお知らせがあります★★★", True)
         Else
             MessageDisplay("起動しました。", False)
-            PlaySound(4)
+            PlaySound(CEnum.SoundEffect.Ready)
         End If
 
         ' The overlay image covers the tree while the previously used folder is restored.

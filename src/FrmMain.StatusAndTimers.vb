@@ -419,7 +419,7 @@ Partial Public Class FrmMain
             FSWatcher.Path = Path.GetFullPath(WatchePath)                  'Mono は \ 区切りのパスでは通知しない
             FSWatcher.EnableRaisingEvents = True
         Catch ex As IOException
-            PlaySound(5)
+            PlaySound(CEnum.SoundEffect.Warning)
             MessageDisplay("ファイルウォチャーでフォルダを読み取れません。", True)
             Exit Sub
         Catch ex As Exception
@@ -718,17 +718,17 @@ Partial Public Class FrmMain
         ' it.
         Monitor.Enter(Obj05)
         Select Case SoundNo
-            Case 1 '操作音
+            Case CEnum.SoundEffect.Cation '操作音
                 SoundFile = ExecPath & "SoundEffect\Cation.wav"
-            Case 2 '処理終了音
+            Case CEnum.SoundEffect.Fanfare '処理終了音
                 SoundFile = ExecPath & "SoundEffect\Fanfare.wav"
-            Case 3 'エラー音
+            Case CEnum.SoundEffect.Error 'エラー音
                 SoundFile = ExecPath & "SoundEffect\Error.wav"
-            Case 4 '処理開始音
+            Case CEnum.SoundEffect.Ready '処理開始音
                 SoundFile = ExecPath & "SoundEffect\Ready.wav"
-            Case 5 '警告音
+            Case CEnum.SoundEffect.Warning '警告音
                 SoundFile = ExecPath & "SoundEffect\Warning.wav"
-            Case 6 '問いかけ音
+            Case CEnum.SoundEffect.Question '問いかけ音
                 SoundFile = ExecPath & "SoundEffect\Question.wav"
             ' Numbers 7 to 9 and any other number leave SoundFile as Nothing. File.Exists then
             ' returns False and a system beep plays instead.
