@@ -196,16 +196,16 @@ Partial Public Class FrmMain
 
         ' ControlKey is 1 for Shift, 2 for Ctrl and 3 for Alt. When several modifiers are held,
         ' Shift wins over Ctrl, and Ctrl wins over Alt.
-        ControlKey = 0
+        ControlKey = CEnum.ControlKey.None
 
         If e.Shift Then
-            ControlKey = 1
+            ControlKey = CEnum.ControlKey.Shift
         ElseIf e.Control Then
-            ControlKey = 2
+            ControlKey = CEnum.ControlKey.Ctrl
         ElseIf e.Alt Then
-            ControlKey = 3
+            ControlKey = CEnum.ControlKey.Alt
         Else
-            ControlKey = 0
+            ControlKey = CEnum.ControlKey.None
         End If
 
         cFunDisp.FunctionValueDisplay(ControlKey)
@@ -216,7 +216,7 @@ Partial Public Class FrmMain
 
             Select Case ControlKey
 
-                Case 0
+                Case CEnum.ControlKey.None
                     Select Case e.KeyCode
                         Case Keys.Escape
                             ' While a discovery run is active, Escape cancels it. Otherwise it
@@ -259,7 +259,7 @@ Partial Public Class FrmMain
                             End If
                         Case Keys.Pause
                             cCommon.LogWrite("キー操作 画像比較", CEnum.LogLvl.Outline)
-                            cFunDisp.FunctionValueDisplay(0)
+                            cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
                             menuImageSearch.PerformClick()
 
                         Case Keys.F6
@@ -284,7 +284,7 @@ Partial Public Class FrmMain
 
                     End Select
 
-                Case 1
+                Case CEnum.ControlKey.Shift
 
                     Select Case e.KeyCode
 
@@ -304,7 +304,7 @@ Partial Public Class FrmMain
                             End If
                     End Select
 
-                Case 2
+                Case CEnum.ControlKey.Ctrl
 
                     Select Case e.KeyCode
 
@@ -322,7 +322,7 @@ Partial Public Class FrmMain
                             cThbnail.AllSelected()
 
                         Case Keys.H
-                            cFunDisp.FunctionValueDisplay(0)
+                            cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
                             Using f As New FrmActivity(Me)
                                 f.ShowDialog()
                             End Using
@@ -331,7 +331,7 @@ Partial Public Class FrmMain
                             cCommon.LogWrite("キー操作 クイック検索", CEnum.LogLvl.Outline)
                             menuImageQuickCompare.PerformClick()
                     End Select
-                Case 3
+                Case CEnum.ControlKey.Alt
                     Select Case e.KeyCode
                         Case Keys.Enter
 
@@ -358,7 +358,7 @@ Partial Public Class FrmMain
         ' in any other state resets the function key help to the plain state.
         If e.Alt = True AndAlso e.Shift = True AndAlso e.Control = True Then
         Else
-            ControlKey = 0
+            ControlKey = CEnum.ControlKey.None
             cFunDisp.FunctionValueDisplay(ControlKey)
         End If
     End Sub
@@ -448,7 +448,7 @@ Partial Public Class FrmMain
     '''</summary>
     Private Sub menuMakeFolder_Click(sender As Object, e As EventArgs) Handles menuMakeFolder.Click
 
-        cFunDisp.FunctionValueDisplay(0)
+        cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
         Using f As New FrmMakeFolder(Me)
             f.ParentFolder = cCommon.GetPathWithTreeView(CurrentPath)
             Dim Pos As Screen = DisplayScreen
@@ -461,7 +461,7 @@ Partial Public Class FrmMain
     End Sub
 
     Private Sub menuDeleteFolder_Click(sender As Object, e As EventArgs) Handles menuDeleteFolder.Click
-        cFunDisp.FunctionValueDisplay(0)
+        cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
         cCommon.LogWrite("TreeViewからフォルダ" & cCommon.GetPathWithTreeView(CurrentPath) & "の削除", CEnum.LogLvl.Outline)
         cTView.menustripDeleteFolder()
     End Sub
@@ -473,7 +473,7 @@ Partial Public Class FrmMain
     '''同一Folderが存在すればその旨の警告を行う
     '''</remarks>
     Private Sub menuFolderRename_Click(sender As Object, e As EventArgs) Handles menuRenameFolder.Click
-        cFunDisp.FunctionValueDisplay(0)
+        cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
         cTView.UpdateFolderName()
     End Sub
 #End Region
@@ -492,7 +492,7 @@ Partial Public Class FrmMain
 
         FileSystemWatcher_Stop()
 
-        cFunDisp.FunctionValueDisplay(0)
+        cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
         Using f As New FrmRename(Me)
             Dim Pos As Screen = DisplayScreen
             f.Location = Pos.Bounds.Location
@@ -733,7 +733,7 @@ Partial Public Class FrmMain
             menuDisplay_LeftPaint_Nodisplay.Text = "左ペインを非表示(&L)"
         End If
         cFunDisp.Display()
-        cFunDisp.FunctionValueDisplay(0)
+        cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
         cThbnail.ReDisplay()
 
     End Sub
@@ -817,7 +817,7 @@ Partial Public Class FrmMain
             cCommon.LogWrite("メニュー→表示→ファンクションボタンヘルプ表示", CEnum.LogLvl.Outline)
             cFunDisp.FunctionDisplayFlag = True
             cSetting.FunctionDisplay = True
-            cFunDisp.FunctionValueDisplay(0)
+            cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
         End If
         cThbnail.ReDisplay()
 
@@ -964,7 +964,7 @@ Partial Public Class FrmMain
         ' The watcher and scroll bar stay off for as long as the dialog is open, and both are
         ' restored after it closes.
         VScrollBar.Visible = False
-        cFunDisp.FunctionValueDisplay(0)
+        cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
         Using f As New FrmQuickSearch(Me)
             f.ShowDialog()
         End Using

@@ -526,7 +526,7 @@ Partial Public Class FrmMain
             ConnectMultiMonitor = True
 
         End If
-        ControlKey = 0
+        ControlKey = CEnum.ControlKey.None
 
         cCommon.InitImage()
 

@@ -19,7 +19,7 @@ Partial Public Class FrmMain
 
         VScrollBar.Visible = False
 
-        cFunDisp.FunctionValueDisplay(0)
+        cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
 
         Using frmCS As New FrmCompareSetting(Me)
             Dim d As Screen = DisplayScreen
