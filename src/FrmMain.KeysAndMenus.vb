@@ -557,8 +557,8 @@ Partial Public Class FrmMain
 
         ' SortOrder is 0 for ascending and 1 for descending. It is set before Sort because the
         ' comparer reads it. The OrderName index runs from 0 to 13 in ascending/descending pairs.
-        cThbnail.SortOrder = 0
-        SortOrderKind = cThbnail.OrderName(0)
+        cThbnail.SortOrder = CEnum.Order.ASC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.NameAsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortFileName)
         MyNameDisplay()
         cThbnail.Display()
@@ -567,8 +567,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Name_DSC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Name_DSC.Click
 
-        cThbnail.SortOrder = 1
-        SortOrderKind = cThbnail.OrderName(1)
+        cThbnail.SortOrder = CEnum.Order.DESC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.NameDes)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortFileName)
         MyNameDisplay()
         cThbnail.Display()
@@ -577,8 +577,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Hight_ASC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Hight_ASC.Click
 
-        cThbnail.SortOrder = 0
-        SortOrderKind = cThbnail.OrderName(2)
+        cThbnail.SortOrder = CEnum.Order.ASC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.HeightAsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortImageHeight)
         MyNameDisplay()
         cThbnail.Display()
@@ -587,8 +587,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Hight_DSC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Hight_DSC.Click
 
-        cThbnail.SortOrder = 1
-        SortOrderKind = cThbnail.OrderName(3)
+        cThbnail.SortOrder = CEnum.Order.DESC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.HeightDes)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortImageHeight)
         MyNameDisplay()
         cThbnail.Display()
@@ -597,8 +597,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Width_ASC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Width_ASC.Click
 
-        cThbnail.SortOrder = 0
-        SortOrderKind = cThbnail.OrderName(4)
+        cThbnail.SortOrder = CEnum.Order.ASC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.WidthAsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortImageWidth)
         MyNameDisplay()
         cThbnail.Display()
@@ -607,8 +607,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Width_DSC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Width_DSC.Click
 
-        cThbnail.SortOrder = 1
-        SortOrderKind = cThbnail.OrderName(5)
+        cThbnail.SortOrder = CEnum.Order.DESC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.WidthDsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortImageWidth)
         MyNameDisplay()
         cThbnail.Display()
@@ -617,8 +617,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Size_ASC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Size_ASC.Click
 
-        cThbnail.SortOrder = 0
-        SortOrderKind = cThbnail.OrderName(6)
+        cThbnail.SortOrder = CEnum.Order.ASC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.SizeAsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortFileSize)
         MyNameDisplay()
         cThbnail.Display()
@@ -627,8 +627,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Size_DSC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Size_DSC.Click
 
-        cThbnail.SortOrder = 1
-        SortOrderKind = cThbnail.OrderName(7)
+        cThbnail.SortOrder = CEnum.Order.DESC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.SizeDsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortFileSize)
         MyNameDisplay()
         cThbnail.Display()
@@ -637,8 +637,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Create_ASC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Create_ASC.Click
 
-        cThbnail.SortOrder = 0
-        SortOrderKind = cThbnail.OrderName(8)
+        cThbnail.SortOrder = CEnum.Order.ASC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.CreateAsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortFileCreeate)
         MyNameDisplay()
         cThbnail.Display()
@@ -647,8 +647,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Create_DSC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Create_DSC.Click
 
-        cThbnail.SortOrder = 1
-        SortOrderKind = cThbnail.OrderName(9)
+        cThbnail.SortOrder = CEnum.Order.DESC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.CreateDsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortFileCreeate)
         MyNameDisplay()
         cThbnail.Display()
@@ -657,8 +657,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Update_ASC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Update_ASC.Click
 
-        cThbnail.SortOrder = 0
-        SortOrderKind = cThbnail.OrderName(10)
+        cThbnail.SortOrder = CEnum.Order.ASC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.UpdateAsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortFileUpdate)
         MyNameDisplay()
         cThbnail.Display()
@@ -667,8 +667,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Update_DSC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Update_DSC.Click
 
-        cThbnail.SortOrder = 1
-        SortOrderKind = cThbnail.OrderName(11)
+        cThbnail.SortOrder = CEnum.Order.DESC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.UpdateDsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortFileUpdate)
         MyNameDisplay()
         cThbnail.Display()
@@ -677,8 +677,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_User_ASC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_User_ASC.Click
 
-        cThbnail.SortOrder = 0
-        SortOrderKind = cThbnail.OrderName(12)
+        cThbnail.SortOrder = CEnum.Order.ASC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.SpecalAsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortUserSpecial)
         MyNameDisplay()
         cThbnail.Display()
@@ -687,8 +687,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_User_DSC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_User_DSC.Click
 
-        cThbnail.SortOrder = 1
-        SortOrderKind = cThbnail.OrderName(13)
+        cThbnail.SortOrder = CEnum.Order.DESC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.SpecalDsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortUserSpecial)
         MyNameDisplay()
         cThbnail.Display()

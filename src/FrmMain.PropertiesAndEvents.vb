@@ -425,7 +425,7 @@ Partial Public Class FrmMain
         Act = New ActivityRec
 
         ' This uses cThbnail, so it must stay after the ClassThumbnail construction.
-        SortOrderKind = cThbnail.OrderName(0)  'Orderの初期値を一応セット
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.NameAsc)  'Orderの初期値を一応セット
 
         WorkDir = cCommon.PathForming(System.IO.Path.GetTempPath())
 
