@@ -764,27 +764,27 @@ Partial Public Class FrmMain
 
         ' Sizes are 1 small, 2 medium and 3 large. The same value goes to the thumbnail class, the
         ' form field and the settings.
-        ImageSizeSet(3)
-        ThumbnailSize = 3
-        cSetting.PicBoxSize = 3
+        ImageSizeSet(CEnum.ThumbnailBoxSize.Large)
+        ThumbnailSize = CEnum.ThumbnailBoxSize.Large
+        cSetting.PicBoxSize = CEnum.ThumbnailBoxSize.Large
         cThbnail.VScroolDisplay()
 
     End Sub
 
     Private Sub menuDisplay_ImageSize_Medium_Click(sender As Object, e As EventArgs) Handles menuDisplay_ImageSize_Medium.Click
 
-        ImageSizeSet(2)
-        ThumbnailSize = 2
-        cSetting.PicBoxSize = 2
+        ImageSizeSet(CEnum.ThumbnailBoxSize.Medium)
+        ThumbnailSize = CEnum.ThumbnailBoxSize.Medium
+        cSetting.PicBoxSize = CEnum.ThumbnailBoxSize.Medium
         cThbnail.VScroolDisplay()
 
     End Sub
 
     Private Sub menuDisplay_ImageSize_Small_Click(sender As Object, e As EventArgs) Handles menuDisplay_ImageSize_Small.Click
 
-        ImageSizeSet(1)
-        ThumbnailSize = 1
-        cSetting.PicBoxSize = 1
+        ImageSizeSet(CEnum.ThumbnailBoxSize.Small)
+        ThumbnailSize = CEnum.ThumbnailBoxSize.Small
+        cSetting.PicBoxSize = CEnum.ThumbnailBoxSize.Small
         cThbnail.VScroolDisplay()
 
     End Sub

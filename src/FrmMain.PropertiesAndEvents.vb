@@ -372,7 +372,7 @@ Partial Public Class FrmMain
         MonitorResolution = ""
         OldMonitorResolutionFlag = ""
 
-        ThumbnailSize = 2
+        ThumbnailSize = CEnum.ThumbnailBoxSize.Medium
         DateFormat = {"yyyy/MM/dd HH:mm:ss",
                       "HH:mm:ss",
                       "yyyy/MM/dd",
