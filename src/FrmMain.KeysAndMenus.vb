@@ -300,7 +300,7 @@ Partial Public Class FrmMain
                                 Dim ID As Long = CLng(cThbnail.ImageBox(TargetImage).Tag)
                                 Dim File As String = cCommon.PathDeForming(cDB.GetImageFullPathByID(ID, 255))
 
-                                Call ExecStart(0, File)
+                                Call ExecStart(CEnum.ExecKind.ExternalProgram, File)
                             End If
                     End Select
 
@@ -340,7 +340,7 @@ Partial Public Class FrmMain
                             Dim ID As Long = CLng(cThbnail.ImageBox(TargetImage).Tag)
                             Dim File As String = cCommon.PathDeForming(cDB.GetImageFullPathByID(ID, 255))
 
-                            Call ExecStart(1, File)
+                            Call ExecStart(CEnum.ExecKind.ExtentionLink, File)
 
                             Exit Sub
 

@@ -772,11 +772,11 @@ Partial Public Class FrmMain
         Dim Filename As String = String.Empty
 
         Select Case Kind
-            Case 0  'イメージアプリの起動
+            Case CEnum.ExecKind.ExternalProgram  'イメージアプリの起動
                 ' ExternalProgramPath must contain at least one "|". The second field is the
                 ' program path.
                 Filename = Split(cMoveFolder.ExternalProgramPath, "|")(1)
-            Case 1
+            Case CEnum.ExecKind.ExtentionLink
             Case 2
             Case 3
             Case 4
@@ -785,22 +785,22 @@ Partial Public Class FrmMain
             Case 7
             Case 8
             Case 9
-            Case 10
-            Case 11
-            Case 12
-            Case 13
-            Case 14
-            Case 15
-            Case 16
-            Case 17
-            Case 18
-            Case 19
-            Case 20
-            Case 21
-            Case 22
-            Case 23
-            Case 24
-            Case 100 'シャットダウン
+            Case CEnum.ExecKind.Help_Global
+            Case CEnum.ExecKind.Help_Main
+            Case CEnum.ExecKind.Help_Compare
+            Case CEnum.ExecKind.Help_CompareSetting
+            Case CEnum.ExecKind.Help_BadabaseMaintenance
+            Case CEnum.ExecKind.Help_DatabaseSetting
+            Case CEnum.ExecKind.Help_ImportConfig
+            Case CEnum.ExecKind.Help_License
+            Case CEnum.ExecKind.Help_MakeDirectory
+            Case CEnum.ExecKind.Help_Propaty
+            Case CEnum.ExecKind.Help_QuickSearch
+            Case CEnum.ExecKind.Help_RenameByFolder
+            Case CEnum.ExecKind.Help_RenameSingle
+            Case CEnum.ExecKind.Help_ScrollSpeed
+            Case CEnum.ExecKind.Help_SlidshowSetting
+            Case CEnum.ExecKind.ShutDown 'シャットダウン
                 Filename = "shutdown.exe"
         End Select
 
@@ -810,7 +810,7 @@ Partial Public Class FrmMain
 
         ' Kinds 0 and 100 start the program directly with no window. Every other kind hands only
         ' Argument to the shell (ShellOpen), and kinds 1 to 24 set no file name.
-        If Kind = 0 Or Kind = 100 Then
+        If Kind = CEnum.ExecKind.ExternalProgram Or Kind = CEnum.ExecKind.ShutDown Then
             Dim ps As New ProcessStartInfo With {
             .FileName = Filename,
             .Arguments = Argument,
