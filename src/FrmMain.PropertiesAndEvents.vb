@@ -429,7 +429,7 @@ Partial Public Class FrmMain
 
         WorkDir = cCommon.PathForming(System.IO.Path.GetTempPath())
 
-        DiscoverAfterDisposal = 0
+        DiscoverAfterDisposal = CEnum.AfterDisposal.None
         Get_CommandLine_Args()
 
     End Sub
@@ -648,7 +648,7 @@ Partial Public Class FrmMain
         If e.CloseReason = CloseReason.WindowsShutDown Then
             'Windowｓのシャットダウンに伴う終了の場合は無視
         Else
-            If DiscoverAfterDisposal <> 0 Then
+            If DiscoverAfterDisposal <> CEnum.AfterDisposal.None Then
                 '後処理実行中の終了の場合は無視'
             Else
 
@@ -892,7 +892,7 @@ Partial Public Class FrmMain
 
         ' Resetting DiscoverAfterDisposal makes FormClosing ask for confirmation again. If
         ' discover is not running, CancelRequestErase is set as well.
-        DiscoverAfterDisposal = 0
+        DiscoverAfterDisposal = CEnum.AfterDisposal.None
         cDiscover.CancelAction = True
         cCommon.LogWrite("画像取込みキャンセルボタンが押された", CEnum.LogLvl.Outline)
 
