@@ -61,7 +61,7 @@ Partial Public Class FrmMain
         If (Not cSlidshow Is Nothing) Then
             cSlidshow = Nothing
         End If
-        cSlidshow = New ClassSlidshow(Me, 0)
+        cSlidshow = New ClassSlidshow(Me, CEnum.SlidshowTarget.Current)
         cSlidshow.Init()
 
     End Sub
@@ -70,7 +70,7 @@ Partial Public Class FrmMain
         If (Not cSlidshow Is Nothing) Then
             cSlidshow = Nothing
         End If
-        cSlidshow = New ClassSlidshow(Me, 1)
+        cSlidshow = New ClassSlidshow(Me, CEnum.SlidshowTarget.AllImages)
         cSlidshow.Init()
     End Sub
 
