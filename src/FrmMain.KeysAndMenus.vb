@@ -382,7 +382,7 @@ Partial Public Class FrmMain
                 ' with Pich at 120, two events of -60 give -120 and scroll down 3 rows.
                 Dim d As Integer = Math.Abs(Dlt)
                 If d >= Pich Then
-                    Dim ct As Integer = CInt(Int(d / 120))
+                    Dim ct As Integer = CInt(Int(d / Pich))
                     Dim Moveval As Integer
                     ' A negative delta means the wheel was turned toward the user, so the view
                     ' moves down, clamped to the last full-page top row.
