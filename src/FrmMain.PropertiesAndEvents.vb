@@ -28,22 +28,22 @@ Partial Public Class FrmMain
     End Property   '最大登録数オーバーフラグ'
     Public WriteOnly Property TotalImageFileAddDelete As Long  '総画像登録数'
         Set(value As Long)
-            ' TotalFiles is changed under Obj06 so that concurrent adds and deletes from several
+            ' TotalFiles is changed under TotalFilesLock so that concurrent adds and deletes from several
             ' threads are not lost. Pass a negative value to subtract. The display is refreshed
             ' after the lock is released.
-            Threading.Monitor.Enter(Obj06)
+            Threading.Monitor.Enter(TotalFilesLock)
             TotalFiles += value
-            Threading.Monitor.Exit(Obj06)
+            Threading.Monitor.Exit(TotalFilesLock)
             TotalFilesDisplay()
         End Set
     End Property
     Public WriteOnly Property FolderAddDeleteCount As Integer
         Set(value As Integer)
-            ' As with the file count, the folder display is refreshed after Obj03 is released: it
-            ' Invokes the UI thread, which may itself be waiting for Obj03 (GetFolderNumber).
-            Threading.Monitor.Enter(Obj03)
+            ' As with the file count, the folder display is refreshed after TotalFoldersLock is released: it
+            ' Invokes the UI thread, which may itself be waiting for TotalFoldersLock (GetFolderNumber).
+            Threading.Monitor.Enter(TotalFoldersLock)
             TotalFolders += value
-            Threading.Monitor.Exit(Obj03)
+            Threading.Monitor.Exit(TotalFoldersLock)
             TolaFoldersCountDislay()
         End Set
     End Property
@@ -361,10 +361,10 @@ Partial Public Class FrmMain
 
         Obj01 = New Object
         Obj02 = New Object
-        Obj03 = New Object
+        TotalFoldersLock = New Object
         Obj04 = New Object
-        Obj05 = New Object
-        Obj06 = New Object
+        SoundLock = New Object
+        TotalFilesLock = New Object
 
         _menuEnableChange = True
         Dlt = 0

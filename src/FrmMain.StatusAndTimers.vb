@@ -714,9 +714,9 @@ Partial Public Class FrmMain
         If cSysConfig.Silent = True Then Exit Sub
         Dim SoundFile As String = Nothing
 
-        ' Obj05 serializes sound selection and playback across threads. Both exit paths release
+        ' SoundLock serializes sound selection and playback across threads. Both exit paths release
         ' it.
-        Monitor.Enter(Obj05)
+        Monitor.Enter(SoundLock)
         Select Case SoundNo
             Case CEnum.SoundEffect.Cation '操作音
                 SoundFile = ExecPath & "SoundEffect\Cation.wav"
@@ -738,11 +738,11 @@ Partial Public Class FrmMain
         End Select
         If File.Exists(SoundFile) = False Then
             Beep()
-            Monitor.Exit(Obj05)
+            Monitor.Exit(SoundLock)
             Exit Sub
         End If
         My.Computer.Audio.Play(SoundFile, AudioPlayMode.Background)
-        Monitor.Exit(Obj05)
+        Monitor.Exit(SoundLock)
     End Sub
 
     Public Function MaxFolderFlag() As Boolean

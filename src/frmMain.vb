@@ -142,10 +142,10 @@ Partial Public Class FrmMain
     ''' </summary>
     Private ReadOnly Obj01 As Object
     Private ReadOnly Obj02 As Object
-    Private ReadOnly Obj03 As Object
+    Private ReadOnly TotalFoldersLock As Object
     Private ReadOnly Obj04 As Object
-    Private ReadOnly Obj05 As Object
-    Private ReadOnly Obj06 As Object
+    Private ReadOnly SoundLock As Object
+    Private ReadOnly TotalFilesLock As Object
 
     Private _menuEnableChange As Boolean
 

@@ -100,9 +100,9 @@ Public Class ImageDataTests
         ' UI thread, which takes that lock in GetFolderNumber
         Dim Count = Task.Run(Sub() f.FolderAddDeleteCount = 0)
         Thread.Sleep(300)
-        Dim Obj03 As Object = GetType(FrmMain).GetField("Obj03", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
-        Assert.True(Monitor.TryEnter(Obj03, 5000))
-        Monitor.Exit(Obj03)
+        Dim TotalFoldersLock As Object = GetType(FrmMain).GetField("TotalFoldersLock", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)
+        Assert.True(Monitor.TryEnter(TotalFoldersLock, 5000))
+        Monitor.Exit(TotalFoldersLock)
         WaitFor(Function() Count.IsCompleted)
     End Sub
 
