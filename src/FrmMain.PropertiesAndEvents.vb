@@ -562,10 +562,10 @@ Partial Public Class FrmMain
 
         ' System.Threading.Timer calls TimerDisplay on a thread-pool thread, first at once and
         ' then every 1000 ms.
-        time = New Threading.Timer(New Threading.TimerCallback(AddressOf TimerDisplay))
+        DisplayTimer = New Threading.Timer(New Threading.TimerCallback(AddressOf TimerDisplay))
 
         '最初にStatusBarのTimeとFreeMemをタイマーにより更新'
-        time.Change(0, 1000)
+        DisplayTimer.Change(0, 1000)
 
         cWeb.GetNews()
 
@@ -689,8 +689,8 @@ Partial Public Class FrmMain
         End If
         ' Stopping and disposing the timer does not stop a callback that is already running; it
         ' can still finish after Dispose.
-        time.Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)
-        time.Dispose()
+        DisplayTimer.Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)
+        DisplayTimer.Dispose()
 
         EndFlag = True  'タイマー用'
         If cBackCleaner.isRun Then

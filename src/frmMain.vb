@@ -107,7 +107,7 @@ Partial Public Class FrmMain
     ''' to controls must go through Invoke or BeginInvoke. Holding it in a field also stops the
     ''' timer from being garbage collected, which would silently end the callbacks.
     ''' </summary>
-    Dim time As System.Threading.Timer
+    Dim DisplayTimer As System.Threading.Timer
 
     Dim targetOld As TreeNode
     ''' <summary>

@@ -215,7 +215,7 @@ Partial Public Class JobsTests
         MakeImage(Path.Combine(Pics, "p1.jpg"), 1)
         OpenFolder(Pics)
         ' as FrmMain_Load and a Single import leave them: the 1 s timer, the cleaner, the start time
-        GetType(FrmMain).GetField("time", Flags).SetValue(f, New Threading.Timer(Sub(s) Return))
+        GetType(FrmMain).GetField("DisplayTimer", Flags).SetValue(f, New Threading.Timer(Sub(s) Return))
         f.StartBackgroudCleaner()
         f.Act.StartTime = Now.AddMinutes(-1)
         f.DiscoverAfterDisposal = 0
