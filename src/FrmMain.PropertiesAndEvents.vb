@@ -370,7 +370,7 @@ Partial Public Class FrmMain
         Dlt = 0
         OldTime = ""
         MonitorResolution = ""
-        OldMonitorResolutionFlag = ""
+        OldMonitorResolution = ""
 
         ThumbnailSize = CEnum.ThumbnailBoxSize.Medium
         DateFormat = {"yyyy/MM/dd HH:mm:ss",
@@ -609,29 +609,29 @@ Partial Public Class FrmMain
         Dim dsp As Screen = Screen.FromControl(Me)
 
         ' Either dimension above 2000 pixels counts as "4K" and gets the larger font.
-        ' OldMonitorResolutionFlag starts as "", so the first Move always applies a font. Later
+        ' OldMonitorResolution starts as "", so the first Move always applies a font. Later
         ' moves within the same class return early and skip the status bar and function display
         ' relayout.
         If dsp.Bounds.Width > 2000 Or dsp.Bounds.Height > 2000 Then
-            If Me.OldMonitorResolutionFlag = "4K" Then
+            If Me.OldMonitorResolution = "4K" Then
                 Return
             Else
                 MonitorResolution = "4K"
 
                 TView.Font = lFont
                 menuBar.Font = lFont
-                Me.OldMonitorResolutionFlag = "4K"
+                Me.OldMonitorResolution = "4K"
 
             End If
         Else
-            If Me.OldMonitorResolutionFlag = "2K" Then
+            If Me.OldMonitorResolution = "2K" Then
                 Return
             Else
                 MonitorResolution = "2K"
 
                 TView.Font = bFont
                 menuBar.Font = bFont
-                Me.OldMonitorResolutionFlag = "2K"
+                Me.OldMonitorResolution = "2K"
 
             End If
         End If

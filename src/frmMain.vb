@@ -155,7 +155,7 @@ Partial Public Class FrmMain
 
     Public MonitorResolution As String
 
-    Dim OldMonitorResolutionFlag As String
+    Dim OldMonitorResolution As String
 
     Public ThumbnailSize As Integer
 
