@@ -703,8 +703,8 @@ Partial Public Class FrmMain
         If e.CloseReason = CloseReason.WindowsShutDown Then
         Else
             If cImageCompare.NearImageUpdateFlag Then
-                Using My As New frmSaveCompareCache(Me)
-                    My.ShowDialog()
+                Using f As New frmSaveCompareCache(Me)
+                    f.ShowDialog()
                 End Using
             End If
         End If
@@ -943,11 +943,11 @@ Partial Public Class FrmMain
             ' In recursive mode the confirmation dialog opens at the top-left of the screen the
             ' form is on. Cancelling falls back to Single mode and unlocks the menus. Confirming
             ' locks the menus and shows the overlay image before the search starts.
-            Using My As New FrmAfterDiscover(Me)
+            Using f As New FrmAfterDiscover(Me)
                 Dim sc As Screen = DisplayScreen
-                My.Location = sc.Bounds.Location
-                My.ShowDialog()   '確認のためのフォーム表示'
-                If My.CancelAction Then
+                f.Location = sc.Bounds.Location
+                f.ShowDialog()   '確認のためのフォーム表示'
+                If f.CancelAction Then
                     stsCancel.BackColor = SystemColors.Control
                     stsSearchMode.Text = "Single"
                     stsCancel.Enabled = False

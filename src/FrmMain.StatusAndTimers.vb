@@ -491,16 +491,16 @@ Partial Public Class FrmMain
     ''' </summary>
     Private Sub TimerTViewMouseOver_Tick(sender As Object, e As EventArgs) Handles TimerTViewMouseOver.Tick
         TimerTViewMouseOver.Enabled = False
-        Dim Ntd As TreeNode
+        Dim PointedNode As TreeNode
         With TView
-            Ntd = .GetNodeAt(.PointToClient(New Point(Cursor.Position.X, Cursor.Position.Y)))
+            PointedNode = .GetNodeAt(.PointToClient(New Point(Cursor.Position.X, Cursor.Position.Y)))
         End With
 
-        If IsNothing(Ntd) = True Then Exit Sub
+        If IsNothing(PointedNode) = True Then Exit Sub
 
         If targetOld Is Nothing = False Then
-            If targetOld.FullPath = Ntd.FullPath Then
-                Ntd.Expand()
+            If targetOld.FullPath = PointedNode.FullPath Then
+                PointedNode.Expand()
             End If
         End If
     End Sub
