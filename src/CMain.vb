@@ -71,21 +71,21 @@ Public Class CMain
     ''' <param name="extraMessage"></param>
     Public Shared Sub ShowErrorMessage(ByVal ex As Exception, ByVal extraMessage As String)
         Dim mes As String
-        Dim cos As String()
-        Dim ss As String()
+        Dim messageLines As String()
+        Dim stackLines As String()
         '表示するメッセージ
         mes = "エラーが発生しました。。" & vbLf & "ご迷惑をお掛け致します" & vbLf & vbLf & "【エラー内容】" & vbLf & ex.Message
         ' The message and stack are split so that each line becomes its own indented log entry.
-        cos = Split(ex.Message, vbNewLine)
-        ss = Split(ex.StackTrace, vbNewLine)
+        messageLines = Split(ex.Message, vbNewLine)
+        stackLines = Split(ex.StackTrace, vbNewLine)
         fMain.cCommon.LogWrite(extraMessage, CEnum.LogLvl.Outline)
         fMain.cCommon.LogWrite("エラーが発生しました。", CEnum.LogLvl.Outline)
         fMain.cCommon.LogWrite("【エラー内容】", CEnum.LogLvl.Outline)
-        For Each s As String In cos
+        For Each s As String In messageLines
             fMain.cCommon.LogWrite("   " & s, CEnum.LogLvl.Outline)
         Next
         fMain.cCommon.LogWrite("【スタックトレース】", CEnum.LogLvl.Outline)
-        For Each s As String In ss
+        For Each s As String In stackLines
             fMain.cCommon.LogWrite("   " & s, CEnum.LogLvl.Outline)
         Next
         'MessageBoxを表示する
