@@ -451,9 +451,8 @@ Partial Public Class FrmMain
         cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
         Using f As New FrmMakeFolder(Me)
             f.ParentFolder = cCommon.GetPathWithTreeView(CurrentPath)
-            Dim Pos As Screen = DisplayScreen
             ' The dialog opens at the top-left corner of DisplayScreen.
-            f.Location = Pos.Bounds.Location
+            f.Location = DisplayScreen.Bounds.Location
 
             f.ShowDialog()
         End Using
@@ -494,8 +493,7 @@ Partial Public Class FrmMain
 
         cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
         Using f As New FrmRename(Me)
-            Dim Pos As Screen = DisplayScreen
-            f.Location = Pos.Bounds.Location
+            f.Location = DisplayScreen.Bounds.Location
 
             f.ShowDialog()
             ' The view is redrawn only when the dialog reports that names were changed.
@@ -517,8 +515,7 @@ Partial Public Class FrmMain
             Exit Sub
         Else
             Using f As New FrmAfterDiscover(Me)
-                Dim Pos As Screen = DisplayScreen
-                f.Location = Pos.Bounds.Location
+                f.Location = DisplayScreen.Bounds.Location
 
                 f.ShowDialog()
                 ' Cancelling the confirmation returns before any part of the UI is locked.
@@ -748,8 +745,7 @@ Partial Public Class FrmMain
             f.InfoDisplay()
 
             'Screen位置
-            Dim Pos As Screen = DisplayScreen
-            f.Location = Pos.Bounds.Location
+            f.Location = DisplayScreen.Bounds.Location
 
             f.ShowDialog()
 
@@ -936,9 +932,7 @@ Partial Public Class FrmMain
     Private Sub menu_system_setting_Click(sender As Object, e As EventArgs) Handles menu_system_setting.Click
 
         Using f As New FrmEviroment(Me)
-            Dim Pos As Screen
-            Pos = DisplayScreen
-            f.Location = Pos.Bounds.Location
+            f.Location = DisplayScreen.Bounds.Location
             f.ShowDialog()
         End Using
 

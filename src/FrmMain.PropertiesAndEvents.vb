@@ -818,8 +818,7 @@ Partial Public Class FrmMain
         Else
             mPath = cCommon.PathDeForming(CurrentPath)
         End If
-        Dim VerInfo As String = cCommon.GetVersion
-        Me.Text = "ZALVERO " & VerInfo & "   " & EditionName & "　　" & mPath & "  " & SortOrderKind
+        Me.Text = "ZALVERO " & cCommon.GetVersion & "   " & EditionName & "　　" & mPath & "  " & SortOrderKind
 
     End Sub
 
@@ -944,8 +943,7 @@ Partial Public Class FrmMain
             ' form is on. Cancelling falls back to Single mode and unlocks the menus. Confirming
             ' locks the menus and shows the overlay image before the search starts.
             Using f As New FrmAfterDiscover(Me)
-                Dim sc As Screen = DisplayScreen
-                f.Location = sc.Bounds.Location
+                f.Location = DisplayScreen.Bounds.Location
                 f.ShowDialog()   '確認のためのフォーム表示'
                 If f.CancelAction Then
                     stsCancel.BackColor = SystemColors.Control

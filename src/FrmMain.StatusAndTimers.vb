@@ -22,8 +22,7 @@ Partial Public Class FrmMain
         cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
 
         Using frmCS As New FrmCompareSetting(Me)
-            Dim d As Screen = DisplayScreen
-            frmCS.Location = d.Bounds.Location
+            frmCS.Location = DisplayScreen.Bounds.Location
             frmCS.ShowDialog()
             ' When no node was chosen, watching resumes and the method returns without counting a
             ' comparison.
@@ -86,8 +85,7 @@ Partial Public Class FrmMain
 
     Private Sub menuHelp_Version_Click(sender As Object, e As EventArgs) Handles menuHelp_Version.Click
         Using f As New FrmVersion(Me)
-            Dim d As Screen = DisplayScreen
-            f.Location = d.Bounds.Location
+            f.Location = DisplayScreen.Bounds.Location
             f.ShowDialog()
         End Using
     End Sub
@@ -343,8 +341,7 @@ Partial Public Class FrmMain
 
     Private Sub NotifyIcon(ByVal Flag As Boolean)
         Try
-            Dim f = Flag
-            If f = True Then
+            If Flag = True Then
                 Invoke(Sub()
                            stsNotify.Enabled = True
                        End Sub)
@@ -682,8 +679,7 @@ Partial Public Class FrmMain
 
         ' An ZALVERO schema below 1.0 is migrated to 1.0 before use.
         If ZALVEROVersion < 1.0F Then
-            Dim Result As Boolean = cDB.VersionUpMother(1.0F, ZALVEROVersion)
-            If Result = False Then
+            If cDB.VersionUpMother(1.0F, ZALVEROVersion) = False Then
                 MessageBox.Show("IMCデータベースのバージョンアップに失敗しました。。", "IMCデータベースのバージョンアップ", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End
             End If
