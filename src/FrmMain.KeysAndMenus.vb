@@ -28,7 +28,7 @@ Partial Public Class FrmMain
         Dim DropToNode As TreeNode = Tv.GetNodeAt(Tv.PointToClient(New Point(e.X, e.Y)))
 
         If Not DropToNode Is Nothing Then
-            cCommon.LogWrite(cCommon.GetPathWithTreeView(DropToNode.FullPath) & "にドロップが発生", 0)
+            cCommon.LogWrite(cCommon.GetPathWithTreeView(DropToNode.FullPath) & "にドロップが発生", CEnum.LogLvl.Outline)
         End If
 
         ' The drag picture goes whether the drop is taken or refused.
@@ -76,7 +76,7 @@ Partial Public Class FrmMain
 
         If Not DropToNode Is Nothing Then
             'ドロップ先のTreeNodeのテキストを表示
-            cCommon.LogWrite(cCommon.GetPathWithTreeView(DropToNode.FullPath) & "でドラッグリーブが発生", 0)
+            cCommon.LogWrite(cCommon.GetPathWithTreeView(DropToNode.FullPath) & "でドラッグリーブが発生", CEnum.LogLvl.Outline)
         End If
 
         ' The highlight is cleared and the hover timer stopped only when a node was highlighted.
@@ -196,16 +196,16 @@ Partial Public Class FrmMain
 
         ' ControlKey is 1 for Shift, 2 for Ctrl and 3 for Alt. When several modifiers are held,
         ' Shift wins over Ctrl, and Ctrl wins over Alt.
-        ControlKey = 0
+        ControlKey = CEnum.ControlKey.None
 
         If e.Shift Then
-            ControlKey = 1
+            ControlKey = CEnum.ControlKey.Shift
         ElseIf e.Control Then
-            ControlKey = 2
+            ControlKey = CEnum.ControlKey.Ctrl
         ElseIf e.Alt Then
-            ControlKey = 3
+            ControlKey = CEnum.ControlKey.Alt
         Else
-            ControlKey = 0
+            ControlKey = CEnum.ControlKey.None
         End If
 
         cFunDisp.FunctionValueDisplay(ControlKey)
@@ -216,7 +216,7 @@ Partial Public Class FrmMain
 
             Select Case ControlKey
 
-                Case 0
+                Case CEnum.ControlKey.None
                     Select Case e.KeyCode
                         Case Keys.Escape
                             ' While a discovery run is active, Escape cancels it. Otherwise it
@@ -229,19 +229,19 @@ Partial Public Class FrmMain
                             End If
                         Case Keys.Home
                             If VScrollBar.Visible Then
-                                cCommon.LogWrite("キー操作 ページ先頭に移動", 0)
+                                cCommon.LogWrite("キー操作 ページ先頭に移動", CEnum.LogLvl.Outline)
                                 VScrollBar.Value = 0
                             End If
                         Case Keys.End
                             If VScrollBar.Visible Then
-                                cCommon.LogWrite("キー操作 ページ末尾に移動", 0)
+                                cCommon.LogWrite("キー操作 ページ末尾に移動", CEnum.LogLvl.Outline)
                                 ' Maximum - RowNum + 1 is the top row at which the last page is
                                 ' full. For example, Maximum 50 with RowNum 6 gives 45.
                                 VScrollBar.Value = VScrollBar.Maximum - cThbnail.RowNum + 1
                             End If
                         Case Keys.PageUp
                             If VScrollBar.Visible Then
-                                cCommon.LogWrite("キー操作 前ページに移動", 0)
+                                cCommon.LogWrite("キー操作 前ページに移動", CEnum.LogLvl.Outline)
                                 Dim cVal As Integer = VScrollBar.Value - cThbnail.RowNum
                                 ' Moving back a page from a row near the top is clamped to row 0.
                                 If cVal < 0 Then cVal = 0
@@ -249,7 +249,7 @@ Partial Public Class FrmMain
                             End If
                         Case Keys.PageDown
                             If VScrollBar.Visible = True AndAlso VScrollBar.Visible Then
-                                cCommon.LogWrite("キー操作 次のページに移動", 0)
+                                cCommon.LogWrite("キー操作 次のページに移動", CEnum.LogLvl.Outline)
                                 Dim MaxVal As Integer = VScrollBar.Maximum - cThbnail.RowNum + 1
                                 Dim cVal As Integer = VScrollBar.Value + cThbnail.RowNum
                                 ' Moving forward a page is clamped to the same last-page top row
@@ -258,8 +258,8 @@ Partial Public Class FrmMain
                                 VScrollBar.Value = cVal
                             End If
                         Case Keys.Pause
-                            cCommon.LogWrite("キー操作 画像比較", 0)
-                            cFunDisp.FunctionValueDisplay(0)
+                            cCommon.LogWrite("キー操作 画像比較", CEnum.LogLvl.Outline)
+                            cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
                             menuImageSearch.PerformClick()
 
                         Case Keys.F6
@@ -279,12 +279,12 @@ Partial Public Class FrmMain
 
 
                         Case Keys.F8
-                            cCommon.LogWrite("キー操作 画像比較", 0)
+                            cCommon.LogWrite("キー操作 画像比較", CEnum.LogLvl.Outline)
                             menuImageSearch.PerformClick()
 
                     End Select
 
-                Case 1
+                Case CEnum.ControlKey.Shift
 
                     Select Case e.KeyCode
 
@@ -300,11 +300,11 @@ Partial Public Class FrmMain
                                 Dim ID As Long = CLng(cThbnail.ImageBox(TargetImage).Tag)
                                 Dim File As String = cCommon.PathDeForming(cDB.GetImageFullPathByID(ID, 255))
 
-                                Call ExecStart(0, File)
+                                Call ExecStart(CEnum.ExecKind.ExternalProgram, File)
                             End If
                     End Select
 
-                Case 2
+                Case CEnum.ControlKey.Ctrl
 
                     Select Case e.KeyCode
 
@@ -313,7 +313,7 @@ Partial Public Class FrmMain
 
 
                             'ThumbnailListにあってイメージコントロールがある状態のものすべてを選択状態とする
-                            cCommon.LogWrite("キー操作 全選択", 0)
+                            cCommon.LogWrite("キー操作 全選択", CEnum.LogLvl.Outline)
 
                             ' Handled stops Ctrl+A from also reaching the focused control. Focus
                             ' moves to the thumbnail panel before every item is selected.
@@ -322,16 +322,16 @@ Partial Public Class FrmMain
                             cThbnail.AllSelected()
 
                         Case Keys.H
-                            cFunDisp.FunctionValueDisplay(0)
+                            cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
                             Using f As New FrmActivity(Me)
                                 f.ShowDialog()
                             End Using
 
                         Case Keys.F8 'クイック検索
-                            cCommon.LogWrite("キー操作 クイック検索", 0)
+                            cCommon.LogWrite("キー操作 クイック検索", CEnum.LogLvl.Outline)
                             menuImageQuickCompare.PerformClick()
                     End Select
-                Case 3
+                Case CEnum.ControlKey.Alt
                     Select Case e.KeyCode
                         Case Keys.Enter
 
@@ -340,7 +340,7 @@ Partial Public Class FrmMain
                             Dim ID As Long = CLng(cThbnail.ImageBox(TargetImage).Tag)
                             Dim File As String = cCommon.PathDeForming(cDB.GetImageFullPathByID(ID, 255))
 
-                            Call ExecStart(1, File)
+                            Call ExecStart(CEnum.ExecKind.ExtentionLink, File)
 
                             Exit Sub
 
@@ -358,7 +358,7 @@ Partial Public Class FrmMain
         ' in any other state resets the function key help to the plain state.
         If e.Alt = True AndAlso e.Shift = True AndAlso e.Control = True Then
         Else
-            ControlKey = 0
+            ControlKey = CEnum.ControlKey.None
             cFunDisp.FunctionValueDisplay(ControlKey)
         End If
     End Sub
@@ -382,7 +382,7 @@ Partial Public Class FrmMain
                 ' with Pich at 120, two events of -60 give -120 and scroll down 3 rows.
                 Dim d As Integer = Math.Abs(Dlt)
                 If d >= Pich Then
-                    Dim ct As Integer = CInt(Int(d / 120))
+                    Dim ct As Integer = CInt(Int(d / Pich))
                     Dim Moveval As Integer
                     ' A negative delta means the wheel was turned toward the user, so the view
                     ' moves down, clamped to the last full-page top row.
@@ -448,12 +448,11 @@ Partial Public Class FrmMain
     '''</summary>
     Private Sub menuMakeFolder_Click(sender As Object, e As EventArgs) Handles menuMakeFolder.Click
 
-        cFunDisp.FunctionValueDisplay(0)
+        cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
         Using f As New FrmMakeFolder(Me)
             f.ParentFolder = cCommon.GetPathWithTreeView(CurrentPath)
-            Dim Pos As Screen = DisplayScreen
             ' The dialog opens at the top-left corner of DisplayScreen.
-            f.Location = Pos.Bounds.Location
+            f.Location = DisplayScreen.Bounds.Location
 
             f.ShowDialog()
         End Using
@@ -461,8 +460,8 @@ Partial Public Class FrmMain
     End Sub
 
     Private Sub menuDeleteFolder_Click(sender As Object, e As EventArgs) Handles menuDeleteFolder.Click
-        cFunDisp.FunctionValueDisplay(0)
-        cCommon.LogWrite("TreeViewからフォルダ" & cCommon.GetPathWithTreeView(CurrentPath) & "の削除", 0)
+        cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
+        cCommon.LogWrite("TreeViewからフォルダ" & cCommon.GetPathWithTreeView(CurrentPath) & "の削除", CEnum.LogLvl.Outline)
         cTView.menustripDeleteFolder()
     End Sub
 
@@ -473,7 +472,7 @@ Partial Public Class FrmMain
     '''同一Folderが存在すればその旨の警告を行う
     '''</remarks>
     Private Sub menuFolderRename_Click(sender As Object, e As EventArgs) Handles menuRenameFolder.Click
-        cFunDisp.FunctionValueDisplay(0)
+        cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
         cTView.UpdateFolderName()
     End Sub
 #End Region
@@ -492,10 +491,9 @@ Partial Public Class FrmMain
 
         FileSystemWatcher_Stop()
 
-        cFunDisp.FunctionValueDisplay(0)
+        cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
         Using f As New FrmRename(Me)
-            Dim Pos As Screen = DisplayScreen
-            f.Location = Pos.Bounds.Location
+            f.Location = DisplayScreen.Bounds.Location
 
             f.ShowDialog()
             ' The view is redrawn only when the dialog reports that names were changed.
@@ -517,8 +515,7 @@ Partial Public Class FrmMain
             Exit Sub
         Else
             Using f As New FrmAfterDiscover(Me)
-                Dim Pos As Screen = DisplayScreen
-                f.Location = Pos.Bounds.Location
+                f.Location = DisplayScreen.Bounds.Location
 
                 f.ShowDialog()
                 ' Cancelling the confirmation returns before any part of the UI is locked.
@@ -557,8 +554,8 @@ Partial Public Class FrmMain
 
         ' SortOrder is 0 for ascending and 1 for descending. It is set before Sort because the
         ' comparer reads it. The OrderName index runs from 0 to 13 in ascending/descending pairs.
-        cThbnail.SortOrder = 0
-        SortOrderKind = cThbnail.OrderName(0)
+        cThbnail.SortOrder = CEnum.Order.ASC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.NameAsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortFileName)
         MyNameDisplay()
         cThbnail.Display()
@@ -567,8 +564,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Name_DSC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Name_DSC.Click
 
-        cThbnail.SortOrder = 1
-        SortOrderKind = cThbnail.OrderName(1)
+        cThbnail.SortOrder = CEnum.Order.DESC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.NameDes)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortFileName)
         MyNameDisplay()
         cThbnail.Display()
@@ -577,8 +574,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Hight_ASC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Hight_ASC.Click
 
-        cThbnail.SortOrder = 0
-        SortOrderKind = cThbnail.OrderName(2)
+        cThbnail.SortOrder = CEnum.Order.ASC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.HeightAsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortImageHeight)
         MyNameDisplay()
         cThbnail.Display()
@@ -587,8 +584,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Hight_DSC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Hight_DSC.Click
 
-        cThbnail.SortOrder = 1
-        SortOrderKind = cThbnail.OrderName(3)
+        cThbnail.SortOrder = CEnum.Order.DESC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.HeightDes)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortImageHeight)
         MyNameDisplay()
         cThbnail.Display()
@@ -597,8 +594,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Width_ASC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Width_ASC.Click
 
-        cThbnail.SortOrder = 0
-        SortOrderKind = cThbnail.OrderName(4)
+        cThbnail.SortOrder = CEnum.Order.ASC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.WidthAsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortImageWidth)
         MyNameDisplay()
         cThbnail.Display()
@@ -607,8 +604,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Width_DSC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Width_DSC.Click
 
-        cThbnail.SortOrder = 1
-        SortOrderKind = cThbnail.OrderName(5)
+        cThbnail.SortOrder = CEnum.Order.DESC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.WidthDsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortImageWidth)
         MyNameDisplay()
         cThbnail.Display()
@@ -617,8 +614,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Size_ASC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Size_ASC.Click
 
-        cThbnail.SortOrder = 0
-        SortOrderKind = cThbnail.OrderName(6)
+        cThbnail.SortOrder = CEnum.Order.ASC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.SizeAsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortFileSize)
         MyNameDisplay()
         cThbnail.Display()
@@ -627,8 +624,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Size_DSC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Size_DSC.Click
 
-        cThbnail.SortOrder = 1
-        SortOrderKind = cThbnail.OrderName(7)
+        cThbnail.SortOrder = CEnum.Order.DESC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.SizeDsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortFileSize)
         MyNameDisplay()
         cThbnail.Display()
@@ -637,8 +634,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Create_ASC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Create_ASC.Click
 
-        cThbnail.SortOrder = 0
-        SortOrderKind = cThbnail.OrderName(8)
+        cThbnail.SortOrder = CEnum.Order.ASC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.CreateAsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortFileCreeate)
         MyNameDisplay()
         cThbnail.Display()
@@ -647,8 +644,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Create_DSC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Create_DSC.Click
 
-        cThbnail.SortOrder = 1
-        SortOrderKind = cThbnail.OrderName(9)
+        cThbnail.SortOrder = CEnum.Order.DESC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.CreateDsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortFileCreeate)
         MyNameDisplay()
         cThbnail.Display()
@@ -657,8 +654,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Update_ASC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Update_ASC.Click
 
-        cThbnail.SortOrder = 0
-        SortOrderKind = cThbnail.OrderName(10)
+        cThbnail.SortOrder = CEnum.Order.ASC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.UpdateAsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortFileUpdate)
         MyNameDisplay()
         cThbnail.Display()
@@ -667,8 +664,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_Update_DSC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_Update_DSC.Click
 
-        cThbnail.SortOrder = 1
-        SortOrderKind = cThbnail.OrderName(11)
+        cThbnail.SortOrder = CEnum.Order.DESC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.UpdateDsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortFileUpdate)
         MyNameDisplay()
         cThbnail.Display()
@@ -677,8 +674,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_User_ASC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_User_ASC.Click
 
-        cThbnail.SortOrder = 0
-        SortOrderKind = cThbnail.OrderName(12)
+        cThbnail.SortOrder = CEnum.Order.ASC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.SpecalAsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortUserSpecial)
         MyNameDisplay()
         cThbnail.Display()
@@ -687,8 +684,8 @@ Partial Public Class FrmMain
 
     Private Sub menuDisplay_Sort_User_DSC_Click(sender As Object, e As EventArgs) Handles menuDisplay_Sort_User_DSC.Click
 
-        cThbnail.SortOrder = 1
-        SortOrderKind = cThbnail.OrderName(13)
+        cThbnail.SortOrder = CEnum.Order.DESC
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.SpecalDsc)
         cThbnail.ThumbnailList.Sort(AddressOf cSort.SortUserSpecial)
         MyNameDisplay()
         cThbnail.Display()
@@ -719,21 +716,21 @@ Partial Public Class FrmMain
         Static SpliterSpace As Integer = cSetting.SplitSpace
 
         If SplitContainer.Panel1Collapsed = False Then
-            cCommon.LogWrite("左ペイン非表示", 0)
+            cCommon.LogWrite("左ペイン非表示", CEnum.LogLvl.Outline)
             ' The current distance is saved before the pane is hidden, and set again once it shows.
             SpliterSpace = SplitContainer.SplitterDistance
             SplitContainer.Panel1Collapsed = True
             SplitContainer.Panel2Collapsed = False
             menuDisplay_LeftPaint_Nodisplay.Text = "左ペインを表示(&L)"
         Else
-            cCommon.LogWrite("左ペイン表示", 0)
+            cCommon.LogWrite("左ペイン表示", CEnum.LogLvl.Outline)
             SplitContainer.Panel1Collapsed = False
             SplitContainer.Panel2Collapsed = False
             SplitContainer.SplitterDistance = SpliterSpace
             menuDisplay_LeftPaint_Nodisplay.Text = "左ペインを非表示(&L)"
         End If
         cFunDisp.Display()
-        cFunDisp.FunctionValueDisplay(0)
+        cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
         cThbnail.ReDisplay()
 
     End Sub
@@ -748,8 +745,7 @@ Partial Public Class FrmMain
             f.InfoDisplay()
 
             'Screen位置
-            Dim Pos As Screen = DisplayScreen
-            f.Location = Pos.Bounds.Location
+            f.Location = DisplayScreen.Bounds.Location
 
             f.ShowDialog()
 
@@ -764,27 +760,27 @@ Partial Public Class FrmMain
 
         ' Sizes are 1 small, 2 medium and 3 large. The same value goes to the thumbnail class, the
         ' form field and the settings.
-        ImageSizeSet(3)
-        ThumbnailSize = 3
-        cSetting.PicBoxSize = 3
+        ImageSizeSet(CEnum.ThumbnailBoxSize.Large)
+        ThumbnailSize = CEnum.ThumbnailBoxSize.Large
+        cSetting.PicBoxSize = CEnum.ThumbnailBoxSize.Large
         cThbnail.VScroolDisplay()
 
     End Sub
 
     Private Sub menuDisplay_ImageSize_Medium_Click(sender As Object, e As EventArgs) Handles menuDisplay_ImageSize_Medium.Click
 
-        ImageSizeSet(2)
-        ThumbnailSize = 2
-        cSetting.PicBoxSize = 2
+        ImageSizeSet(CEnum.ThumbnailBoxSize.Medium)
+        ThumbnailSize = CEnum.ThumbnailBoxSize.Medium
+        cSetting.PicBoxSize = CEnum.ThumbnailBoxSize.Medium
         cThbnail.VScroolDisplay()
 
     End Sub
 
     Private Sub menuDisplay_ImageSize_Small_Click(sender As Object, e As EventArgs) Handles menuDisplay_ImageSize_Small.Click
 
-        ImageSizeSet(1)
-        ThumbnailSize = 1
-        cSetting.PicBoxSize = 1
+        ImageSizeSet(CEnum.ThumbnailBoxSize.Small)
+        ThumbnailSize = CEnum.ThumbnailBoxSize.Small
+        cSetting.PicBoxSize = CEnum.ThumbnailBoxSize.Small
         cThbnail.VScroolDisplay()
 
     End Sub
@@ -810,14 +806,14 @@ Partial Public Class FrmMain
     Private Sub menuDisplay_FunctionHelp_Click(sender As Object, e As EventArgs) Handles menuDisplay_FunctionHelp.Click
 
         If cFunDisp.FunctionDisplayFlag = True Then
-            cCommon.LogWrite("メニュー→表示→ファンクションボタンヘルプ非表示", 0)
+            cCommon.LogWrite("メニュー→表示→ファンクションボタンヘルプ非表示", CEnum.LogLvl.Outline)
             cFunDisp.FunctionDisplayFlag = False
             cSetting.FunctionDisplay = False
         Else
-            cCommon.LogWrite("メニュー→表示→ファンクションボタンヘルプ表示", 0)
+            cCommon.LogWrite("メニュー→表示→ファンクションボタンヘルプ表示", CEnum.LogLvl.Outline)
             cFunDisp.FunctionDisplayFlag = True
             cSetting.FunctionDisplay = True
-            cFunDisp.FunctionValueDisplay(0)
+            cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
         End If
         cThbnail.ReDisplay()
 
@@ -936,9 +932,7 @@ Partial Public Class FrmMain
     Private Sub menu_system_setting_Click(sender As Object, e As EventArgs) Handles menu_system_setting.Click
 
         Using f As New FrmEviroment(Me)
-            Dim Pos As Screen
-            Pos = DisplayScreen
-            f.Location = Pos.Bounds.Location
+            f.Location = DisplayScreen.Bounds.Location
             f.ShowDialog()
         End Using
 
@@ -964,7 +958,7 @@ Partial Public Class FrmMain
         ' The watcher and scroll bar stay off for as long as the dialog is open, and both are
         ' restored after it closes.
         VScrollBar.Visible = False
-        cFunDisp.FunctionValueDisplay(0)
+        cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
         Using f As New FrmQuickSearch(Me)
             f.ShowDialog()
         End Using

@@ -28,22 +28,22 @@ Partial Public Class FrmMain
     End Property   '最大登録数オーバーフラグ'
     Public WriteOnly Property TotalImageFileAddDelete As Long  '総画像登録数'
         Set(value As Long)
-            ' TotalFiles is changed under Obj06 so that concurrent adds and deletes from several
+            ' TotalFiles is changed under TotalFilesLock so that concurrent adds and deletes from several
             ' threads are not lost. Pass a negative value to subtract. The display is refreshed
             ' after the lock is released.
-            Threading.Monitor.Enter(Obj06)
+            Threading.Monitor.Enter(TotalFilesLock)
             TotalFiles += value
-            Threading.Monitor.Exit(Obj06)
+            Threading.Monitor.Exit(TotalFilesLock)
             TotalFilesDisplay()
         End Set
     End Property
     Public WriteOnly Property FolderAddDeleteCount As Integer
         Set(value As Integer)
-            ' As with the file count, the folder display is refreshed after Obj03 is released: it
-            ' Invokes the UI thread, which may itself be waiting for Obj03 (GetFolderNumber).
-            Threading.Monitor.Enter(Obj03)
+            ' As with the file count, the folder display is refreshed after TotalFoldersLock is released: it
+            ' Invokes the UI thread, which may itself be waiting for TotalFoldersLock (GetFolderNumber).
+            Threading.Monitor.Enter(TotalFoldersLock)
             TotalFolders += value
-            Threading.Monitor.Exit(Obj03)
+            Threading.Monitor.Exit(TotalFoldersLock)
             TolaFoldersCountDislay()
         End Set
     End Property
@@ -361,18 +361,18 @@ Partial Public Class FrmMain
 
         Obj01 = New Object
         Obj02 = New Object
-        Obj03 = New Object
+        TotalFoldersLock = New Object
         Obj04 = New Object
-        Obj05 = New Object
-        Obj06 = New Object
+        SoundLock = New Object
+        TotalFilesLock = New Object
 
         _menuEnableChange = True
         Dlt = 0
         OldTime = ""
         MonitorResolution = ""
-        OldMonitorResolutionFlag = ""
+        OldMonitorResolution = ""
 
-        ThumbnailSize = 2
+        ThumbnailSize = CEnum.ThumbnailBoxSize.Medium
         DateFormat = {"yyyy/MM/dd HH:mm:ss",
                       "HH:mm:ss",
                       "yyyy/MM/dd",
@@ -425,11 +425,11 @@ Partial Public Class FrmMain
         Act = New ActivityRec
 
         ' This uses cThbnail, so it must stay after the ClassThumbnail construction.
-        SortOrderKind = cThbnail.OrderName(0)  'Orderの初期値を一応セット
+        SortOrderKind = cThbnail.OrderName(CEnum.OderNo.NameAsc)  'Orderの初期値を一応セット
 
         WorkDir = cCommon.PathForming(System.IO.Path.GetTempPath())
 
-        DiscoverAfterDisposal = 0
+        DiscoverAfterDisposal = CEnum.AfterDisposal.None
         Get_CommandLine_Args()
 
     End Sub
@@ -526,7 +526,7 @@ Partial Public Class FrmMain
             ConnectMultiMonitor = True
 
         End If
-        ControlKey = 0
+        ControlKey = CEnum.ControlKey.None
 
         cCommon.InitImage()
 
@@ -562,10 +562,10 @@ Partial Public Class FrmMain
 
         ' System.Threading.Timer calls TimerDisplay on a thread-pool thread, first at once and
         ' then every 1000 ms.
-        time = New Threading.Timer(New Threading.TimerCallback(AddressOf TimerDisplay))
+        DisplayTimer = New Threading.Timer(New Threading.TimerCallback(AddressOf TimerDisplay))
 
         '最初にStatusBarのTimeとFreeMemをタイマーにより更新'
-        time.Change(0, 1000)
+        DisplayTimer.Change(0, 1000)
 
         cWeb.GetNews()
 
@@ -574,7 +574,7 @@ Partial Public Class FrmMain
             MessageDisplay("★★★新しいお知らせがあります★★★", True)
         Else
             MessageDisplay("起動しました。", False)
-            PlaySound(4)
+            PlaySound(CEnum.SoundEffect.Ready)
         End If
 
         ' The overlay image covers the tree while the previously used folder is restored.
@@ -609,29 +609,29 @@ Partial Public Class FrmMain
         Dim dsp As Screen = Screen.FromControl(Me)
 
         ' Either dimension above 2000 pixels counts as "4K" and gets the larger font.
-        ' OldMonitorResolutionFlag starts as "", so the first Move always applies a font. Later
+        ' OldMonitorResolution starts as "", so the first Move always applies a font. Later
         ' moves within the same class return early and skip the status bar and function display
         ' relayout.
         If dsp.Bounds.Width > 2000 Or dsp.Bounds.Height > 2000 Then
-            If Me.OldMonitorResolutionFlag = "4K" Then
+            If Me.OldMonitorResolution = "4K" Then
                 Return
             Else
                 MonitorResolution = "4K"
 
                 TView.Font = lFont
                 menuBar.Font = lFont
-                Me.OldMonitorResolutionFlag = "4K"
+                Me.OldMonitorResolution = "4K"
 
             End If
         Else
-            If Me.OldMonitorResolutionFlag = "2K" Then
+            If Me.OldMonitorResolution = "2K" Then
                 Return
             Else
                 MonitorResolution = "2K"
 
                 TView.Font = bFont
                 menuBar.Font = bFont
-                Me.OldMonitorResolutionFlag = "2K"
+                Me.OldMonitorResolution = "2K"
 
             End If
         End If
@@ -648,7 +648,7 @@ Partial Public Class FrmMain
         If e.CloseReason = CloseReason.WindowsShutDown Then
             'Windowｓのシャットダウンに伴う終了の場合は無視
         Else
-            If DiscoverAfterDisposal <> 0 Then
+            If DiscoverAfterDisposal <> CEnum.AfterDisposal.None Then
                 '後処理実行中の終了の場合は無視'
             Else
 
@@ -689,8 +689,8 @@ Partial Public Class FrmMain
         End If
         ' Stopping and disposing the timer does not stop a callback that is already running; it
         ' can still finish after Dispose.
-        time.Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)
-        time.Dispose()
+        DisplayTimer.Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)
+        DisplayTimer.Dispose()
 
         EndFlag = True  'タイマー用'
         If cBackCleaner.isRun Then
@@ -703,8 +703,8 @@ Partial Public Class FrmMain
         If e.CloseReason = CloseReason.WindowsShutDown Then
         Else
             If cImageCompare.NearImageUpdateFlag Then
-                Using My As New frmSaveCompareCache(Me)
-                    My.ShowDialog()
+                Using f As New frmSaveCompareCache(Me)
+                    f.ShowDialog()
                 End Using
             End If
         End If
@@ -818,8 +818,7 @@ Partial Public Class FrmMain
         Else
             mPath = cCommon.PathDeForming(CurrentPath)
         End If
-        Dim VerInfo As String = cCommon.GetVersion
-        Me.Text = "ZALVERO " & VerInfo & "   " & EditionName & "　　" & mPath & "  " & SortOrderKind
+        Me.Text = "ZALVERO " & cCommon.GetVersion & "   " & EditionName & "　　" & mPath & "  " & SortOrderKind
 
     End Sub
 
@@ -892,7 +891,7 @@ Partial Public Class FrmMain
 
         ' Resetting DiscoverAfterDisposal makes FormClosing ask for confirmation again. If
         ' discover is not running, CancelRequestErase is set as well.
-        DiscoverAfterDisposal = 0
+        DiscoverAfterDisposal = CEnum.AfterDisposal.None
         cDiscover.CancelAction = True
         cCommon.LogWrite("画像取込みキャンセルボタンが押された", CEnum.LogLvl.Outline)
 
@@ -943,11 +942,10 @@ Partial Public Class FrmMain
             ' In recursive mode the confirmation dialog opens at the top-left of the screen the
             ' form is on. Cancelling falls back to Single mode and unlocks the menus. Confirming
             ' locks the menus and shows the overlay image before the search starts.
-            Using My As New FrmAfterDiscover(Me)
-                Dim sc As Screen = DisplayScreen
-                My.Location = sc.Bounds.Location
-                My.ShowDialog()   '確認のためのフォーム表示'
-                If My.CancelAction Then
+            Using f As New FrmAfterDiscover(Me)
+                f.Location = DisplayScreen.Bounds.Location
+                f.ShowDialog()   '確認のためのフォーム表示'
+                If f.CancelAction Then
                     stsCancel.BackColor = SystemColors.Control
                     stsSearchMode.Text = "Single"
                     stsCancel.Enabled = False

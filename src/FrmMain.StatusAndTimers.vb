@@ -19,11 +19,10 @@ Partial Public Class FrmMain
 
         VScrollBar.Visible = False
 
-        cFunDisp.FunctionValueDisplay(0)
+        cFunDisp.FunctionValueDisplay(CEnum.ControlKey.None)
 
         Using frmCS As New FrmCompareSetting(Me)
-            Dim d As Screen = DisplayScreen
-            frmCS.Location = d.Bounds.Location
+            frmCS.Location = DisplayScreen.Bounds.Location
             frmCS.ShowDialog()
             ' When no node was chosen, watching resumes and the method returns without counting a
             ' comparison.
@@ -61,7 +60,7 @@ Partial Public Class FrmMain
         If (Not cSlidshow Is Nothing) Then
             cSlidshow = Nothing
         End If
-        cSlidshow = New ClassSlidshow(Me, 0)
+        cSlidshow = New ClassSlidshow(Me, CEnum.SlidshowTarget.Current)
         cSlidshow.Init()
 
     End Sub
@@ -70,7 +69,7 @@ Partial Public Class FrmMain
         If (Not cSlidshow Is Nothing) Then
             cSlidshow = Nothing
         End If
-        cSlidshow = New ClassSlidshow(Me, 1)
+        cSlidshow = New ClassSlidshow(Me, CEnum.SlidshowTarget.AllImages)
         cSlidshow.Init()
     End Sub
 
@@ -86,8 +85,7 @@ Partial Public Class FrmMain
 
     Private Sub menuHelp_Version_Click(sender As Object, e As EventArgs) Handles menuHelp_Version.Click
         Using f As New FrmVersion(Me)
-            Dim d As Screen = DisplayScreen
-            f.Location = d.Bounds.Location
+            f.Location = DisplayScreen.Bounds.Location
             f.ShowDialog()
         End Using
     End Sub
@@ -343,8 +341,7 @@ Partial Public Class FrmMain
 
     Private Sub NotifyIcon(ByVal Flag As Boolean)
         Try
-            Dim f = Flag
-            If f = True Then
+            If Flag = True Then
                 Invoke(Sub()
                            stsNotify.Enabled = True
                        End Sub)
@@ -419,7 +416,7 @@ Partial Public Class FrmMain
             FSWatcher.Path = Path.GetFullPath(WatchePath)                  'Mono は \ 区切りのパスでは通知しない
             FSWatcher.EnableRaisingEvents = True
         Catch ex As IOException
-            PlaySound(5)
+            PlaySound(CEnum.SoundEffect.Warning)
             MessageDisplay("ファイルウォチャーでフォルダを読み取れません。", True)
             Exit Sub
         Catch ex As Exception
@@ -491,16 +488,16 @@ Partial Public Class FrmMain
     ''' </summary>
     Private Sub TimerTViewMouseOver_Tick(sender As Object, e As EventArgs) Handles TimerTViewMouseOver.Tick
         TimerTViewMouseOver.Enabled = False
-        Dim Ntd As TreeNode
+        Dim PointedNode As TreeNode
         With TView
-            Ntd = .GetNodeAt(.PointToClient(New Point(Cursor.Position.X, Cursor.Position.Y)))
+            PointedNode = .GetNodeAt(.PointToClient(New Point(Cursor.Position.X, Cursor.Position.Y)))
         End With
 
-        If IsNothing(Ntd) = True Then Exit Sub
+        If IsNothing(PointedNode) = True Then Exit Sub
 
         If targetOld Is Nothing = False Then
-            If targetOld.FullPath = Ntd.FullPath Then
-                Ntd.Expand()
+            If targetOld.FullPath = PointedNode.FullPath Then
+                PointedNode.Expand()
             End If
         End If
     End Sub
@@ -682,8 +679,7 @@ Partial Public Class FrmMain
 
         ' An ZALVERO schema below 1.0 is migrated to 1.0 before use.
         If ZALVEROVersion < 1.0F Then
-            Dim Result As Boolean = cDB.VersionUpMother(1.0F, ZALVEROVersion)
-            If Result = False Then
+            If cDB.VersionUpMother(1.0F, ZALVEROVersion) = False Then
                 MessageBox.Show("IMCデータベースのバージョンアップに失敗しました。。", "IMCデータベースのバージョンアップ", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End
             End If
@@ -714,21 +710,21 @@ Partial Public Class FrmMain
         If cSysConfig.Silent = True Then Exit Sub
         Dim SoundFile As String = Nothing
 
-        ' Obj05 serializes sound selection and playback across threads. Both exit paths release
+        ' SoundLock serializes sound selection and playback across threads. Both exit paths release
         ' it.
-        Monitor.Enter(Obj05)
+        Monitor.Enter(SoundLock)
         Select Case SoundNo
-            Case 1 '操作音
+            Case CEnum.SoundEffect.Cation '操作音
                 SoundFile = ExecPath & "SoundEffect\Cation.wav"
-            Case 2 '処理終了音
+            Case CEnum.SoundEffect.Fanfare '処理終了音
                 SoundFile = ExecPath & "SoundEffect\Fanfare.wav"
-            Case 3 'エラー音
+            Case CEnum.SoundEffect.Error 'エラー音
                 SoundFile = ExecPath & "SoundEffect\Error.wav"
-            Case 4 '処理開始音
+            Case CEnum.SoundEffect.Ready '処理開始音
                 SoundFile = ExecPath & "SoundEffect\Ready.wav"
-            Case 5 '警告音
+            Case CEnum.SoundEffect.Warning '警告音
                 SoundFile = ExecPath & "SoundEffect\Warning.wav"
-            Case 6 '問いかけ音
+            Case CEnum.SoundEffect.Question '問いかけ音
                 SoundFile = ExecPath & "SoundEffect\Question.wav"
             ' Numbers 7 to 9 and any other number leave SoundFile as Nothing. File.Exists then
             ' returns False and a system beep plays instead.
@@ -738,11 +734,11 @@ Partial Public Class FrmMain
         End Select
         If File.Exists(SoundFile) = False Then
             Beep()
-            Monitor.Exit(Obj05)
+            Monitor.Exit(SoundLock)
             Exit Sub
         End If
         My.Computer.Audio.Play(SoundFile, AudioPlayMode.Background)
-        Monitor.Exit(Obj05)
+        Monitor.Exit(SoundLock)
     End Sub
 
     Public Function MaxFolderFlag() As Boolean
@@ -772,11 +768,11 @@ Partial Public Class FrmMain
         Dim Filename As String = String.Empty
 
         Select Case Kind
-            Case 0  'イメージアプリの起動
+            Case CEnum.ExecKind.ExternalProgram  'イメージアプリの起動
                 ' ExternalProgramPath must contain at least one "|". The second field is the
                 ' program path.
                 Filename = Split(cMoveFolder.ExternalProgramPath, "|")(1)
-            Case 1
+            Case CEnum.ExecKind.ExtentionLink
             Case 2
             Case 3
             Case 4
@@ -785,22 +781,22 @@ Partial Public Class FrmMain
             Case 7
             Case 8
             Case 9
-            Case 10
-            Case 11
-            Case 12
-            Case 13
-            Case 14
-            Case 15
-            Case 16
-            Case 17
-            Case 18
-            Case 19
-            Case 20
-            Case 21
-            Case 22
-            Case 23
-            Case 24
-            Case 100 'シャットダウン
+            Case CEnum.ExecKind.Help_Global
+            Case CEnum.ExecKind.Help_Main
+            Case CEnum.ExecKind.Help_Compare
+            Case CEnum.ExecKind.Help_CompareSetting
+            Case CEnum.ExecKind.Help_BadabaseMaintenance
+            Case CEnum.ExecKind.Help_DatabaseSetting
+            Case CEnum.ExecKind.Help_ImportConfig
+            Case CEnum.ExecKind.Help_License
+            Case CEnum.ExecKind.Help_MakeDirectory
+            Case CEnum.ExecKind.Help_Propaty
+            Case CEnum.ExecKind.Help_QuickSearch
+            Case CEnum.ExecKind.Help_RenameByFolder
+            Case CEnum.ExecKind.Help_RenameSingle
+            Case CEnum.ExecKind.Help_ScrollSpeed
+            Case CEnum.ExecKind.Help_SlidshowSetting
+            Case CEnum.ExecKind.ShutDown 'シャットダウン
                 Filename = "shutdown.exe"
         End Select
 
@@ -810,7 +806,7 @@ Partial Public Class FrmMain
 
         ' Kinds 0 and 100 start the program directly with no window. Every other kind hands only
         ' Argument to the shell (ShellOpen), and kinds 1 to 24 set no file name.
-        If Kind = 0 Or Kind = 100 Then
+        If Kind = CEnum.ExecKind.ExternalProgram Or Kind = CEnum.ExecKind.ShutDown Then
             Dim ps As New ProcessStartInfo With {
             .FileName = Filename,
             .Arguments = Argument,

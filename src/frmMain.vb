@@ -107,7 +107,7 @@ Partial Public Class FrmMain
     ''' to controls must go through Invoke or BeginInvoke. Holding it in a field also stops the
     ''' timer from being garbage collected, which would silently end the callbacks.
     ''' </summary>
-    Dim time As System.Threading.Timer
+    Dim DisplayTimer As System.Threading.Timer
 
     Dim targetOld As TreeNode
     ''' <summary>
@@ -142,10 +142,10 @@ Partial Public Class FrmMain
     ''' </summary>
     Private ReadOnly Obj01 As Object
     Private ReadOnly Obj02 As Object
-    Private ReadOnly Obj03 As Object
+    Private ReadOnly TotalFoldersLock As Object
     Private ReadOnly Obj04 As Object
-    Private ReadOnly Obj05 As Object
-    Private ReadOnly Obj06 As Object
+    Private ReadOnly SoundLock As Object
+    Private ReadOnly TotalFilesLock As Object
 
     Private _menuEnableChange As Boolean
 
@@ -155,7 +155,7 @@ Partial Public Class FrmMain
 
     Public MonitorResolution As String
 
-    Dim OldMonitorResolutionFlag As String
+    Dim OldMonitorResolution As String
 
     Public ThumbnailSize As Integer
 
