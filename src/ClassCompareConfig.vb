@@ -31,11 +31,11 @@ Public Class ClassCompareConfig
     Public Sub Load()
         fMain.cDB.GetCompareConfig()
 
-        fMain.cCommon.LogWrite("CompareConfigテーブルからデータを取得", 2)
+        fMain.cCommon.LogWrite("CompareConfigテーブルからデータを取得", CEnum.LogLvl.Detail)
     End Sub
     Public Sub Save()
         fMain.cDB.SetCompareConfig()
-        fMain.cCommon.LogWrite("CompareConfigテーブルのデータを更新", 2)
+        fMain.cCommon.LogWrite("CompareConfigテーブルのデータを更新", CEnum.LogLvl.Detail)
     End Sub
 
 End Class

@@ -29,11 +29,11 @@ Public Class ClassCompareSetting
     End Sub
     Public Sub Load()
         fMain.cDB.GetCompareSetting()
-        fMain.cCommon.LogWrite("CompareSettingテーブルからデータを取得", 2)
+        fMain.cCommon.LogWrite("CompareSettingテーブルからデータを取得", CEnum.LogLvl.Detail)
     End Sub
     Public Sub Save()
         fMain.cDB.SetCompareSetting()
-        fMain.cCommon.LogWrite("CompareSettingテーブルのデータを更新", 2)
+        fMain.cCommon.LogWrite("CompareSettingテーブルのデータを更新", CEnum.LogLvl.Detail)
     End Sub
 
 

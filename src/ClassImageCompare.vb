@@ -312,7 +312,7 @@ Public Class ClassImageCompare
                 CacheDeleteList.Add(WorkList(I).ID)
             End If
         Next
-        fMain.cCommon.LogWrite("NearImageDicのクリーンアップ実施 " & WorkList.Count.ToString & " → " & NearImageDic.Count.ToString, 0)
+        fMain.cCommon.LogWrite("NearImageDicのクリーンアップ実施 " & WorkList.Count.ToString & " → " & NearImageDic.Count.ToString, CEnum.LogLvl.Outline)
     End Sub
 
     '**********************************************************************
@@ -525,7 +525,7 @@ Public Class ClassImageCompare
                         NearImageGetCache(MRec.TargetID, Dmy, True)
                         fMain.TotalImageFileAddDelete = -Dcount
                         fCompa.AutoDeleteCount = Dcount
-                        fMain.cCommon.LogWrite("完全一致によりファイル削除：" & TargetFullPath, 0)
+                        fMain.cCommon.LogWrite("完全一致によりファイル削除：" & TargetFullPath, CEnum.LogLvl.Outline)
                         RetPercent = -100
                     Else
                         RetPercent = 100
@@ -743,7 +743,7 @@ Public Class ClassImageCompare
     '===================================================================================================================
     Private Async Sub GetCacheData()
         'キャッシュのロード
-        fMain.cCommon.LogWrite("画像比較キャッシュの読込開始", 0)
+        fMain.cCommon.LogWrite("画像比較キャッシュの読込開始", CEnum.LogLvl.Outline)
         Dim T As List(Of Task) = New List(Of Task)
         T.Add(fMain.cDB.GetCompareCache())
         Await Task.WhenAll(T)
@@ -751,7 +751,7 @@ Public Class ClassImageCompare
         ' menuCompare is enabled only after GetCompareCache completes. An exception in this
         ' Async Sub does not reach the constructor.
         fMain.menuCompare.Enabled = True
-        fMain.cCommon.LogWrite("画像比較キャッシュの読込終了", 0)
+        fMain.cCommon.LogWrite("画像比較キャッシュの読込終了", CEnum.LogLvl.Outline)
     End Sub
 
     Private Async Function Compare(ByVal TaskNo As Integer, ByVal Source As ClassThumbnail.ThumbnailRecord, ByVal token As System.Threading.CancellationToken) As Task

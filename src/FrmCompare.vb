@@ -1010,7 +1010,7 @@ Public Class FrmCompare
         fMain.TotalImageFileAddDelete = -1
 
 
-        fMain.cCommon.LogWrite("画像比較 左置換によりデータベースから削除(ID=" & DeleteID.ToString & ")", 0)
+        fMain.cCommon.LogWrite("画像比較 左置換によりデータベースから削除(ID=" & DeleteID.ToString & ")", CEnum.LogLvl.Outline)
         fMain.cImageCompare.NearImageGetCache(DeleteID, NearImg, True)
 
         Dim SourceFullPath As String = TargetSouce.FullPath
@@ -1021,14 +1021,14 @@ Public Class FrmCompare
         fMain.cFileOpe.FileDelete(5, DelT)
 
         If fMain.cFileOpe.FileMove(SourceFullPath, SouceFolderPath, SouceFileName) Then
-            fMain.cCommon.LogWrite(SourceFullPath & "を、" & DelT & "に置換ました。", 0)
+            fMain.cCommon.LogWrite(SourceFullPath & "を、" & DelT & "に置換ました。", CEnum.LogLvl.Outline)
 
             If fMain.cDB.ImageMoveFile(TargetSouce.ID, SRec.FolderNumber, SouceFileName) Then
                 fMain.MessageDisplay(SourceFullPath & "を、" & SouceFileName & "で置換ました。", False)
-                fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & SouceFileName & "で置換ました。", 0)
+                fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & SouceFileName & "で置換ました。", CEnum.LogLvl.Outline)
             Else
                 fMain.MessageDisplay(SourceFullPath & "を、" & SouceFileName & "に置換を失敗しました。", True)
-                fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & SouceFileName & "の置換に失敗ました。", 0)
+                fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & SouceFileName & "の置換に失敗ました。", CEnum.LogLvl.Outline)
                 fMain.PlaySound(3)
                 NotAccess = False
                 Exit Sub
@@ -1191,7 +1191,7 @@ Public Class FrmCompare
 
         fMain.TotalImageFileAddDelete = -1
 
-        fMain.cCommon.LogWrite("画像比較 右置換によりデータベースから削除(ID=" & DeleteID.ToString & ")", 0)
+        fMain.cCommon.LogWrite("画像比較 右置換によりデータベースから削除(ID=" & DeleteID.ToString & ")", CEnum.LogLvl.Outline)
         fMain.cImageCompare.NearImageGetCache(DeleteID, NearImg, True)
 
         Dim SourceFullPath As String = TargetDestination.FullPath
@@ -1202,14 +1202,14 @@ Public Class FrmCompare
         fMain.cFileOpe.FileDelete(5, DelT)
 
         If fMain.cFileOpe.FileMove(SourceFullPath, SouceFolderPath, SouceFileName) Then
-            fMain.cCommon.LogWrite(SourceFullPath & "を、" & DelT & "に置換ました。", 0)
+            fMain.cCommon.LogWrite(SourceFullPath & "を、" & DelT & "に置換ました。", CEnum.LogLvl.Outline)
 
             If fMain.cDB.ImageMoveFile(TargetDestination.ID, TargetSouce.FolderNumber, SouceFileName) Then
                 fMain.MessageDisplay(SourceFullPath & "を、" & DelT & "で置換ました。", False)
-                fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & DelT & "で置換ました。", 0)
+                fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & DelT & "で置換ました。", CEnum.LogLvl.Outline)
             Else
                 fMain.MessageDisplay(SourceFullPath & "を、" & DelT & "に置換を失敗しました。", True)
-                fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & DelT & "の置換に失敗ました。", 0)
+                fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & DelT & "の置換に失敗ました。", CEnum.LogLvl.Outline)
                 fMain.PlaySound(3)
                 NotAccess = False
                 Exit Sub

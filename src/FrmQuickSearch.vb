@@ -260,7 +260,7 @@ Partial Public Class FrmQuickSearch
 
             'ローカルファイルのドロップ
 
-            fMain.cCommon.LogWrite("QuickSearch 外部からファイルのドラッグアンドドロップが発生", 0)
+            fMain.cCommon.LogWrite("QuickSearch 外部からファイルのドラッグアンドドロップが発生", CEnum.LogLvl.Outline)
             URLStr = Nothing
             Try
                 Dim stFileName As String = System.IO.Path.GetFileName(DropFiles(0))
@@ -297,7 +297,7 @@ Partial Public Class FrmQuickSearch
 
             '目印があった時の動作（WEBブラウザ等からのドロップ）
 
-            fMain.cCommon.LogWrite("QuickSearch Webブラウザからhtmlのドラッグアンドドロップが発生", 0)
+            fMain.cCommon.LogWrite("QuickSearch Webブラウザからhtmlのドラッグアンドドロップが発生", CEnum.LogLvl.Outline)
             URLStr = e.Data.GetData(DataFormats.Text).ToString()
             ' This branch uppercases the extension and compares it exactly, so only uppercase
             ' entries in Extentions match here. The local-file branch ignores case. A URL like

@@ -31,7 +31,7 @@ Public Class frmSaveCompareCache
     End Sub
 
     Private Sub FrmCompareCacheSave_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        fMain.cCommon.LogWrite("画像比較のキャッシュを保存中です。しばらくお待ちください。", 0)
+        fMain.cCommon.LogWrite("画像比較のキャッシュを保存中です。しばらくお待ちください。", CEnum.LogLvl.Outline)
 
         Dim prgLenth As Integer = fMain.cImageCompare.NearImageDic.Count
 
@@ -71,7 +71,7 @@ Public Class frmSaveCompareCache
 
         If fMain.cDB.Update_Cache(lst, Me) Then
 
-            fMain.cCommon.LogWrite("画像比較のキャッシュを保存しました。", 0)
+            fMain.cCommon.LogWrite("画像比較のキャッシュを保存しました。", CEnum.LogLvl.Outline)
         End If
 
         Me.Close()
