@@ -436,7 +436,7 @@ Public Class ClassImageCompare
                         fCompa.lblMessage.ForeColor = Color.Red
                         fCompa.MessageDisplay = M
                     End If
-                    fMain.PlaySound(3)
+                    fMain.PlaySound(CEnum.SoundEffect.Error)
                     E = True
                 Else
                     M = "DBキャッシュファイル作成終了"
@@ -455,7 +455,7 @@ Public Class ClassImageCompare
                     fCompa.lblMessage.ForeColor = Color.Red
                     fCompa.MessageDisplay = M
                 End If
-                fMain.PlaySound(3)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 E = True
             End If
         ElseIf Not IO.File.Exists(fMain.cFileOpe.Cache) And IO.File.Exists(fMain.cFileOpe.CacheWork) Then
@@ -483,7 +483,7 @@ Public Class ClassImageCompare
                     fCompa.lblMessage.ForeColor = Color.Red
                     fCompa.MessageDisplay = M
                 End If
-                fMain.PlaySound(3)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 E = True
             Else
                 M = "DBキャッシュファイル作成終了"

@@ -1029,13 +1029,13 @@ Public Class FrmCompare
             Else
                 fMain.MessageDisplay(SourceFullPath & "を、" & SouceFileName & "に置換を失敗しました。", True)
                 fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & SouceFileName & "の置換に失敗ました。", CEnum.LogLvl.Outline)
-                fMain.PlaySound(3)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 NotAccess = False
                 Exit Sub
             End If
         Else
             fMain.MessageDisplay(SourceFullPath & "を、" & SouceFileName & "に置換を失敗しました。", True)
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             NotAccess = False
             Exit Sub
         End If
@@ -1083,7 +1083,7 @@ Public Class FrmCompare
                 fMain.cImageCompare.NearImageGetCache(SRec.ID, NearImg, True)
             Else
                 fMain.MessageDisplay(SRec.FullPath & "の削除に失敗しました。", True)
-                fMain.PlaySound(3)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 NotAccess = False
                 Exit Sub
 
@@ -1131,7 +1131,7 @@ Public Class FrmCompare
         End If
         If fMain.cDB.UnmatchInsert(NonMatchID_S, NonMatchFolderNumber_S, NonMatchID_T, NonMatchFolderNumber_T) = False Then
             fMain.MessageDisplay("不一致データの登録に失敗しました。", True)
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             NotAccess = False
             Exit Sub
         End If
@@ -1210,13 +1210,13 @@ Public Class FrmCompare
             Else
                 fMain.MessageDisplay(SourceFullPath & "を、" & DelT & "に置換を失敗しました。", True)
                 fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & DelT & "の置換に失敗ました。", CEnum.LogLvl.Outline)
-                fMain.PlaySound(3)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 NotAccess = False
                 Exit Sub
             End If
         Else
             fMain.MessageDisplay(SourceFullPath & "を、" & DelT & "に置換を失敗しました。", True)
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             NotAccess = False
             Exit Sub
         End If
@@ -1274,7 +1274,7 @@ Public Class FrmCompare
                 fMain.cImageCompare.NearImageGetCache(TargetSouce.ID, NearImg, True)
             Else
                 fMain.MessageDisplay(TargetSouce.FullPath & "の削除に失敗しました。", True)
-                fMain.PlaySound(3)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 NotAccess = False
                 Exit Sub
 

@@ -273,7 +273,7 @@ Partial Public Class FrmQuickSearch
                     End If
                 Next
                 If TaisyoFlag = False Then
-                    fMain.PlaySound(1)
+                    fMain.PlaySound(CEnum.SoundEffect.Cation)
                     MessageBox.Show("ドロップされたファイルは画像ファイルではありません。", "クイック検索",
                                     MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Exit Sub
@@ -286,7 +286,7 @@ Partial Public Class FrmQuickSearch
                 If System.IO.File.Exists(GetFileFullPath) Then System.IO.File.Delete(GetFileFullPath)
                 System.IO.File.Copy(DropFiles(0), GetFileFullPath)
             Catch ex As Exception
-                fMain.PlaySound(3)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 MessageBox.Show("ドロップされたファイルの取込みに失敗しました。" & vbCrLf & ex.ToString)
                 Exit Sub
             End Try
@@ -312,7 +312,7 @@ Partial Public Class FrmQuickSearch
                 End If
             Next
             If TaisyoFlag = False OrElse Not Uri.TryCreate(URLStr, UriKind.Absolute, DropUri) Then
-                fMain.PlaySound(1)
+                fMain.PlaySound(CEnum.SoundEffect.Cation)
                 MessageDisplay = "未対応ファイルです。 " & vbCrLf & URLStr
                 Exit Sub
             Else
@@ -447,10 +447,10 @@ Partial Public Class FrmQuickSearch
         Else
             If DisplayList.Count > 0 Then
                 MessageDisplay = "画像検索が終了しました。"
-                fMain.PlaySound(2)
+                fMain.PlaySound(CEnum.SoundEffect.Fanfare)
             Else
                 MessageDisplay = "画像検索が終了しました。" & vbCrLf & "類似画像を発見できませんでした。"
-                fMain.PlaySound(4)
+                fMain.PlaySound(CEnum.SoundEffect.Ready)
             End If
             If DisplayList.Count > 1 Then
                 DisplayList.Sort(AddressOf fMain.cSort.QuickResultSort)
@@ -505,7 +505,7 @@ Partial Public Class FrmQuickSearch
         SourceImage = fMain.cFileOpe.GetImage(GetFileFullPath)
         If SourceImage Is Nothing Then
             MessageDisplay = "ドロップされたファイルを読み込めません。"
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             Return False
         Else
 
