@@ -516,7 +516,7 @@ Public Class ClassImageCompare
                     ' Otherwise the pair stays as a 100% match.
                     If USR.Width = UTR.Width And USR.Height = UTR.Height And USR.FileSize = UTR.FileSize Then
                         'ファイルを削除する
-                        fMain.cFileOpe.FileDelete(5, TargetFullPath)
+                        fMain.cFileOpe.FileDelete(CEnum.MoveKind.Duplex, TargetFullPath)
                         'delete Image record(CacheRecordも削除)
                         Dim Dcount As Integer = fMain.cDB.ImageDeleteByID(MRec.TargetID, SessNo(TaskNo))
                         Dim Dmy As New CompCacheRecord

@@ -1018,7 +1018,7 @@ Public Class FrmCompare
         Dim SouceFileName As String = SRec.FileName
 
         Dim DelT As String = SouceFolderPath & SouceFileName
-        fMain.cFileOpe.FileDelete(5, DelT)
+        fMain.cFileOpe.FileDelete(CEnum.MoveKind.Duplex, DelT)
 
         If fMain.cFileOpe.FileMove(SourceFullPath, SouceFolderPath, SouceFileName) Then
             fMain.cCommon.LogWrite(SourceFullPath & "を、" & DelT & "に置換ました。", CEnum.LogLvl.Outline)
@@ -1075,7 +1075,7 @@ Public Class FrmCompare
         ' The file is deleted only after its DB record. When the record delete does not report 1
         ' the file stays, but the screen still moves past this source.
         If fMain.cDB.ImageDeleteByID(SRec.ID, 255) = 1 Then
-            If fMain.cFileOpe.FileDelete(5, SRec.FullPath) Then
+            If fMain.cFileOpe.FileDelete(CEnum.MoveKind.Duplex, SRec.FullPath) Then
 
                 fMain.TotalImageFileAddDelete = -1
 
@@ -1199,7 +1199,7 @@ Public Class FrmCompare
         Dim SouceFileName As String = TargetSouce.Filename
 
         Dim DelT As String = SouceFolderPath & SouceFileName
-        fMain.cFileOpe.FileDelete(5, DelT)
+        fMain.cFileOpe.FileDelete(CEnum.MoveKind.Duplex, DelT)
 
         If fMain.cFileOpe.FileMove(SourceFullPath, SouceFolderPath, SouceFileName) Then
             fMain.cCommon.LogWrite(SourceFullPath & "を、" & DelT & "に置換ました。", CEnum.LogLvl.Outline)
@@ -1265,7 +1265,7 @@ Public Class FrmCompare
 
 
         If fMain.cDB.ImageDeleteByID(TargetSouce.ID, 255) = 1 Then
-            If fMain.cFileOpe.FileDelete(5, TargetSouce.FullPath) Then
+            If fMain.cFileOpe.FileDelete(CEnum.MoveKind.Duplex, TargetSouce.FullPath) Then
                 fMain.TotalImageFileAddDelete = -1
 
 
