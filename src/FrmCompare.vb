@@ -737,9 +737,9 @@ Public Class FrmCompare
             lblFile1Size.Text = "Size：" & ImageInfo.FileSize.ToString("#,##0 Byte")
 
             lblFile1Path.Text = "Path：" & SRec.FullPath
-            lblFile1Create.Text = "Create：" & ImageInfo.CreateDate.ToString(fMain.cCommon.DateFormat(0))
+            lblFile1Create.Text = "Create：" & ImageInfo.CreateDate.ToString(fMain.cCommon.DateFormat(CEnum.DateTimeFormat.yyyyMMdd_HHmmss))
             lblFile1ImageSize.Text = "ImageSize：" & ImageInfo.Width.ToString("#,##0×") & ImageInfo.Height.ToString("#,##0")
-            lblFile1Update.Text = "Update：" & ImageInfo.LastUpdate.ToString(fMain.cCommon.DateFormat(0))
+            lblFile1Update.Text = "Update：" & ImageInfo.LastUpdate.ToString(fMain.cCommon.DateFormat(CEnum.DateTimeFormat.yyyyMMdd_HHmmss))
 
             SSquare = ImageInfo.Width * ImageInfo.Height
             SLength = ImageInfo.FileSize
@@ -766,9 +766,9 @@ Public Class FrmCompare
 
         lblFile2Size.Text = "Size：" & ImageInfo.FileSize.ToString("#,##0 Byte")
         lblFile2Path.Text = "Path：" & TargetList(searchTarget).FullPath
-        lblFile2Create.Text = "Create：" & ImageInfo.CreateDate.ToString(fMain.cCommon.DateFormat(0))
+        lblFile2Create.Text = "Create：" & ImageInfo.CreateDate.ToString(fMain.cCommon.DateFormat(CEnum.DateTimeFormat.yyyyMMdd_HHmmss))
         lblFile2ImageSize.Text = "ImageSize：" & ImageInfo.Width.ToString("#,##0×") & ImageInfo.Height.ToString("#,##0")
-        lblFile2Update.Text = "Update：" & ImageInfo.LastUpdate.ToString(fMain.cCommon.DateFormat(0))
+        lblFile2Update.Text = "Update：" & ImageInfo.LastUpdate.ToString(fMain.cCommon.DateFormat(CEnum.DateTimeFormat.yyyyMMdd_HHmmss))
 
         TSquare = ImageInfo.Width * ImageInfo.Height
         ' ID here holds the target's file size, compared against SLength below.

@@ -498,8 +498,8 @@ Partial Public Class FrmQuickSearch
         If URLFlag = False Then
             CreateDate = System.IO.File.GetCreationTime(GetFileFullPath)
             UpdateDate = System.IO.File.GetLastWriteTime(GetFileFullPath)
-            lblCreate.Text = "作成日：" & CreateDate.ToString(fMain.cCommon.DateFormat(0))
-            lblUpdate.Text = "更新日：" & UpdateDate.ToString(fMain.cCommon.DateFormat(0))
+            lblCreate.Text = "作成日：" & CreateDate.ToString(fMain.cCommon.DateFormat(CEnum.DateTimeFormat.yyyyMMdd_HHmmss))
+            lblUpdate.Text = "更新日：" & UpdateDate.ToString(fMain.cCommon.DateFormat(CEnum.DateTimeFormat.yyyyMMdd_HHmmss))
         End If
 
         SourceImage = fMain.cFileOpe.GetImage(GetFileFullPath)
