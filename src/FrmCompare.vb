@@ -1409,7 +1409,7 @@ Public Class FrmCompare
             fDragImage.Location = New Point((pX - (fDragImage.picDrag.Width / 2)), (pY - (fDragImage.picDrag.Height / 2)))
 
             fDragImage.Image = Img
-            fDragImage.ImageSize = 2
+            fDragImage.ImageSize = CEnum.ThumbnailBoxSize.Medium
             fDragImage.FileCount = 1
             fDragImage.Display = True
             TimerDrag.Interval = 20
