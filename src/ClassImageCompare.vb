@@ -195,7 +195,7 @@ Public Class ClassImageCompare
                 If Percent = -100 Then Exit Sub
             End If
         End If
-        If CompareKind = 2 Then
+        If CompareKind = CEnum.CompareMethed.Quick Then
             'キャッシュ型高速類似画像検索
             Dim rec1 As New FrmQuickSearch.CompareRecord With {
                 .FullPath = CacheRec.FullPath,
@@ -350,8 +350,8 @@ Public Class ClassImageCompare
     '* 戻り値    : なし
     '**********************************************************************
     Private Sub MakeTargetFolderNumber(ByRef TargetList As List(Of Integer))
-        Dim SaveTargetFolder As String = fMain.cCompSet.CompareFolder(1)
-        If CompareKind = 2 Then
+        Dim SaveTargetFolder As String = fMain.cCompSet.CompareFolder(CEnum.CompareMethed.vsFolders)
+        If CompareKind = CEnum.CompareMethed.Quick Then
             SaveTargetFolder = "|ALL|"
         End If
         ' "|ALL|" is passed on as the single entry -1, and CompareKind 2 always uses it.
@@ -411,7 +411,7 @@ Public Class ClassImageCompare
         If Not IO.File.Exists(fMain.cFileOpe.Cache) Then
             ' Messages go to fQuick for CompareKind 2 and to fCompa otherwise. The same split
             ' runs through this class.
-            If CompareKind = 2 Then
+            If CompareKind = CEnum.CompareMethed.Quick Then
                 fQuick.MessageDisplay = M
             Else
                 fCompa.MessageDisplay = M
@@ -430,7 +430,7 @@ Public Class ClassImageCompare
 
                 If Not fMain.cFileOpe.MakeCacheFile(cts.Token) Then
                     M = "DBキャッシュファイル作成に失敗(2)"
-                    If CompareKind = 2 Then
+                    If CompareKind = CEnum.CompareMethed.Quick Then
                         fQuick.MessageDisplay = M
                     Else
                         fCompa.lblMessage.ForeColor = Color.Red
@@ -440,7 +440,7 @@ Public Class ClassImageCompare
                     E = True
                 Else
                     M = "DBキャッシュファイル作成終了"
-                    If CompareKind = 2 Then
+                    If CompareKind = CEnum.CompareMethed.Quick Then
                         fQuick.MessageDisplay = M
                     Else
                         fCompa.MessageDisplay = M
@@ -449,7 +449,7 @@ Public Class ClassImageCompare
             Else
                 ' キャッシュtmpへキャッシュ元本書込み失敗
                 M = "DBキャッシュファイル作成に失敗(1)"
-                If CompareKind = 2 Then
+                If CompareKind = CEnum.CompareMethed.Quick Then
                     fQuick.MessageDisplay = M
                 Else
                     fCompa.lblMessage.ForeColor = Color.Red
@@ -461,7 +461,7 @@ Public Class ClassImageCompare
         ElseIf Not IO.File.Exists(fMain.cFileOpe.Cache) And IO.File.Exists(fMain.cFileOpe.CacheWork) Then
             ' キャッシュファイルがない、Tmpファイルはあり
             M = "DBキャッシュファイル作成中..."
-            If CompareKind = 2 Then
+            If CompareKind = CEnum.CompareMethed.Quick Then
                 fQuick.MessageDisplay = M
             Else
                 fCompa.MessageDisplay = M
@@ -470,14 +470,14 @@ Public Class ClassImageCompare
             ' 既存のキャッシュtmpを読み込みする fnameはCacheWork
             ' 画像比較キャッシュへTmp書込み
             M = "DBキャッシュファイル作成開始"
-            If CompareKind = 2 Then
+            If CompareKind = CEnum.CompareMethed.Quick Then
                 fQuick.MessageDisplay = M
             Else
                 fCompa.MessageDisplay = M
             End If
             If Not fMain.cFileOpe.MakeCacheFile(cts.Token) Then
                 M = "DBキャッシュファイル作成に失敗(1)"
-                If CompareKind = 2 Then
+                If CompareKind = CEnum.CompareMethed.Quick Then
                     fQuick.MessageDisplay = M
                 Else
                     fCompa.lblMessage.ForeColor = Color.Red
@@ -487,7 +487,7 @@ Public Class ClassImageCompare
                 E = True
             Else
                 M = "DBキャッシュファイル作成終了"
-                If CompareKind = 2 Then
+                If CompareKind = CEnum.CompareMethed.Quick Then
                     fQuick.MessageDisplay = M
                     fQuick.btnDeletCache.Enabled = True
                 Else
@@ -504,7 +504,7 @@ Public Class ClassImageCompare
         Dim RetPercent As Single = -1
         ' Auto deletion applies only to CompareKind 0 with AutoDelete on and a Percent of 200.
         ' Every other case returns -1.
-        If CompareKind = 0 Then
+        If CompareKind = CEnum.CompareMethed.SelfFolder Then
             If fMain.cCConfig.AutoDelete Then
                 If MRec.MatchPercent = 200 Then
                     '完全一致の場合の自動削除ON
@@ -581,7 +581,7 @@ Public Class ClassImageCompare
         UnMatchList = New List(Of UnMatchRecord)
         TargetL = New List(Of HASHRecord)
         CompareDataSetNo = 0
-        If CompareKind = 0 Then
+        If CompareKind = CEnum.CompareMethed.SelfFolder Then
             MakeTargetDataBySingleFolderChild()
         Else
 
@@ -590,7 +590,7 @@ Public Class ClassImageCompare
             K = MakeChache()
         End If
         If Not K Then
-            If CompareKind = 1 Or CompareKind = 2 Then
+            If CompareKind = CEnum.CompareMethed.vsFolders Or CompareKind = CEnum.CompareMethed.Quick Then
                 CacheInRecordNum = fMain.cFileOpe.GetRecordVolumeByCache
             End If
             DB_Sess = fMain.cDB.DB_Open("zalvero")
@@ -612,7 +612,7 @@ Public Class ClassImageCompare
         ' UnMatchList is filled with the pairs already judged for the current folder, so
         ' AlreadyJudged skips them.
         fMain.cDB.GetUnmatchDataByFilderNo(fMain.CurrentPathNumber, UnMatchList)
-        If CompareKind = 1 Or CompareKind = 2 Then
+        If CompareKind = CEnum.CompareMethed.vsFolders Or CompareKind = CEnum.CompareMethed.Quick Then
             CompareDataSetNo = fMain.cFileOpe.GetCompareData(CompareDataSetNo, token)
         Else
             CompareDataSetNo = -1
@@ -626,7 +626,7 @@ Public Class ClassImageCompare
 
         If token.IsCancellationRequested Then Return
 
-        If CompareKind = 2 Then
+        If CompareKind = CEnum.CompareMethed.Quick Then
             fQuick.isScarching = False
             fQuick.MessageDisplay = "類似画像検索終了"
         Else
@@ -647,14 +647,14 @@ Public Class ClassImageCompare
             Dim M As String = "類似画像検索中"
             ' CompareDataSetNo -1 means a single pass, and CompareKind 0 always takes it.
             If CompareDataSetNo = -1 Then
-                If CompareKind = 2 Then
+                If CompareKind = CEnum.CompareMethed.Quick Then
                     fQuick.MessageDisplay = M
                 Else
                     fCompa.MessageDisplay = M
                 End If
             Else
 
-                If CompareKind = 2 Then
+                If CompareKind = CEnum.CompareMethed.Quick Then
                     fQuick.MessageDisplay = M & " (" & CompareDataSetNo.ToString & "セット目)"
                 Else
                     fCompa.MessageDisplay = M & " (" & CompareDataSetNo.ToString & "セット目)"
@@ -675,7 +675,7 @@ Public Class ClassImageCompare
                 MatchCount = 0
                 OutRecord.Clear()
                 MatchAnalysisCount = 0
-                If CompareKind = 2 Then
+                If CompareKind = CEnum.CompareMethed.Quick Then
                     fQuick.ProgressBarValue = 0
                 Else
                     fCompa.IncProgressBar = 1
@@ -684,7 +684,7 @@ Public Class ClassImageCompare
                 Dim FName As String = ""
                 Dim Exist As Boolean
                 ' Quick search does not check the file on disk, and FName stays empty.
-                If CompareKind = 2 Then
+                If CompareKind = CEnum.CompareMethed.Quick Then
                     Exist = True
                 Else
                     FName = fMain.CurrentPath & Rec.FileName
@@ -692,7 +692,7 @@ Public Class ClassImageCompare
                 End If
 
                 If Exist Then
-                    If CompareKind = 2 Then
+                    If CompareKind = CEnum.CompareMethed.Quick Then
                         ' ReJugment reads SRecord inside the worker tasks, so it is loaded
                         ' here before they start.
                         NearImageGetCache(Rec.ID, SRecord)
@@ -718,7 +718,7 @@ Public Class ClassImageCompare
                     ' returns without its closing messages or beep.
                     If token.IsCancellationRequested Then Exit Do
 
-                    If CompareKind <> 2 AndAlso MatchCount > 0 Then
+                    If CompareKind <> CEnum.CompareMethed.Quick AndAlso MatchCount > 0 Then
                         Dim idxRec As New FrmCompare.MatchRecordIndex With {
                             .ID = Rec.ID,
                             .FolderNumber = Rec.FolderNo,
@@ -735,7 +735,7 @@ Public Class ClassImageCompare
             TargetL.Clear()
             CompareDataSetNo = fMain.cFileOpe.GetCompareData(CompareDataSetNo, token)
 
-            If CompareKind <> 2 Then fCompa.InitProgressBar = True
+            If CompareKind <> CEnum.CompareMethed.Quick Then fCompa.InitProgressBar = True
         Loop
 
     End Function
@@ -782,7 +782,7 @@ Public Class ClassImageCompare
                                                           Dim V As Integer = CInt((I * 4) / TargetL.Count) * 4
                                                           If V > 100 Then V = 100
                                                           If OldProgValue <> V Then
-                                                              If CompareKind = 2 Then
+                                                              If CompareKind = CEnum.CompareMethed.Quick Then
                                                                   fQuick.ProgressBarValue = V
                                                               Else
                                                                   fCompa.SubProgressBarValue = V
@@ -795,7 +795,7 @@ Public Class ClassImageCompare
                                                       ' task stops within one comparison.
                                                       If token.IsCancellationRequested Then Exit For
                                                   Next
-                                                  If CompareKind = 2 Then
+                                                  If CompareKind = CEnum.CompareMethed.Quick Then
                                                       If TaskNo = 0 Then
                                                           fQuick.ProgressBarValue = 100
                                                       End If

@@ -273,12 +273,12 @@ Public Class FrmCompare
         Me.Text = "類似画像の検索　閾値：" + Threshold.ToString + "%　基準：" + fMain.cCommon.PathDeForming(fMain.CurrentPath) + "　対象：" + ""
         Select Case Methed
 
-            Case 0
+            Case CEnum.CompareMethed.SelfFolder
                 Me.Text = Me.Text + "フォルダ内"
                 Me.BackColor = Color.MintCream
                 picLeftIndecator.BackColor = Color.MintCream
                 picRightIndecator.BackColor = Color.MintCream
-            Case 1
+            Case CEnum.CompareMethed.vsFolders
                 Me.Text = Me.Text + "指定フォルダ以下"
                 Me.BackColor = Color.LightGoldenrodYellow
                 picLeftIndecator.BackColor = Color.LightGoldenrodYellow
@@ -294,7 +294,7 @@ Public Class FrmCompare
         btnEnd.BackColor = SystemColors.Control
 
         ' The auto-delete count shows only for Methed 0 with AutoDelete on.
-        If Methed = 0 And fMain.cCConfig.AutoDelete Then
+        If Methed = CEnum.CompareMethed.SelfFolder And fMain.cCConfig.AutoDelete Then
             lblAutoDelCount.Visible = True
         Else
             lblAutoDelCount.Visible = False
@@ -302,7 +302,7 @@ Public Class FrmCompare
 
         fMain.cFileOpe.Cancel = False
         ' Replacement is not offered for Methed 0.
-        If Methed = 0 Then
+        If Methed = CEnum.CompareMethed.SelfFolder Then
             btnLeftRepl.Visible = False
             btnRightRepl.Visible = False
         End If
@@ -559,7 +559,7 @@ Public Class FrmCompare
                     End If
                 Next
 
-                If Methed = 0 AndAlso
+                If Methed = CEnum.CompareMethed.SelfFolder AndAlso
                    System.IO.Path.GetFullPath(fMain.cCommon.PathDeForming(fMain.CurrentPath)).ToUpper <> System.IO.Path.GetDirectoryName(TRec.FullPath).ToUpper Then   'Mono では区切りが / と \ で異なる
                     h = True
 
@@ -1590,7 +1590,7 @@ Public Class FrmCompare
         State = True
 
         ' Replacement keys do nothing for Methed 0, whose replace buttons Load hides.
-        If Methed = 0 Then
+        If Methed = CEnum.CompareMethed.SelfFolder Then
             If e.KeyCode = Keys.NumPad4 Or
                 e.KeyCode = Keys.NumPad6 Or
                 e.KeyCode = Keys.A Or
@@ -1813,7 +1813,7 @@ Public Class FrmCompare
         ' True shows the left image next.
         If ImageSwapFlag Then
             PicSupper.Image = CType(picLeft.Image.Clone, Image)
-            If Methed = 0 Then
+            If Methed = CEnum.CompareMethed.SelfFolder Then
                 ColorLeft = Color.Lime
                 ColorRight = Color.Azure
             Else
@@ -1825,7 +1825,7 @@ Public Class FrmCompare
             ImageSwapFlag = False
         Else
             PicSupper.Image = CType(picRight.Image.Clone, Image)
-            If Methed = 1 Then
+            If Methed = CEnum.CompareMethed.vsFolders Then
                 ColorLeft = Color.LightGoldenrodYellow
                 ColorRight = Color.Lime
 

@@ -35,8 +35,8 @@ Partial Public Class FrmCompareSetting
         fMain.cCConfig.Load()
 
         lblBase.Text = "基準：" & fMain.cCommon.PathDeForming(fMain.CurrentPath)
-        Percent(0) = fMain.cCompSet.Match_Percent(CEnum.CompareMethed.SelfFolder)
-        Percent(1) = fMain.cCompSet.Match_Percent(CEnum.CompareMethed.vsFolders)
+        Percent(CEnum.CompareMethed.SelfFolder) = fMain.cCompSet.Match_Percent(CEnum.CompareMethed.SelfFolder)
+        Percent(CEnum.CompareMethed.vsFolders) = fMain.cCompSet.Match_Percent(CEnum.CompareMethed.vsFolders)
         SetPercent(Percent(Methed))
         radSelfFolder.Checked = True
 
@@ -104,8 +104,8 @@ Partial Public Class FrmCompareSetting
 
         Percent(Methed) = GetPercent()
         With fMain.cCompSet
-            ._Set(CEnum.CompareMethed.SelfFolder, Percent(0), .SpecialPercent(0), .CompareFolder(0))
-            ._Set(CEnum.CompareMethed.vsFolders, Percent(1), .SpecialPercent(1), Target)
+            ._Set(CEnum.CompareMethed.SelfFolder, Percent(CEnum.CompareMethed.SelfFolder), .SpecialPercent(CEnum.CompareMethed.SelfFolder), .CompareFolder(CEnum.CompareMethed.SelfFolder))
+            ._Set(CEnum.CompareMethed.vsFolders, Percent(CEnum.CompareMethed.vsFolders), .SpecialPercent(CEnum.CompareMethed.vsFolders), Target)
             .Save()
         End With
         fMain.cCConfig._Set(chkAutoDelete.Checked, fMain.cCConfig.DeleteMethod, cmbDeleteAssistant.SelectedIndex, chkDeepMatching.Checked)

@@ -154,21 +154,21 @@ Partial Public Class FrmQuickSearch
         Call CompareCancel()
         ' The codes 1 to 8 must stay in step with SetMacthPercent; 8 means radPerfect.
         If rad70.Checked Then
-            fMain.cCompSet.Match_Percent(2) = 1
+            fMain.cCompSet.Match_Percent(CEnum.CompareMethed.Quick) = 1
         ElseIf rad75.Checked Then
-            fMain.cCompSet.Match_Percent(2) = 2
+            fMain.cCompSet.Match_Percent(CEnum.CompareMethed.Quick) = 2
         ElseIf rad80.Checked Then
-            fMain.cCompSet.Match_Percent(2) = 3
+            fMain.cCompSet.Match_Percent(CEnum.CompareMethed.Quick) = 3
         ElseIf rad85.Checked Then
-            fMain.cCompSet.Match_Percent(2) = 4
+            fMain.cCompSet.Match_Percent(CEnum.CompareMethed.Quick) = 4
         ElseIf rad90.Checked Then
-            fMain.cCompSet.Match_Percent(2) = 5
+            fMain.cCompSet.Match_Percent(CEnum.CompareMethed.Quick) = 5
         ElseIf rad95.Checked Then
-            fMain.cCompSet.Match_Percent(2) = 6
+            fMain.cCompSet.Match_Percent(CEnum.CompareMethed.Quick) = 6
         ElseIf rad100.Checked Then
-            fMain.cCompSet.Match_Percent(2) = 7
+            fMain.cCompSet.Match_Percent(CEnum.CompareMethed.Quick) = 7
         Else
-            fMain.cCompSet.Match_Percent(2) = 8
+            fMain.cCompSet.Match_Percent(CEnum.CompareMethed.Quick) = 8
         End If
         fMain.cCompSet.Save()
         picDrop.Image = Nothing
@@ -601,7 +601,7 @@ Partial Public Class FrmQuickSearch
     End Function
 
     Private Sub SetMacthPercent()
-        Select Case fMain.cCompSet.Match_Percent(2)
+        Select Case fMain.cCompSet.Match_Percent(CEnum.CompareMethed.Quick)
             Case 1
                 rad70.Checked = True
             Case 2
@@ -728,7 +728,7 @@ Partial Public Class FrmQuickSearch
             .ID = -1, .FullPath = GetFileFullPath, .AHASH = HashRec.AHASH, .PHASH = HashRec.PHASH, .RHASH = HashRec.RHASH,
             .GHASH = HashRec.GHASH, .BHASH = HashRec.BHASH, .CHASH = HashRec.CHASH, .CacheDate = HashRec.CacheDate}
         fMain.cImageCompare.fromRefer2 = Me
-        fMain.cImageCompare.CompareKind = 2
+        fMain.cImageCompare.CompareKind = CEnum.CompareMethed.Quick
         fMain.cImageCompare.DeepMatching = chkDeepAnarize.Checked
         ' radPerfect never reaches this point, so it has no threshold.
         If rad70.Checked Then

@@ -24,7 +24,7 @@ Class ImageCompare
     ''' ID, and 100 when the bytes differ.
     ''' </summary>
     Public Function CalcPercent(ByVal TID As Long, ByVal THASH() As Byte) As Single
-        If CompareKind = 1 Then
+        If CompareKind = CEnum.CompareMethed.vsFolders Then
             Return cCompareHASH.CompareHASH(SHASH, THASH)
         Else
             Dim percent As Single = cCompareHASH.CompareHASH(SHASH, THASH)
