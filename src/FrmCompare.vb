@@ -791,7 +791,7 @@ Public Class FrmCompare
             ' greens the larger file, with ties going to the larger pixel area. Case 1 greens the
             ' smaller file, then the smaller area.
             Select Case fMain.cCConfig.DeleteAssistant
-                Case 0 '画像サイズ優先
+                Case CEnum.DelAsist.FileSmallDel '画像サイズ優先
                     If SLength = ID Then
                         If SSquare < TSquare Then
                             DeleteColoring(2)
@@ -804,7 +804,7 @@ Public Class FrmCompare
                         DeleteColoring(3)
                     End If
                     Exit Select
-                Case 1 'ファイルサイズ優先
+                Case CEnum.DelAsist.FileLargeDel 'ファイルサイズ優先
                     If SLength = ID Then
                         If SSquare > TSquare Then
                             DeleteColoring(2)
@@ -819,7 +819,7 @@ Public Class FrmCompare
                     Exit Select
                 ' Case 2 greens the larger pixel area, with ties going to the larger file. Case 3
                 ' greens the smaller area, then the smaller file.
-                Case 2
+                Case CEnum.DelAsist.PixcelSmallDel
                     If SSquare = TSquare Then
                         If SLength < ID Then
                             DeleteColoring(2)
@@ -832,7 +832,7 @@ Public Class FrmCompare
                         DeleteColoring(3)
                     End If
                     Exit Select
-                Case 3
+                Case CEnum.DelAsist.PixcelLargeDel
                     If SSquare = TSquare Then
                         If SLength < ID Then
                             DeleteColoring(3)
@@ -847,7 +847,7 @@ Public Class FrmCompare
                     Exit Select
                 ' Case 4 greens the higher bytes per pixel, with ties going to the smaller file.
                 ' Case 5 greens the lower bytes per pixel, with ties going to the larger file.
-                Case 4 '密度方式
+                Case CEnum.DelAsist.CmpHighDel '密度方式
                     If SRatio = TRatio Then
                         If SLength < ID Then
                             DeleteColoring(3)
@@ -860,7 +860,7 @@ Public Class FrmCompare
                         DeleteColoring(3)
                     End If
                     Exit Select
-                Case 5 '密度方式
+                Case CEnum.DelAsist.CmpLowDel '密度方式
                     If SRatio = TRatio Then
                         If SLength > ID Then
                             DeleteColoring(3)
