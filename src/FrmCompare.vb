@@ -784,7 +784,7 @@ Public Class FrmCompare
 
         ' The same pixel area, the same byte size and 100% mark both panels pink.
         If SSquare = TSquare And SLength = ID And SinglePercent = 100 Then
-            DeleteColoring(1)
+            DeleteColoring(PaintColor.Pink)
         Else
 
             ' Each DeleteAssistant setting colors one side green and the other yellow. Case 0
@@ -794,27 +794,27 @@ Public Class FrmCompare
                 Case CEnum.DelAsist.FileSmallDel '画像サイズ優先
                     If SLength = ID Then
                         If SSquare < TSquare Then
-                            DeleteColoring(2)
+                            DeleteColoring(PaintColor.RGreen)
                         Else
-                            DeleteColoring(3)
+                            DeleteColoring(PaintColor.LGreen)
                         End If
                     ElseIf SLength < ID Then
-                        DeleteColoring(2)
+                        DeleteColoring(PaintColor.RGreen)
                     Else
-                        DeleteColoring(3)
+                        DeleteColoring(PaintColor.LGreen)
                     End If
                     Exit Select
                 Case CEnum.DelAsist.FileLargeDel 'ファイルサイズ優先
                     If SLength = ID Then
                         If SSquare > TSquare Then
-                            DeleteColoring(2)
+                            DeleteColoring(PaintColor.RGreen)
                         Else
-                            DeleteColoring(3)
+                            DeleteColoring(PaintColor.LGreen)
                         End If
                     ElseIf SLength < ID Then
-                        DeleteColoring(3)
+                        DeleteColoring(PaintColor.LGreen)
                     Else
-                        DeleteColoring(2)
+                        DeleteColoring(PaintColor.RGreen)
                     End If
                     Exit Select
                 ' Case 2 greens the larger pixel area, with ties going to the larger file. Case 3
@@ -822,27 +822,27 @@ Public Class FrmCompare
                 Case CEnum.DelAsist.PixcelSmallDel
                     If SSquare = TSquare Then
                         If SLength < ID Then
-                            DeleteColoring(2)
+                            DeleteColoring(PaintColor.RGreen)
                         Else
-                            DeleteColoring(3)
+                            DeleteColoring(PaintColor.LGreen)
                         End If
                     ElseIf SSquare < TSquare Then
-                        DeleteColoring(2)
+                        DeleteColoring(PaintColor.RGreen)
                     Else
-                        DeleteColoring(3)
+                        DeleteColoring(PaintColor.LGreen)
                     End If
                     Exit Select
                 Case CEnum.DelAsist.PixcelLargeDel
                     If SSquare = TSquare Then
                         If SLength < ID Then
-                            DeleteColoring(3)
+                            DeleteColoring(PaintColor.LGreen)
                         Else
-                            DeleteColoring(2)
+                            DeleteColoring(PaintColor.RGreen)
                         End If
                     ElseIf SSquare < TSquare Then
-                        DeleteColoring(3)
+                        DeleteColoring(PaintColor.LGreen)
                     Else
-                        DeleteColoring(2)
+                        DeleteColoring(PaintColor.RGreen)
                     End If
                     Exit Select
                 ' Case 4 greens the higher bytes per pixel, with ties going to the smaller file.
@@ -850,27 +850,27 @@ Public Class FrmCompare
                 Case CEnum.DelAsist.CmpHighDel '密度方式
                     If SRatio = TRatio Then
                         If SLength < ID Then
-                            DeleteColoring(3)
+                            DeleteColoring(PaintColor.LGreen)
                         Else
-                            DeleteColoring(2)
+                            DeleteColoring(PaintColor.RGreen)
                         End If
                     ElseIf SRatio < TRatio Then
-                        DeleteColoring(2)
+                        DeleteColoring(PaintColor.RGreen)
                     Else
-                        DeleteColoring(3)
+                        DeleteColoring(PaintColor.LGreen)
                     End If
                     Exit Select
                 Case CEnum.DelAsist.CmpLowDel '密度方式
                     If SRatio = TRatio Then
                         If SLength > ID Then
-                            DeleteColoring(3)
+                            DeleteColoring(PaintColor.LGreen)
                         Else
-                            DeleteColoring(2)
+                            DeleteColoring(PaintColor.RGreen)
                         End If
                     ElseIf SRatio > TRatio Then
-                        DeleteColoring(2)
+                        DeleteColoring(PaintColor.RGreen)
                     Else
-                        DeleteColoring(3)
+                        DeleteColoring(PaintColor.LGreen)
                     End If
                     Exit Select
             End Select
@@ -1760,17 +1760,17 @@ Public Class FrmCompare
     Private Sub DeleteColoring(GreenSide As Integer)
         Select Case GreenSide
 
-            Case 1
+            Case PaintColor.Pink
                 pnlLeft.BackColor = Color.Pink
                 btnLeftDelete.BackColor = Color.Pink
                 pnlRight.BackColor = Color.Pink
                 btnRightDelete.BackColor = Color.Pink
-            Case 2
+            Case PaintColor.RGreen
                 pnlLeft.BackColor = Color.Yellow
                 btnLeftDelete.BackColor = Color.Yellow
                 pnlRight.BackColor = Color.LightGreen
                 btnRightDelete.BackColor = Color.LightGreen
-            Case 3
+            Case PaintColor.LGreen
                 pnlLeft.BackColor = Color.LightGreen
                 btnLeftDelete.BackColor = Color.LightGreen
                 pnlRight.BackColor = Color.Yellow
