@@ -96,11 +96,11 @@ Public Class ClassImageCompare
 
     Public RecordSet As Queue(Of MatchRecord) = New Queue(Of MatchRecord)
     Private HASHDic As SortedDictionary(Of Long, HASH) = New SortedDictionary(Of Long, HASH)
-    Private ReadOnly syncObject1 As New Object
+    Private ReadOnly NearImageCacheLock As New Object
     Private ReadOnly syncObject2 As New Object
     Private ReadOnly syncObject3 As New Object
     Private ReadOnly syncObject4 As New Object
-    Private ReadOnly syncObject5 As New Object
+    Private ReadOnly UnMatchListLock As New Object
     Public DBGetCacheDataCount As Integer
 
     Public GetCacheDataCount As Integer
@@ -221,9 +221,9 @@ Public Class ClassImageCompare
     '**********************************************************************
     Public Sub NearImageGetCache(ByVal ID As Long, ByRef Out As CompCacheRecord, Optional ByVal DeleteF As Boolean = False)
         Try
-            ' syncObject1 guards NearImageDic, the two counters and CacheDeleteList. The
+            ' NearImageCacheLock guards NearImageDic, the two counters and CacheDeleteList. The
             ' worker tasks call this method concurrently.
-            Monitor.Enter(syncObject1)
+            Monitor.Enter(NearImageCacheLock)
             Dim CacheRec As CompCacheRecord
             CacheAccessCount += 1
             ' And does not short-circuit, so TryGetValue also runs when DeleteF is True. Its
@@ -263,7 +263,7 @@ Public Class ClassImageCompare
         Catch ex As Exception
             Throw
         Finally
-            Monitor.Exit(syncObject1)
+            Monitor.Exit(NearImageCacheLock)
         End Try
 
     End Sub
@@ -322,7 +322,7 @@ Public Class ClassImageCompare
     '**********************************************************************
     Public Function AlreadyJudged(ByVal SID As Long, ByVal TID As Long, Optional ByVal UpdateFlag As Boolean = False) As Boolean
         Try
-            Monitor.Enter(syncObject5)
+            Monitor.Enter(UnMatchListLock)
             ' With UpdateFlag the pair is added first, so the call then always returns True.
             If UpdateFlag Then
                 Dim Rec As New UnMatchRecord With {
@@ -342,7 +342,7 @@ Public Class ClassImageCompare
         Catch ex As Exception
             Return False
         Finally
-            Monitor.Exit(syncObject5)
+            Monitor.Exit(UnMatchListLock)
         End Try
     End Function
     '**********************************************************************

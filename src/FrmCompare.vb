@@ -67,7 +67,7 @@ Public Class FrmCompare
     Public DisposalCount As Integer = 0
     Public MatchCount As Integer = 0
     Private ReadOnly syncObject0 As New Object
-    Private ReadOnly syncObject1 As New Object
+    Private ReadOnly DisposalCountLock As New Object
 
     Private _AutoDeleteCount As Integer = 0
 
@@ -232,16 +232,16 @@ Public Class FrmCompare
     End Property
 
     ''' <summary>
-    ''' Setting adds the value under syncObject1. Reading returns DisposalCount.
+    ''' Setting adds the value under DisposalCountLock. Reading returns DisposalCount.
     ''' </summary>
     Public Property IncDisposalCount As Integer
         Get
             Return DisposalCount
         End Get
         Set(ByVal value As Integer)
-            Threading.Monitor.Enter(syncObject1)
+            Threading.Monitor.Enter(DisposalCountLock)
             DisposalCount += value
-            Threading.Monitor.Exit(syncObject1)
+            Threading.Monitor.Exit(DisposalCountLock)
         End Set
     End Property
 

@@ -34,7 +34,7 @@ Partial Public Class FrmQuickSearch
     ''' </summary>
     Private DisplayList As List(Of CompareRecord)
     Private RetryFlag As Boolean = False
-    Private ReadOnly syncObject1 As New Object
+    Private ReadOnly ResultQLock As New Object
 
     Public Sub New(f As FrmMain)
         InitializeComponent()
@@ -350,11 +350,11 @@ Partial Public Class FrmQuickSearch
 
     ''' <summary>
     ''' Single entry point for the result queue: the comparison adds records here and DisplayTimer
-    ''' takes them out, both under syncObject1.
+    ''' takes them out, both under ResultQLock.
     ''' </summary>
     Public Sub ResultQ_ReadWrite(ByRef Rec As CompareRecord)
 
-        SyncLock syncObject1
+        SyncLock ResultQLock
 
             ' An empty or Nothing FullPath means "read" and dequeues; any other value enqueues.
             ' Dequeue on an empty queue throws InvalidOperationException, so callers read only
