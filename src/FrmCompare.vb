@@ -551,22 +551,22 @@ Public Class FrmCompare
             If FileExists AndAlso
                Not fMain.cImageCompare.AlreadyJudged(SRec.ID, TRec.ID, False) Then
 
-                Dim h As Boolean = False
+                Dim SkipTarget As Boolean = False
                 For cntForDisp = 0 To TargetList.Count - 1
                     If TargetList(cntForDisp).ID = TRec.ID Then
-                        h = True
+                        SkipTarget = True
                         Exit For
                     End If
                 Next
 
                 If Methed = CEnum.CompareMethed.SelfFolder AndAlso
                    System.IO.Path.GetFullPath(fMain.cCommon.PathDeForming(fMain.CurrentPath)).ToUpper <> System.IO.Path.GetDirectoryName(TRec.FullPath).ToUpper Then   'Mono では区切りが / と \ で異なる
-                    h = True
+                    SkipTarget = True
 
                 End If
 
 
-                If Not h Then
+                If Not SkipTarget Then
                     TargetList.Add(TRec)
                 End If
                 ' Resets the shared TRec to default values so nothing carries into the next
@@ -673,7 +673,7 @@ Public Class FrmCompare
     Private Sub lvMatch_ItemSelectionChanged(sender As Object, e As ListViewItemSelectionChangedEventArgs) Handles lvMatch.ItemSelectionChanged
         Dim SinglePercent As Single
         Dim searchTarget As Integer = -1
-        Dim ID As Long
+        Dim TLength As Long
         Dim ImageInfo As Image_data = New Image_data
 
         ' During AutoUnmatch rows are judged without loading their images.
@@ -771,10 +771,10 @@ Public Class FrmCompare
         lblFile2Update.Text = "Update：" & ImageInfo.LastUpdate.ToString(fMain.cCommon.DateFormat(CEnum.DateTimeFormat.yyyyMMdd_HHmmss))
 
         TSquare = ImageInfo.Width * ImageInfo.Height
-        ' ID here holds the target's file size, compared against SLength below.
-        ID = ImageInfo.FileSize
+        ' TLength here holds the target's file size, compared against SLength below.
+        TLength = ImageInfo.FileSize
 
-        TRatio = CDbl(ID) / CDbl(TSquare)
+        TRatio = CDbl(TLength) / CDbl(TSquare)
 
         ' The same file on both sides cannot replace itself.
         If SRec.FullPath.ToLower = TargetList(searchTarget).FullPath.ToLower Then
@@ -783,7 +783,7 @@ Public Class FrmCompare
         End If
 
         ' The same pixel area, the same byte size and 100% mark both panels pink.
-        If SSquare = TSquare And SLength = ID And SinglePercent = 100 Then
+        If SSquare = TSquare And SLength = TLength And SinglePercent = 100 Then
             DeleteColoring(PaintColor.Pink)
         Else
 
@@ -792,26 +792,26 @@ Public Class FrmCompare
             ' smaller file, then the smaller area.
             Select Case fMain.cCConfig.DeleteAssistant
                 Case CEnum.DelAsist.FileSmallDel '画像サイズ優先
-                    If SLength = ID Then
+                    If SLength = TLength Then
                         If SSquare < TSquare Then
                             DeleteColoring(PaintColor.RGreen)
                         Else
                             DeleteColoring(PaintColor.LGreen)
                         End If
-                    ElseIf SLength < ID Then
+                    ElseIf SLength < TLength Then
                         DeleteColoring(PaintColor.RGreen)
                     Else
                         DeleteColoring(PaintColor.LGreen)
                     End If
                     Exit Select
                 Case CEnum.DelAsist.FileLargeDel 'ファイルサイズ優先
-                    If SLength = ID Then
+                    If SLength = TLength Then
                         If SSquare > TSquare Then
                             DeleteColoring(PaintColor.RGreen)
                         Else
                             DeleteColoring(PaintColor.LGreen)
                         End If
-                    ElseIf SLength < ID Then
+                    ElseIf SLength < TLength Then
                         DeleteColoring(PaintColor.LGreen)
                     Else
                         DeleteColoring(PaintColor.RGreen)
@@ -821,7 +821,7 @@ Public Class FrmCompare
                 ' greens the smaller area, then the smaller file.
                 Case CEnum.DelAsist.PixcelSmallDel
                     If SSquare = TSquare Then
-                        If SLength < ID Then
+                        If SLength < TLength Then
                             DeleteColoring(PaintColor.RGreen)
                         Else
                             DeleteColoring(PaintColor.LGreen)
@@ -834,7 +834,7 @@ Public Class FrmCompare
                     Exit Select
                 Case CEnum.DelAsist.PixcelLargeDel
                     If SSquare = TSquare Then
-                        If SLength < ID Then
+                        If SLength < TLength Then
                             DeleteColoring(PaintColor.LGreen)
                         Else
                             DeleteColoring(PaintColor.RGreen)
@@ -849,7 +849,7 @@ Public Class FrmCompare
                 ' Case 5 greens the lower bytes per pixel, with ties going to the larger file.
                 Case CEnum.DelAsist.CmpHighDel '密度方式
                     If SRatio = TRatio Then
-                        If SLength < ID Then
+                        If SLength < TLength Then
                             DeleteColoring(PaintColor.LGreen)
                         Else
                             DeleteColoring(PaintColor.RGreen)
@@ -862,7 +862,7 @@ Public Class FrmCompare
                     Exit Select
                 Case CEnum.DelAsist.CmpLowDel '密度方式
                     If SRatio = TRatio Then
-                        If SLength > ID Then
+                        If SLength > TLength Then
                             DeleteColoring(PaintColor.LGreen)
                         Else
                             DeleteColoring(PaintColor.RGreen)
@@ -1469,8 +1469,8 @@ Public Class FrmCompare
     ''' </summary>
     Private Sub AfterDisplay(NextVal As Boolean)
         Dim TargetIndex As Integer
-        Dim DeletePath As Integer = lvMatch.SelectedItems.Item(0).Index
-        Dim ItemPath As ListViewItem
+        Dim DeleteIndex As Integer = lvMatch.SelectedItems.Item(0).Index
+        Dim DeleteItem As ListViewItem
 
         If NextVal Then
             lvMatch.Items.Clear()
@@ -1478,7 +1478,7 @@ Public Class FrmCompare
 
         If lvMatch.Items.Count > 0 Then
 
-            ItemPath = lvMatch.Items(DeletePath)
+            DeleteItem = lvMatch.Items(DeleteIndex)
 
             TargetIndex = GetTartgetIndex()
 
@@ -1495,7 +1495,7 @@ Public Class FrmCompare
                 End Try
             End If
 
-            lvMatch.Items.Remove(ItemPath)
+            lvMatch.Items.Remove(DeleteItem)
             If lvMatch.Items.Count > 0 Then
                 Try
                     lvMatch.Items(0).Selected = True
