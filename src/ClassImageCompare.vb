@@ -401,8 +401,8 @@ Public Class ClassImageCompare
     Public Property StartTime As DateTime
 
     Private Function MakeChache() As Boolean
-        ' E is True only when a build step fails.
-        Dim E As Boolean = False
+        ' Failed is True only when a build step fails.
+        Dim Failed As Boolean = False
         Dim M As String = "DBキャッシュファイル作成開始"
         'DBキャッシュファイルの有無検索
         '画像比較キャッシュがある場合→次の処理
@@ -437,7 +437,7 @@ Public Class ClassImageCompare
                         fCompa.MessageDisplay = M
                     End If
                     fMain.PlaySound(CEnum.SoundEffect.Error)
-                    E = True
+                    Failed = True
                 Else
                     M = "DBキャッシュファイル作成終了"
                     If CompareKind = CEnum.CompareMethed.Quick Then
@@ -456,7 +456,7 @@ Public Class ClassImageCompare
                     fCompa.MessageDisplay = M
                 End If
                 fMain.PlaySound(CEnum.SoundEffect.Error)
-                E = True
+                Failed = True
             End If
         ElseIf Not IO.File.Exists(fMain.cFileOpe.Cache) And IO.File.Exists(fMain.cFileOpe.CacheWork) Then
             ' キャッシュファイルがない、Tmpファイルはあり
@@ -484,7 +484,7 @@ Public Class ClassImageCompare
                     fCompa.MessageDisplay = M
                 End If
                 fMain.PlaySound(CEnum.SoundEffect.Error)
-                E = True
+                Failed = True
             Else
                 M = "DBキャッシュファイル作成終了"
                 If CompareKind = CEnum.CompareMethed.Quick Then
@@ -497,7 +497,7 @@ Public Class ClassImageCompare
 
             ' 終了
         End If
-        Return E
+        Return Failed
     End Function
 
     Private Function CheckPerfectMatch(ByVal MRec As MatchRecord, ByVal TargetFullPath As String, ByVal TaskNo As Integer) As Single
@@ -569,7 +569,7 @@ Public Class ClassImageCompare
     Private SourceFullPath As String
 
     Public Async Function Start() As Task(Of Boolean)
-        Dim K As Boolean = False
+        Dim CacheFailed As Boolean = False
         IsRun = True
         ' ReDim with upper bound MaxThreads gives MaxThreads + 1 sessions, one per TaskNo.
         ReDim SessNo(MaxThreads)
@@ -587,9 +587,9 @@ Public Class ClassImageCompare
 
             ' MakeChache returns True on failure. Then no comparison runs and Start returns
             ' False.
-            K = MakeChache()
+            CacheFailed = MakeChache()
         End If
-        If Not K Then
+        If Not CacheFailed Then
             If CompareKind = CEnum.CompareMethed.vsFolders Or CompareKind = CEnum.CompareMethed.Quick Then
                 CacheInRecordNum = fMain.cFileOpe.GetRecordVolumeByCache
             End If
@@ -603,7 +603,7 @@ Public Class ClassImageCompare
         Next
         fMain.cDB.DB_Close(DB_Sess)
         IsRun = False
-        Return Not K
+        Return Not CacheFailed
 
     End Function
 

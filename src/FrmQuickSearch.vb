@@ -402,22 +402,22 @@ Partial Public Class FrmQuickSearch
             Rec.FullPath = ""
             Call ResultQ_ReadWrite(Rec)
             If System.IO.File.Exists(Rec.FullPath) Then
-                Dim f As Boolean = False
+                Dim AlreadyListed As Boolean = False
                 ' In perfect-match mode, duplicate paths are not filtered.
                 If radPerfect.Checked = False Then
                     For Each RS As CompareRecord In DisplayList
                         If RS.FullPath.ToLower = Rec.FullPath.ToLower Then
-                            f = True
+                            AlreadyListed = True
                             Exit For
                         End If
                     Next
                 End If
                 ' Drops the dropped file itself from the results (case-insensitive). After a URL
                 ' drop, OriginalPath is the URL, so no local path equals it.
-                If f = False AndAlso Rec.FullPath.ToLower <> OriginalPath.ToLower Then
-                    Dim LastFlag As Boolean = False
+                If AlreadyListed = False AndAlso Rec.FullPath.ToLower <> OriginalPath.ToLower Then
+                    Dim HadHits As Boolean = False
                     If DisplayList.Count > 0 Then
-                        LastFlag = True
+                        HadHits = True
                     End If
                     DisplayList.Add(Rec)
                     Dim lvItem As New ListViewItem With {
@@ -434,7 +434,7 @@ Partial Public Class FrmQuickSearch
 
                     ' Only the first hit is auto-selected, which loads its preview. Later hits
                     ' leave the user's selection alone.
-                    If LastFlag = False Then lvResult.Items(0).Selected = True
+                    If HadHits = False Then lvResult.Items(0).Selected = True
                 End If
                 Application.DoEvents()
             End If
