@@ -710,7 +710,7 @@ Public Class FrmCompare
         End If
 
 
-        SinglePercent = CSng(TargetList(searchTarget).Percent)
+        SinglePercent = TargetList(searchTarget).Percent
 
         Me.WindowState = FormWindowState.Maximized
 
@@ -1860,9 +1860,7 @@ Public Class FrmCompare
         fMain.cImageCompare.CompareKind = Methed
         fMain.cImageCompare.fromRefer1 = Me
 
-        Dim r As Task(Of Boolean) = fMain.cImageCompare.Start()
-
-        Await r
+        Await fMain.cImageCompare.Start()
 
     End Sub
 
