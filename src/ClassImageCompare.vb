@@ -10,15 +10,15 @@ Public Class ClassImageCompare
     End Property
     Private fQuick As FrmQuickSearch
     ''' <summary>
-    ''' fromRefer1 sets fCompa, the FrmCompare form. fromRefer2 below sets fQuick.
+    ''' fromCompare sets fCompa, the FrmCompare form. fromQuickSearch below sets fQuick.
     ''' </summary>
-    WriteOnly Property fromRefer1 As FrmCompare
+    WriteOnly Property fromCompare As FrmCompare
         Set(ByVal value As FrmCompare)
             fCompa = value
         End Set
     End Property
     Private fCompa As FrmCompare
-    WriteOnly Property fromRefer2 As FrmQuickSearch
+    WriteOnly Property fromQuickSearch As FrmQuickSearch
         Set(ByVal value As FrmQuickSearch)
             fQuick = value
         End Set

@@ -1858,7 +1858,7 @@ Public Class FrmCompare
 
 
         fMain.cImageCompare.CompareKind = Methed
-        fMain.cImageCompare.fromRefer1 = Me
+        fMain.cImageCompare.fromCompare = Me
 
         Await fMain.cImageCompare.Start()
 

@@ -727,7 +727,7 @@ Partial Public Class FrmQuickSearch
         fMain.cImageCompare.NearImageDic(-1) = New ClassImageCompare.CompCacheRecord With {
             .ID = -1, .FullPath = GetFileFullPath, .AHASH = HashRec.AHASH, .PHASH = HashRec.PHASH, .RHASH = HashRec.RHASH,
             .GHASH = HashRec.GHASH, .BHASH = HashRec.BHASH, .CHASH = HashRec.CHASH, .CacheDate = HashRec.CacheDate}
-        fMain.cImageCompare.fromRefer2 = Me
+        fMain.cImageCompare.fromQuickSearch = Me
         fMain.cImageCompare.CompareKind = CEnum.CompareMethed.Quick
         fMain.cImageCompare.DeepMatching = chkDeepAnarize.Checked
         ' radPerfect never reaches this point, so it has no threshold.
