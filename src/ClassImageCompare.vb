@@ -124,11 +124,11 @@ Public Class ClassImageCompare
         StartTime = Now
         Dim GetMemoryData As Long
         If fMain.cSysConfig.MaxMemory = 0 Then
-            Dim T As ULong = fMain.FreeMemory
+            Dim FreeMem As ULong = fMain.FreeMemory
             ' With no configured limit, 75% of free memory is divided by 53. For example,
             ' 1,060,000,000 free gives 795,000,000 / 53 = 15,000,000.
-            Dim Tc As ULong = T * 0.25
-            GetMemoryData = (T - Tc) / 53
+            Dim QuarterOfFree As ULong = FreeMem * 0.25
+            GetMemoryData = (FreeMem - QuarterOfFree) / 53
         Else
             ' A MemoryUsage already above MaxMemory leaves no room: 0, and GetCompareData then
             ' reads the whole cache as one set.

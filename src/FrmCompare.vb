@@ -1787,12 +1787,12 @@ Public Class FrmCompare
     ''' </summary>
     Public Sub CountDisplay()
         Dim MatchString As String
-        Dim TitleString As String
+        Dim DisposalString As String
 
-        TitleString = IncDisposalCount.ToString.PadLeft(6, " "c)
+        DisposalString = IncDisposalCount.ToString.PadLeft(6, " "c)
         MatchString = MatchCount.ToString.PadLeft(6, " "c)
 
-        lblMachCount.Invoke(Sub() lblMachCount.Text = TitleString + "|" + MatchString)
+        lblMachCount.Invoke(Sub() lblMachCount.Text = DisposalString + "|" + MatchString)
 
     End Sub
 
