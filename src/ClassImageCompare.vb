@@ -10,15 +10,15 @@ Public Class ClassImageCompare
     End Property
     Private fQuick As FrmQuickSearch
     ''' <summary>
-    ''' fromRefer1 sets fCompa, the FrmCompare form. fromRefer2 below sets fQuick.
+    ''' fromCompare sets fCompa, the FrmCompare form. fromQuickSearch below sets fQuick.
     ''' </summary>
-    WriteOnly Property fromRefer1 As FrmCompare
+    WriteOnly Property fromCompare As FrmCompare
         Set(ByVal value As FrmCompare)
             fCompa = value
         End Set
     End Property
     Private fCompa As FrmCompare
-    WriteOnly Property fromRefer2 As FrmQuickSearch
+    WriteOnly Property fromQuickSearch As FrmQuickSearch
         Set(ByVal value As FrmQuickSearch)
             fQuick = value
         End Set
@@ -96,11 +96,11 @@ Public Class ClassImageCompare
 
     Public RecordSet As Queue(Of MatchRecord) = New Queue(Of MatchRecord)
     Private HASHDic As SortedDictionary(Of Long, HASH) = New SortedDictionary(Of Long, HASH)
-    Private ReadOnly syncObject1 As New Object
+    Private ReadOnly NearImageCacheLock As New Object
     Private ReadOnly syncObject2 As New Object
     Private ReadOnly syncObject3 As New Object
     Private ReadOnly syncObject4 As New Object
-    Private ReadOnly syncObject5 As New Object
+    Private ReadOnly UnMatchListLock As New Object
     Public DBGetCacheDataCount As Integer
 
     Public GetCacheDataCount As Integer
@@ -124,11 +124,11 @@ Public Class ClassImageCompare
         StartTime = Now
         Dim GetMemoryData As Long
         If fMain.cSysConfig.MaxMemory = 0 Then
-            Dim T As ULong = fMain.FreeMemory
+            Dim FreeMem As ULong = fMain.FreeMemory
             ' With no configured limit, 75% of free memory is divided by 53. For example,
             ' 1,060,000,000 free gives 795,000,000 / 53 = 15,000,000.
-            Dim Tc As ULong = T * 0.25
-            GetMemoryData = (T - Tc) / 53
+            Dim QuarterOfFree As ULong = FreeMem * 0.25
+            GetMemoryData = (FreeMem - QuarterOfFree) / 53
         Else
             ' A MemoryUsage already above MaxMemory leaves no room: 0, and GetCompareData then
             ' reads the whole cache as one set.
@@ -195,7 +195,7 @@ Public Class ClassImageCompare
                 If Percent = -100 Then Exit Sub
             End If
         End If
-        If CompareKind = 2 Then
+        If CompareKind = CEnum.CompareMethed.Quick Then
             'キャッシュ型高速類似画像検索
             Dim rec1 As New FrmQuickSearch.CompareRecord With {
                 .FullPath = CacheRec.FullPath,
@@ -221,9 +221,9 @@ Public Class ClassImageCompare
     '**********************************************************************
     Public Sub NearImageGetCache(ByVal ID As Long, ByRef Out As CompCacheRecord, Optional ByVal DeleteF As Boolean = False)
         Try
-            ' syncObject1 guards NearImageDic, the two counters and CacheDeleteList. The
+            ' NearImageCacheLock guards NearImageDic, the two counters and CacheDeleteList. The
             ' worker tasks call this method concurrently.
-            Monitor.Enter(syncObject1)
+            Monitor.Enter(NearImageCacheLock)
             Dim CacheRec As CompCacheRecord
             CacheAccessCount += 1
             ' And does not short-circuit, so TryGetValue also runs when DeleteF is True. Its
@@ -263,7 +263,7 @@ Public Class ClassImageCompare
         Catch ex As Exception
             Throw
         Finally
-            Monitor.Exit(syncObject1)
+            Monitor.Exit(NearImageCacheLock)
         End Try
 
     End Sub
@@ -312,7 +312,7 @@ Public Class ClassImageCompare
                 CacheDeleteList.Add(WorkList(I).ID)
             End If
         Next
-        fMain.cCommon.LogWrite("NearImageDicのクリーンアップ実施 " & WorkList.Count.ToString & " → " & NearImageDic.Count.ToString, 0)
+        fMain.cCommon.LogWrite("NearImageDicのクリーンアップ実施 " & WorkList.Count.ToString & " → " & NearImageDic.Count.ToString, CEnum.LogLvl.Outline)
     End Sub
 
     '**********************************************************************
@@ -322,7 +322,7 @@ Public Class ClassImageCompare
     '**********************************************************************
     Public Function AlreadyJudged(ByVal SID As Long, ByVal TID As Long, Optional ByVal UpdateFlag As Boolean = False) As Boolean
         Try
-            Monitor.Enter(syncObject5)
+            Monitor.Enter(UnMatchListLock)
             ' With UpdateFlag the pair is added first, so the call then always returns True.
             If UpdateFlag Then
                 Dim Rec As New UnMatchRecord With {
@@ -342,7 +342,7 @@ Public Class ClassImageCompare
         Catch ex As Exception
             Return False
         Finally
-            Monitor.Exit(syncObject5)
+            Monitor.Exit(UnMatchListLock)
         End Try
     End Function
     '**********************************************************************
@@ -350,8 +350,8 @@ Public Class ClassImageCompare
     '* 戻り値    : なし
     '**********************************************************************
     Private Sub MakeTargetFolderNumber(ByRef TargetList As List(Of Integer))
-        Dim SaveTargetFolder As String = fMain.cCompSet.CompareFolder(1)
-        If CompareKind = 2 Then
+        Dim SaveTargetFolder As String = fMain.cCompSet.CompareFolder(CEnum.CompareMethed.vsFolders)
+        If CompareKind = CEnum.CompareMethed.Quick Then
             SaveTargetFolder = "|ALL|"
         End If
         ' "|ALL|" is passed on as the single entry -1, and CompareKind 2 always uses it.
@@ -401,8 +401,8 @@ Public Class ClassImageCompare
     Public Property StartTime As DateTime
 
     Private Function MakeChache() As Boolean
-        ' E is True only when a build step fails.
-        Dim E As Boolean = False
+        ' Failed is True only when a build step fails.
+        Dim Failed As Boolean = False
         Dim M As String = "DBキャッシュファイル作成開始"
         'DBキャッシュファイルの有無検索
         '画像比較キャッシュがある場合→次の処理
@@ -411,7 +411,7 @@ Public Class ClassImageCompare
         If Not IO.File.Exists(fMain.cFileOpe.Cache) Then
             ' Messages go to fQuick for CompareKind 2 and to fCompa otherwise. The same split
             ' runs through this class.
-            If CompareKind = 2 Then
+            If CompareKind = CEnum.CompareMethed.Quick Then
                 fQuick.MessageDisplay = M
             Else
                 fCompa.MessageDisplay = M
@@ -430,17 +430,17 @@ Public Class ClassImageCompare
 
                 If Not fMain.cFileOpe.MakeCacheFile(cts.Token) Then
                     M = "DBキャッシュファイル作成に失敗(2)"
-                    If CompareKind = 2 Then
+                    If CompareKind = CEnum.CompareMethed.Quick Then
                         fQuick.MessageDisplay = M
                     Else
                         fCompa.lblMessage.ForeColor = Color.Red
                         fCompa.MessageDisplay = M
                     End If
-                    fMain.PlaySound(3)
-                    E = True
+                    fMain.PlaySound(CEnum.SoundEffect.Error)
+                    Failed = True
                 Else
                     M = "DBキャッシュファイル作成終了"
-                    If CompareKind = 2 Then
+                    If CompareKind = CEnum.CompareMethed.Quick Then
                         fQuick.MessageDisplay = M
                     Else
                         fCompa.MessageDisplay = M
@@ -449,19 +449,19 @@ Public Class ClassImageCompare
             Else
                 ' キャッシュtmpへキャッシュ元本書込み失敗
                 M = "DBキャッシュファイル作成に失敗(1)"
-                If CompareKind = 2 Then
+                If CompareKind = CEnum.CompareMethed.Quick Then
                     fQuick.MessageDisplay = M
                 Else
                     fCompa.lblMessage.ForeColor = Color.Red
                     fCompa.MessageDisplay = M
                 End If
-                fMain.PlaySound(3)
-                E = True
+                fMain.PlaySound(CEnum.SoundEffect.Error)
+                Failed = True
             End If
         ElseIf Not IO.File.Exists(fMain.cFileOpe.Cache) And IO.File.Exists(fMain.cFileOpe.CacheWork) Then
             ' キャッシュファイルがない、Tmpファイルはあり
             M = "DBキャッシュファイル作成中..."
-            If CompareKind = 2 Then
+            If CompareKind = CEnum.CompareMethed.Quick Then
                 fQuick.MessageDisplay = M
             Else
                 fCompa.MessageDisplay = M
@@ -470,24 +470,24 @@ Public Class ClassImageCompare
             ' 既存のキャッシュtmpを読み込みする fnameはCacheWork
             ' 画像比較キャッシュへTmp書込み
             M = "DBキャッシュファイル作成開始"
-            If CompareKind = 2 Then
+            If CompareKind = CEnum.CompareMethed.Quick Then
                 fQuick.MessageDisplay = M
             Else
                 fCompa.MessageDisplay = M
             End If
             If Not fMain.cFileOpe.MakeCacheFile(cts.Token) Then
                 M = "DBキャッシュファイル作成に失敗(1)"
-                If CompareKind = 2 Then
+                If CompareKind = CEnum.CompareMethed.Quick Then
                     fQuick.MessageDisplay = M
                 Else
                     fCompa.lblMessage.ForeColor = Color.Red
                     fCompa.MessageDisplay = M
                 End If
-                fMain.PlaySound(3)
-                E = True
+                fMain.PlaySound(CEnum.SoundEffect.Error)
+                Failed = True
             Else
                 M = "DBキャッシュファイル作成終了"
-                If CompareKind = 2 Then
+                If CompareKind = CEnum.CompareMethed.Quick Then
                     fQuick.MessageDisplay = M
                     fQuick.btnDeletCache.Enabled = True
                 Else
@@ -497,14 +497,14 @@ Public Class ClassImageCompare
 
             ' 終了
         End If
-        Return E
+        Return Failed
     End Function
 
     Private Function CheckPerfectMatch(ByVal MRec As MatchRecord, ByVal TargetFullPath As String, ByVal TaskNo As Integer) As Single
         Dim RetPercent As Single = -1
         ' Auto deletion applies only to CompareKind 0 with AutoDelete on and a Percent of 200.
         ' Every other case returns -1.
-        If CompareKind = 0 Then
+        If CompareKind = CEnum.CompareMethed.SelfFolder Then
             If fMain.cCConfig.AutoDelete Then
                 If MRec.MatchPercent = 200 Then
                     '完全一致の場合の自動削除ON
@@ -516,7 +516,7 @@ Public Class ClassImageCompare
                     ' Otherwise the pair stays as a 100% match.
                     If USR.Width = UTR.Width And USR.Height = UTR.Height And USR.FileSize = UTR.FileSize Then
                         'ファイルを削除する
-                        fMain.cFileOpe.FileDelete(5, TargetFullPath)
+                        fMain.cFileOpe.FileDelete(CEnum.MoveKind.Duplex, TargetFullPath)
                         'delete Image record(CacheRecordも削除)
                         Dim Dcount As Integer = fMain.cDB.ImageDeleteByID(MRec.TargetID, SessNo(TaskNo))
                         Dim Dmy As New CompCacheRecord
@@ -525,7 +525,7 @@ Public Class ClassImageCompare
                         NearImageGetCache(MRec.TargetID, Dmy, True)
                         fMain.TotalImageFileAddDelete = -Dcount
                         fCompa.AutoDeleteCount = Dcount
-                        fMain.cCommon.LogWrite("完全一致によりファイル削除：" & TargetFullPath, 0)
+                        fMain.cCommon.LogWrite("完全一致によりファイル削除：" & TargetFullPath, CEnum.LogLvl.Outline)
                         RetPercent = -100
                     Else
                         RetPercent = 100
@@ -569,7 +569,7 @@ Public Class ClassImageCompare
     Private SourceFullPath As String
 
     Public Async Function Start() As Task(Of Boolean)
-        Dim K As Boolean = False
+        Dim CacheFailed As Boolean = False
         IsRun = True
         ' ReDim with upper bound MaxThreads gives MaxThreads + 1 sessions, one per TaskNo.
         ReDim SessNo(MaxThreads)
@@ -581,16 +581,16 @@ Public Class ClassImageCompare
         UnMatchList = New List(Of UnMatchRecord)
         TargetL = New List(Of HASHRecord)
         CompareDataSetNo = 0
-        If CompareKind = 0 Then
+        If CompareKind = CEnum.CompareMethed.SelfFolder Then
             MakeTargetDataBySingleFolderChild()
         Else
 
             ' MakeChache returns True on failure. Then no comparison runs and Start returns
             ' False.
-            K = MakeChache()
+            CacheFailed = MakeChache()
         End If
-        If Not K Then
-            If CompareKind = 1 Or CompareKind = 2 Then
+        If Not CacheFailed Then
+            If CompareKind = CEnum.CompareMethed.vsFolders Or CompareKind = CEnum.CompareMethed.Quick Then
                 CacheInRecordNum = fMain.cFileOpe.GetRecordVolumeByCache
             End If
             DB_Sess = fMain.cDB.DB_Open("zalvero")
@@ -603,7 +603,7 @@ Public Class ClassImageCompare
         Next
         fMain.cDB.DB_Close(DB_Sess)
         IsRun = False
-        Return Not K
+        Return Not CacheFailed
 
     End Function
 
@@ -612,7 +612,7 @@ Public Class ClassImageCompare
         ' UnMatchList is filled with the pairs already judged for the current folder, so
         ' AlreadyJudged skips them.
         fMain.cDB.GetUnmatchDataByFilderNo(fMain.CurrentPathNumber, UnMatchList)
-        If CompareKind = 1 Or CompareKind = 2 Then
+        If CompareKind = CEnum.CompareMethed.vsFolders Or CompareKind = CEnum.CompareMethed.Quick Then
             CompareDataSetNo = fMain.cFileOpe.GetCompareData(CompareDataSetNo, token)
         Else
             CompareDataSetNo = -1
@@ -626,7 +626,7 @@ Public Class ClassImageCompare
 
         If token.IsCancellationRequested Then Return
 
-        If CompareKind = 2 Then
+        If CompareKind = CEnum.CompareMethed.Quick Then
             fQuick.isScarching = False
             fQuick.MessageDisplay = "類似画像検索終了"
         Else
@@ -647,14 +647,14 @@ Public Class ClassImageCompare
             Dim M As String = "類似画像検索中"
             ' CompareDataSetNo -1 means a single pass, and CompareKind 0 always takes it.
             If CompareDataSetNo = -1 Then
-                If CompareKind = 2 Then
+                If CompareKind = CEnum.CompareMethed.Quick Then
                     fQuick.MessageDisplay = M
                 Else
                     fCompa.MessageDisplay = M
                 End If
             Else
 
-                If CompareKind = 2 Then
+                If CompareKind = CEnum.CompareMethed.Quick Then
                     fQuick.MessageDisplay = M & " (" & CompareDataSetNo.ToString & "セット目)"
                 Else
                     fCompa.MessageDisplay = M & " (" & CompareDataSetNo.ToString & "セット目)"
@@ -675,7 +675,7 @@ Public Class ClassImageCompare
                 MatchCount = 0
                 OutRecord.Clear()
                 MatchAnalysisCount = 0
-                If CompareKind = 2 Then
+                If CompareKind = CEnum.CompareMethed.Quick Then
                     fQuick.ProgressBarValue = 0
                 Else
                     fCompa.IncProgressBar = 1
@@ -684,7 +684,7 @@ Public Class ClassImageCompare
                 Dim FName As String = ""
                 Dim Exist As Boolean
                 ' Quick search does not check the file on disk, and FName stays empty.
-                If CompareKind = 2 Then
+                If CompareKind = CEnum.CompareMethed.Quick Then
                     Exist = True
                 Else
                     FName = fMain.CurrentPath & Rec.FileName
@@ -692,7 +692,7 @@ Public Class ClassImageCompare
                 End If
 
                 If Exist Then
-                    If CompareKind = 2 Then
+                    If CompareKind = CEnum.CompareMethed.Quick Then
                         ' ReJugment reads SRecord inside the worker tasks, so it is loaded
                         ' here before they start.
                         NearImageGetCache(Rec.ID, SRecord)
@@ -718,7 +718,7 @@ Public Class ClassImageCompare
                     ' returns without its closing messages or beep.
                     If token.IsCancellationRequested Then Exit Do
 
-                    If CompareKind <> 2 AndAlso MatchCount > 0 Then
+                    If CompareKind <> CEnum.CompareMethed.Quick AndAlso MatchCount > 0 Then
                         Dim idxRec As New FrmCompare.MatchRecordIndex With {
                             .ID = Rec.ID,
                             .FolderNumber = Rec.FolderNo,
@@ -735,7 +735,7 @@ Public Class ClassImageCompare
             TargetL.Clear()
             CompareDataSetNo = fMain.cFileOpe.GetCompareData(CompareDataSetNo, token)
 
-            If CompareKind <> 2 Then fCompa.InitProgressBar = True
+            If CompareKind <> CEnum.CompareMethed.Quick Then fCompa.InitProgressBar = True
         Loop
 
     End Function
@@ -743,7 +743,7 @@ Public Class ClassImageCompare
     '===================================================================================================================
     Private Async Sub GetCacheData()
         'キャッシュのロード
-        fMain.cCommon.LogWrite("画像比較キャッシュの読込開始", 0)
+        fMain.cCommon.LogWrite("画像比較キャッシュの読込開始", CEnum.LogLvl.Outline)
         Dim T As List(Of Task) = New List(Of Task)
         T.Add(fMain.cDB.GetCompareCache())
         Await Task.WhenAll(T)
@@ -751,7 +751,7 @@ Public Class ClassImageCompare
         ' menuCompare is enabled only after GetCompareCache completes. An exception in this
         ' Async Sub does not reach the constructor.
         fMain.menuCompare.Enabled = True
-        fMain.cCommon.LogWrite("画像比較キャッシュの読込終了", 0)
+        fMain.cCommon.LogWrite("画像比較キャッシュの読込終了", CEnum.LogLvl.Outline)
     End Sub
 
     Private Async Function Compare(ByVal TaskNo As Integer, ByVal Source As ClassThumbnail.ThumbnailRecord, ByVal token As System.Threading.CancellationToken) As Task
@@ -782,7 +782,7 @@ Public Class ClassImageCompare
                                                           Dim V As Integer = CInt((I * 4) / TargetL.Count) * 4
                                                           If V > 100 Then V = 100
                                                           If OldProgValue <> V Then
-                                                              If CompareKind = 2 Then
+                                                              If CompareKind = CEnum.CompareMethed.Quick Then
                                                                   fQuick.ProgressBarValue = V
                                                               Else
                                                                   fCompa.SubProgressBarValue = V
@@ -795,7 +795,7 @@ Public Class ClassImageCompare
                                                       ' task stops within one comparison.
                                                       If token.IsCancellationRequested Then Exit For
                                                   Next
-                                                  If CompareKind = 2 Then
+                                                  If CompareKind = CEnum.CompareMethed.Quick Then
                                                       If TaskNo = 0 Then
                                                           fQuick.ProgressBarValue = 100
                                                       End If

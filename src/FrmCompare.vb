@@ -67,7 +67,7 @@ Public Class FrmCompare
     Public DisposalCount As Integer = 0
     Public MatchCount As Integer = 0
     Private ReadOnly syncObject0 As New Object
-    Private ReadOnly syncObject1 As New Object
+    Private ReadOnly DisposalCountLock As New Object
 
     Private _AutoDeleteCount As Integer = 0
 
@@ -232,16 +232,16 @@ Public Class FrmCompare
     End Property
 
     ''' <summary>
-    ''' Setting adds the value under syncObject1. Reading returns DisposalCount.
+    ''' Setting adds the value under DisposalCountLock. Reading returns DisposalCount.
     ''' </summary>
     Public Property IncDisposalCount As Integer
         Get
             Return DisposalCount
         End Get
         Set(ByVal value As Integer)
-            Threading.Monitor.Enter(syncObject1)
+            Threading.Monitor.Enter(DisposalCountLock)
             DisposalCount += value
-            Threading.Monitor.Exit(syncObject1)
+            Threading.Monitor.Exit(DisposalCountLock)
         End Set
     End Property
 
@@ -273,12 +273,12 @@ Public Class FrmCompare
         Me.Text = "類似画像の検索　閾値：" + Threshold.ToString + "%　基準：" + fMain.cCommon.PathDeForming(fMain.CurrentPath) + "　対象：" + ""
         Select Case Methed
 
-            Case 0
+            Case CEnum.CompareMethed.SelfFolder
                 Me.Text = Me.Text + "フォルダ内"
                 Me.BackColor = Color.MintCream
                 picLeftIndecator.BackColor = Color.MintCream
                 picRightIndecator.BackColor = Color.MintCream
-            Case 1
+            Case CEnum.CompareMethed.vsFolders
                 Me.Text = Me.Text + "指定フォルダ以下"
                 Me.BackColor = Color.LightGoldenrodYellow
                 picLeftIndecator.BackColor = Color.LightGoldenrodYellow
@@ -294,7 +294,7 @@ Public Class FrmCompare
         btnEnd.BackColor = SystemColors.Control
 
         ' The auto-delete count shows only for Methed 0 with AutoDelete on.
-        If Methed = 0 And fMain.cCConfig.AutoDelete Then
+        If Methed = CEnum.CompareMethed.SelfFolder And fMain.cCConfig.AutoDelete Then
             lblAutoDelCount.Visible = True
         Else
             lblAutoDelCount.Visible = False
@@ -302,7 +302,7 @@ Public Class FrmCompare
 
         fMain.cFileOpe.Cancel = False
         ' Replacement is not offered for Methed 0.
-        If Methed = 0 Then
+        If Methed = CEnum.CompareMethed.SelfFolder Then
             btnLeftRepl.Visible = False
             btnRightRepl.Visible = False
         End If
@@ -551,22 +551,22 @@ Public Class FrmCompare
             If FileExists AndAlso
                Not fMain.cImageCompare.AlreadyJudged(SRec.ID, TRec.ID, False) Then
 
-                Dim h As Boolean = False
+                Dim SkipTarget As Boolean = False
                 For cntForDisp = 0 To TargetList.Count - 1
                     If TargetList(cntForDisp).ID = TRec.ID Then
-                        h = True
+                        SkipTarget = True
                         Exit For
                     End If
                 Next
 
-                If Methed = 0 AndAlso
+                If Methed = CEnum.CompareMethed.SelfFolder AndAlso
                    System.IO.Path.GetFullPath(fMain.cCommon.PathDeForming(fMain.CurrentPath)).ToUpper <> System.IO.Path.GetDirectoryName(TRec.FullPath).ToUpper Then   'Mono では区切りが / と \ で異なる
-                    h = True
+                    SkipTarget = True
 
                 End If
 
 
-                If Not h Then
+                If Not SkipTarget Then
                     TargetList.Add(TRec)
                 End If
                 ' Resets the shared TRec to default values so nothing carries into the next
@@ -673,7 +673,7 @@ Public Class FrmCompare
     Private Sub lvMatch_ItemSelectionChanged(sender As Object, e As ListViewItemSelectionChangedEventArgs) Handles lvMatch.ItemSelectionChanged
         Dim SinglePercent As Single
         Dim searchTarget As Integer = -1
-        Dim ID As Long
+        Dim TLength As Long
         Dim ImageInfo As Image_data = New Image_data
 
         ' During AutoUnmatch rows are judged without loading their images.
@@ -710,7 +710,7 @@ Public Class FrmCompare
         End If
 
 
-        SinglePercent = CSng(TargetList(searchTarget).Percent)
+        SinglePercent = TargetList(searchTarget).Percent
 
         Me.WindowState = FormWindowState.Maximized
 
@@ -737,9 +737,9 @@ Public Class FrmCompare
             lblFile1Size.Text = "Size：" & ImageInfo.FileSize.ToString("#,##0 Byte")
 
             lblFile1Path.Text = "Path：" & SRec.FullPath
-            lblFile1Create.Text = "Create：" & ImageInfo.CreateDate.ToString(fMain.cCommon.DateFormat(0))
+            lblFile1Create.Text = "Create：" & ImageInfo.CreateDate.ToString(fMain.cCommon.DateFormat(CEnum.DateTimeFormat.yyyyMMdd_HHmmss))
             lblFile1ImageSize.Text = "ImageSize：" & ImageInfo.Width.ToString("#,##0×") & ImageInfo.Height.ToString("#,##0")
-            lblFile1Update.Text = "Update：" & ImageInfo.LastUpdate.ToString(fMain.cCommon.DateFormat(0))
+            lblFile1Update.Text = "Update：" & ImageInfo.LastUpdate.ToString(fMain.cCommon.DateFormat(CEnum.DateTimeFormat.yyyyMMdd_HHmmss))
 
             SSquare = ImageInfo.Width * ImageInfo.Height
             SLength = ImageInfo.FileSize
@@ -766,15 +766,15 @@ Public Class FrmCompare
 
         lblFile2Size.Text = "Size：" & ImageInfo.FileSize.ToString("#,##0 Byte")
         lblFile2Path.Text = "Path：" & TargetList(searchTarget).FullPath
-        lblFile2Create.Text = "Create：" & ImageInfo.CreateDate.ToString(fMain.cCommon.DateFormat(0))
+        lblFile2Create.Text = "Create：" & ImageInfo.CreateDate.ToString(fMain.cCommon.DateFormat(CEnum.DateTimeFormat.yyyyMMdd_HHmmss))
         lblFile2ImageSize.Text = "ImageSize：" & ImageInfo.Width.ToString("#,##0×") & ImageInfo.Height.ToString("#,##0")
-        lblFile2Update.Text = "Update：" & ImageInfo.LastUpdate.ToString(fMain.cCommon.DateFormat(0))
+        lblFile2Update.Text = "Update：" & ImageInfo.LastUpdate.ToString(fMain.cCommon.DateFormat(CEnum.DateTimeFormat.yyyyMMdd_HHmmss))
 
         TSquare = ImageInfo.Width * ImageInfo.Height
-        ' ID here holds the target's file size, compared against SLength below.
-        ID = ImageInfo.FileSize
+        ' TLength here holds the target's file size, compared against SLength below.
+        TLength = ImageInfo.FileSize
 
-        TRatio = CDbl(ID) / CDbl(TSquare)
+        TRatio = CDbl(TLength) / CDbl(TSquare)
 
         ' The same file on both sides cannot replace itself.
         If SRec.FullPath.ToLower = TargetList(searchTarget).FullPath.ToLower Then
@@ -783,94 +783,94 @@ Public Class FrmCompare
         End If
 
         ' The same pixel area, the same byte size and 100% mark both panels pink.
-        If SSquare = TSquare And SLength = ID And SinglePercent = 100 Then
-            DeleteColoring(1)
+        If SSquare = TSquare And SLength = TLength And SinglePercent = 100 Then
+            DeleteColoring(PaintColor.Pink)
         Else
 
             ' Each DeleteAssistant setting colors one side green and the other yellow. Case 0
             ' greens the larger file, with ties going to the larger pixel area. Case 1 greens the
             ' smaller file, then the smaller area.
             Select Case fMain.cCConfig.DeleteAssistant
-                Case 0 '画像サイズ優先
-                    If SLength = ID Then
+                Case CEnum.DelAsist.FileSmallDel '画像サイズ優先
+                    If SLength = TLength Then
                         If SSquare < TSquare Then
-                            DeleteColoring(2)
+                            DeleteColoring(PaintColor.RGreen)
                         Else
-                            DeleteColoring(3)
+                            DeleteColoring(PaintColor.LGreen)
                         End If
-                    ElseIf SLength < ID Then
-                        DeleteColoring(2)
+                    ElseIf SLength < TLength Then
+                        DeleteColoring(PaintColor.RGreen)
                     Else
-                        DeleteColoring(3)
+                        DeleteColoring(PaintColor.LGreen)
                     End If
                     Exit Select
-                Case 1 'ファイルサイズ優先
-                    If SLength = ID Then
+                Case CEnum.DelAsist.FileLargeDel 'ファイルサイズ優先
+                    If SLength = TLength Then
                         If SSquare > TSquare Then
-                            DeleteColoring(2)
+                            DeleteColoring(PaintColor.RGreen)
                         Else
-                            DeleteColoring(3)
+                            DeleteColoring(PaintColor.LGreen)
                         End If
-                    ElseIf SLength < ID Then
-                        DeleteColoring(3)
+                    ElseIf SLength < TLength Then
+                        DeleteColoring(PaintColor.LGreen)
                     Else
-                        DeleteColoring(2)
+                        DeleteColoring(PaintColor.RGreen)
                     End If
                     Exit Select
                 ' Case 2 greens the larger pixel area, with ties going to the larger file. Case 3
                 ' greens the smaller area, then the smaller file.
-                Case 2
+                Case CEnum.DelAsist.PixcelSmallDel
                     If SSquare = TSquare Then
-                        If SLength < ID Then
-                            DeleteColoring(2)
+                        If SLength < TLength Then
+                            DeleteColoring(PaintColor.RGreen)
                         Else
-                            DeleteColoring(3)
+                            DeleteColoring(PaintColor.LGreen)
                         End If
                     ElseIf SSquare < TSquare Then
-                        DeleteColoring(2)
+                        DeleteColoring(PaintColor.RGreen)
                     Else
-                        DeleteColoring(3)
+                        DeleteColoring(PaintColor.LGreen)
                     End If
                     Exit Select
-                Case 3
+                Case CEnum.DelAsist.PixcelLargeDel
                     If SSquare = TSquare Then
-                        If SLength < ID Then
-                            DeleteColoring(3)
+                        If SLength < TLength Then
+                            DeleteColoring(PaintColor.LGreen)
                         Else
-                            DeleteColoring(2)
+                            DeleteColoring(PaintColor.RGreen)
                         End If
                     ElseIf SSquare < TSquare Then
-                        DeleteColoring(3)
+                        DeleteColoring(PaintColor.LGreen)
                     Else
-                        DeleteColoring(2)
+                        DeleteColoring(PaintColor.RGreen)
                     End If
                     Exit Select
                 ' Case 4 greens the higher bytes per pixel, with ties going to the smaller file.
                 ' Case 5 greens the lower bytes per pixel, with ties going to the larger file.
-                Case 4 '密度方式
+                Case CEnum.DelAsist.CmpHighDel '密度方式
                     If SRatio = TRatio Then
-                        If SLength < ID Then
-                            DeleteColoring(3)
+                        If SLength < TLength Then
+                            DeleteColoring(PaintColor.LGreen)
                         Else
-                            DeleteColoring(2)
+                            DeleteColoring(PaintColor.RGreen)
                         End If
                     ElseIf SRatio < TRatio Then
-                        DeleteColoring(2)
+                        DeleteColoring(PaintColor.RGreen)
                     Else
-                        DeleteColoring(3)
+                        DeleteColoring(PaintColor.LGreen)
                     End If
                     Exit Select
-                Case 5 '密度方式
+                Case CEnum.DelAsist.CmpLowDel '密度方式
                     If SRatio = TRatio Then
-                        If SLength > ID Then
-                            DeleteColoring(3)
+                        If SLength > TLength Then
+                            DeleteColoring(PaintColor.LGreen)
                         Else
-                            DeleteColoring(2)
+                            DeleteColoring(PaintColor.RGreen)
                         End If
                     ElseIf SRatio > TRatio Then
-                        DeleteColoring(2)
+                        DeleteColoring(PaintColor.RGreen)
                     Else
-                        DeleteColoring(3)
+                        DeleteColoring(PaintColor.LGreen)
                     End If
                     Exit Select
             End Select
@@ -1010,7 +1010,7 @@ Public Class FrmCompare
         fMain.TotalImageFileAddDelete = -1
 
 
-        fMain.cCommon.LogWrite("画像比較 左置換によりデータベースから削除(ID=" & DeleteID.ToString & ")", 0)
+        fMain.cCommon.LogWrite("画像比較 左置換によりデータベースから削除(ID=" & DeleteID.ToString & ")", CEnum.LogLvl.Outline)
         fMain.cImageCompare.NearImageGetCache(DeleteID, NearImg, True)
 
         Dim SourceFullPath As String = TargetSouce.FullPath
@@ -1018,24 +1018,24 @@ Public Class FrmCompare
         Dim SouceFileName As String = SRec.FileName
 
         Dim DelT As String = SouceFolderPath & SouceFileName
-        fMain.cFileOpe.FileDelete(5, DelT)
+        fMain.cFileOpe.FileDelete(CEnum.MoveKind.Duplex, DelT)
 
         If fMain.cFileOpe.FileMove(SourceFullPath, SouceFolderPath, SouceFileName) Then
-            fMain.cCommon.LogWrite(SourceFullPath & "を、" & DelT & "に置換ました。", 0)
+            fMain.cCommon.LogWrite(SourceFullPath & "を、" & DelT & "に置換ました。", CEnum.LogLvl.Outline)
 
             If fMain.cDB.ImageMoveFile(TargetSouce.ID, SRec.FolderNumber, SouceFileName) Then
                 fMain.MessageDisplay(SourceFullPath & "を、" & SouceFileName & "で置換ました。", False)
-                fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & SouceFileName & "で置換ました。", 0)
+                fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & SouceFileName & "で置換ました。", CEnum.LogLvl.Outline)
             Else
                 fMain.MessageDisplay(SourceFullPath & "を、" & SouceFileName & "に置換を失敗しました。", True)
-                fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & SouceFileName & "の置換に失敗ました。", 0)
-                fMain.PlaySound(3)
+                fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & SouceFileName & "の置換に失敗ました。", CEnum.LogLvl.Outline)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 NotAccess = False
                 Exit Sub
             End If
         Else
             fMain.MessageDisplay(SourceFullPath & "を、" & SouceFileName & "に置換を失敗しました。", True)
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             NotAccess = False
             Exit Sub
         End If
@@ -1075,7 +1075,7 @@ Public Class FrmCompare
         ' The file is deleted only after its DB record. When the record delete does not report 1
         ' the file stays, but the screen still moves past this source.
         If fMain.cDB.ImageDeleteByID(SRec.ID, 255) = 1 Then
-            If fMain.cFileOpe.FileDelete(5, SRec.FullPath) Then
+            If fMain.cFileOpe.FileDelete(CEnum.MoveKind.Duplex, SRec.FullPath) Then
 
                 fMain.TotalImageFileAddDelete = -1
 
@@ -1083,7 +1083,7 @@ Public Class FrmCompare
                 fMain.cImageCompare.NearImageGetCache(SRec.ID, NearImg, True)
             Else
                 fMain.MessageDisplay(SRec.FullPath & "の削除に失敗しました。", True)
-                fMain.PlaySound(3)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 NotAccess = False
                 Exit Sub
 
@@ -1131,7 +1131,7 @@ Public Class FrmCompare
         End If
         If fMain.cDB.UnmatchInsert(NonMatchID_S, NonMatchFolderNumber_S, NonMatchID_T, NonMatchFolderNumber_T) = False Then
             fMain.MessageDisplay("不一致データの登録に失敗しました。", True)
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             NotAccess = False
             Exit Sub
         End If
@@ -1191,7 +1191,7 @@ Public Class FrmCompare
 
         fMain.TotalImageFileAddDelete = -1
 
-        fMain.cCommon.LogWrite("画像比較 右置換によりデータベースから削除(ID=" & DeleteID.ToString & ")", 0)
+        fMain.cCommon.LogWrite("画像比較 右置換によりデータベースから削除(ID=" & DeleteID.ToString & ")", CEnum.LogLvl.Outline)
         fMain.cImageCompare.NearImageGetCache(DeleteID, NearImg, True)
 
         Dim SourceFullPath As String = TargetDestination.FullPath
@@ -1199,24 +1199,24 @@ Public Class FrmCompare
         Dim SouceFileName As String = TargetSouce.Filename
 
         Dim DelT As String = SouceFolderPath & SouceFileName
-        fMain.cFileOpe.FileDelete(5, DelT)
+        fMain.cFileOpe.FileDelete(CEnum.MoveKind.Duplex, DelT)
 
         If fMain.cFileOpe.FileMove(SourceFullPath, SouceFolderPath, SouceFileName) Then
-            fMain.cCommon.LogWrite(SourceFullPath & "を、" & DelT & "に置換ました。", 0)
+            fMain.cCommon.LogWrite(SourceFullPath & "を、" & DelT & "に置換ました。", CEnum.LogLvl.Outline)
 
             If fMain.cDB.ImageMoveFile(TargetDestination.ID, TargetSouce.FolderNumber, SouceFileName) Then
                 fMain.MessageDisplay(SourceFullPath & "を、" & DelT & "で置換ました。", False)
-                fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & DelT & "で置換ました。", 0)
+                fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & DelT & "で置換ました。", CEnum.LogLvl.Outline)
             Else
                 fMain.MessageDisplay(SourceFullPath & "を、" & DelT & "に置換を失敗しました。", True)
-                fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & DelT & "の置換に失敗ました。", 0)
-                fMain.PlaySound(3)
+                fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & DelT & "の置換に失敗ました。", CEnum.LogLvl.Outline)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 NotAccess = False
                 Exit Sub
             End If
         Else
             fMain.MessageDisplay(SourceFullPath & "を、" & DelT & "に置換を失敗しました。", True)
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             NotAccess = False
             Exit Sub
         End If
@@ -1265,7 +1265,7 @@ Public Class FrmCompare
 
 
         If fMain.cDB.ImageDeleteByID(TargetSouce.ID, 255) = 1 Then
-            If fMain.cFileOpe.FileDelete(5, TargetSouce.FullPath) Then
+            If fMain.cFileOpe.FileDelete(CEnum.MoveKind.Duplex, TargetSouce.FullPath) Then
                 fMain.TotalImageFileAddDelete = -1
 
 
@@ -1274,7 +1274,7 @@ Public Class FrmCompare
                 fMain.cImageCompare.NearImageGetCache(TargetSouce.ID, NearImg, True)
             Else
                 fMain.MessageDisplay(TargetSouce.FullPath & "の削除に失敗しました。", True)
-                fMain.PlaySound(3)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 NotAccess = False
                 Exit Sub
 
@@ -1409,7 +1409,7 @@ Public Class FrmCompare
             fDragImage.Location = New Point((pX - (fDragImage.picDrag.Width / 2)), (pY - (fDragImage.picDrag.Height / 2)))
 
             fDragImage.Image = Img
-            fDragImage.ImageSize = 2
+            fDragImage.ImageSize = CEnum.ThumbnailBoxSize.Medium
             fDragImage.FileCount = 1
             fDragImage.Display = True
             TimerDrag.Interval = 20
@@ -1469,8 +1469,8 @@ Public Class FrmCompare
     ''' </summary>
     Private Sub AfterDisplay(NextVal As Boolean)
         Dim TargetIndex As Integer
-        Dim DeletePath As Integer = lvMatch.SelectedItems.Item(0).Index
-        Dim ItemPath As ListViewItem
+        Dim DeleteIndex As Integer = lvMatch.SelectedItems.Item(0).Index
+        Dim DeleteItem As ListViewItem
 
         If NextVal Then
             lvMatch.Items.Clear()
@@ -1478,7 +1478,7 @@ Public Class FrmCompare
 
         If lvMatch.Items.Count > 0 Then
 
-            ItemPath = lvMatch.Items(DeletePath)
+            DeleteItem = lvMatch.Items(DeleteIndex)
 
             TargetIndex = GetTartgetIndex()
 
@@ -1495,7 +1495,7 @@ Public Class FrmCompare
                 End Try
             End If
 
-            lvMatch.Items.Remove(ItemPath)
+            lvMatch.Items.Remove(DeleteItem)
             If lvMatch.Items.Count > 0 Then
                 Try
                     lvMatch.Items(0).Selected = True
@@ -1590,7 +1590,7 @@ Public Class FrmCompare
         State = True
 
         ' Replacement keys do nothing for Methed 0, whose replace buttons Load hides.
-        If Methed = 0 Then
+        If Methed = CEnum.CompareMethed.SelfFolder Then
             If e.KeyCode = Keys.NumPad4 Or
                 e.KeyCode = Keys.NumPad6 Or
                 e.KeyCode = Keys.A Or
@@ -1760,17 +1760,17 @@ Public Class FrmCompare
     Private Sub DeleteColoring(GreenSide As Integer)
         Select Case GreenSide
 
-            Case 1
+            Case PaintColor.Pink
                 pnlLeft.BackColor = Color.Pink
                 btnLeftDelete.BackColor = Color.Pink
                 pnlRight.BackColor = Color.Pink
                 btnRightDelete.BackColor = Color.Pink
-            Case 2
+            Case PaintColor.RGreen
                 pnlLeft.BackColor = Color.Yellow
                 btnLeftDelete.BackColor = Color.Yellow
                 pnlRight.BackColor = Color.LightGreen
                 btnRightDelete.BackColor = Color.LightGreen
-            Case 3
+            Case PaintColor.LGreen
                 pnlLeft.BackColor = Color.LightGreen
                 btnLeftDelete.BackColor = Color.LightGreen
                 pnlRight.BackColor = Color.Yellow
@@ -1787,12 +1787,12 @@ Public Class FrmCompare
     ''' </summary>
     Public Sub CountDisplay()
         Dim MatchString As String
-        Dim TitleString As String
+        Dim DisposalString As String
 
-        TitleString = IncDisposalCount.ToString.PadLeft(6, " "c)
+        DisposalString = IncDisposalCount.ToString.PadLeft(6, " "c)
         MatchString = MatchCount.ToString.PadLeft(6, " "c)
 
-        lblMachCount.Invoke(Sub() lblMachCount.Text = TitleString + "|" + MatchString)
+        lblMachCount.Invoke(Sub() lblMachCount.Text = DisposalString + "|" + MatchString)
 
     End Sub
 
@@ -1813,7 +1813,7 @@ Public Class FrmCompare
         ' True shows the left image next.
         If ImageSwapFlag Then
             PicSupper.Image = CType(picLeft.Image.Clone, Image)
-            If Methed = 0 Then
+            If Methed = CEnum.CompareMethed.SelfFolder Then
                 ColorLeft = Color.Lime
                 ColorRight = Color.Azure
             Else
@@ -1825,7 +1825,7 @@ Public Class FrmCompare
             ImageSwapFlag = False
         Else
             PicSupper.Image = CType(picRight.Image.Clone, Image)
-            If Methed = 1 Then
+            If Methed = CEnum.CompareMethed.vsFolders Then
                 ColorLeft = Color.LightGoldenrodYellow
                 ColorRight = Color.Lime
 
@@ -1858,11 +1858,9 @@ Public Class FrmCompare
 
 
         fMain.cImageCompare.CompareKind = Methed
-        fMain.cImageCompare.fromRefer1 = Me
+        fMain.cImageCompare.fromCompare = Me
 
-        Dim r As Task(Of Boolean) = fMain.cImageCompare.Start()
-
-        Await r
+        Await fMain.cImageCompare.Start()
 
     End Sub
 

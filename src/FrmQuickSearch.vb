@@ -34,7 +34,7 @@ Partial Public Class FrmQuickSearch
     ''' </summary>
     Private DisplayList As List(Of CompareRecord)
     Private RetryFlag As Boolean = False
-    Private ReadOnly syncObject1 As New Object
+    Private ReadOnly ResultQLock As New Object
 
     Public Sub New(f As FrmMain)
         InitializeComponent()
@@ -154,21 +154,21 @@ Partial Public Class FrmQuickSearch
         Call CompareCancel()
         ' The codes 1 to 8 must stay in step with SetMacthPercent; 8 means radPerfect.
         If rad70.Checked Then
-            fMain.cCompSet.Match_Percent(2) = 1
+            fMain.cCompSet.Match_Percent(CEnum.CompareMethed.Quick) = 1
         ElseIf rad75.Checked Then
-            fMain.cCompSet.Match_Percent(2) = 2
+            fMain.cCompSet.Match_Percent(CEnum.CompareMethed.Quick) = 2
         ElseIf rad80.Checked Then
-            fMain.cCompSet.Match_Percent(2) = 3
+            fMain.cCompSet.Match_Percent(CEnum.CompareMethed.Quick) = 3
         ElseIf rad85.Checked Then
-            fMain.cCompSet.Match_Percent(2) = 4
+            fMain.cCompSet.Match_Percent(CEnum.CompareMethed.Quick) = 4
         ElseIf rad90.Checked Then
-            fMain.cCompSet.Match_Percent(2) = 5
+            fMain.cCompSet.Match_Percent(CEnum.CompareMethed.Quick) = 5
         ElseIf rad95.Checked Then
-            fMain.cCompSet.Match_Percent(2) = 6
+            fMain.cCompSet.Match_Percent(CEnum.CompareMethed.Quick) = 6
         ElseIf rad100.Checked Then
-            fMain.cCompSet.Match_Percent(2) = 7
+            fMain.cCompSet.Match_Percent(CEnum.CompareMethed.Quick) = 7
         Else
-            fMain.cCompSet.Match_Percent(2) = 8
+            fMain.cCompSet.Match_Percent(CEnum.CompareMethed.Quick) = 8
         End If
         fMain.cCompSet.Save()
         picDrop.Image = Nothing
@@ -260,7 +260,7 @@ Partial Public Class FrmQuickSearch
 
             'ローカルファイルのドロップ
 
-            fMain.cCommon.LogWrite("QuickSearch 外部からファイルのドラッグアンドドロップが発生", 0)
+            fMain.cCommon.LogWrite("QuickSearch 外部からファイルのドラッグアンドドロップが発生", CEnum.LogLvl.Outline)
             URLStr = Nothing
             Try
                 Dim stFileName As String = System.IO.Path.GetFileName(DropFiles(0))
@@ -273,7 +273,7 @@ Partial Public Class FrmQuickSearch
                     End If
                 Next
                 If TaisyoFlag = False Then
-                    fMain.PlaySound(1)
+                    fMain.PlaySound(CEnum.SoundEffect.Cation)
                     MessageBox.Show("ドロップされたファイルは画像ファイルではありません。", "クイック検索",
                                     MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Exit Sub
@@ -286,7 +286,7 @@ Partial Public Class FrmQuickSearch
                 If System.IO.File.Exists(GetFileFullPath) Then System.IO.File.Delete(GetFileFullPath)
                 System.IO.File.Copy(DropFiles(0), GetFileFullPath)
             Catch ex As Exception
-                fMain.PlaySound(3)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 MessageBox.Show("ドロップされたファイルの取込みに失敗しました。" & vbCrLf & ex.ToString)
                 Exit Sub
             End Try
@@ -297,7 +297,7 @@ Partial Public Class FrmQuickSearch
 
             '目印があった時の動作（WEBブラウザ等からのドロップ）
 
-            fMain.cCommon.LogWrite("QuickSearch Webブラウザからhtmlのドラッグアンドドロップが発生", 0)
+            fMain.cCommon.LogWrite("QuickSearch Webブラウザからhtmlのドラッグアンドドロップが発生", CEnum.LogLvl.Outline)
             URLStr = e.Data.GetData(DataFormats.Text).ToString()
             ' This branch uppercases the extension and compares it exactly, so only uppercase
             ' entries in Extentions match here. The local-file branch ignores case. A URL like
@@ -312,7 +312,7 @@ Partial Public Class FrmQuickSearch
                 End If
             Next
             If TaisyoFlag = False OrElse Not Uri.TryCreate(URLStr, UriKind.Absolute, DropUri) Then
-                fMain.PlaySound(1)
+                fMain.PlaySound(CEnum.SoundEffect.Cation)
                 MessageDisplay = "未対応ファイルです。 " & vbCrLf & URLStr
                 Exit Sub
             Else
@@ -350,11 +350,11 @@ Partial Public Class FrmQuickSearch
 
     ''' <summary>
     ''' Single entry point for the result queue: the comparison adds records here and DisplayTimer
-    ''' takes them out, both under syncObject1.
+    ''' takes them out, both under ResultQLock.
     ''' </summary>
     Public Sub ResultQ_ReadWrite(ByRef Rec As CompareRecord)
 
-        SyncLock syncObject1
+        SyncLock ResultQLock
 
             ' An empty or Nothing FullPath means "read" and dequeues; any other value enqueues.
             ' Dequeue on an empty queue throws InvalidOperationException, so callers read only
@@ -402,22 +402,22 @@ Partial Public Class FrmQuickSearch
             Rec.FullPath = ""
             Call ResultQ_ReadWrite(Rec)
             If System.IO.File.Exists(Rec.FullPath) Then
-                Dim f As Boolean = False
+                Dim AlreadyListed As Boolean = False
                 ' In perfect-match mode, duplicate paths are not filtered.
                 If radPerfect.Checked = False Then
                     For Each RS As CompareRecord In DisplayList
                         If RS.FullPath.ToLower = Rec.FullPath.ToLower Then
-                            f = True
+                            AlreadyListed = True
                             Exit For
                         End If
                     Next
                 End If
                 ' Drops the dropped file itself from the results (case-insensitive). After a URL
                 ' drop, OriginalPath is the URL, so no local path equals it.
-                If f = False AndAlso Rec.FullPath.ToLower <> OriginalPath.ToLower Then
-                    Dim LastFlag As Boolean = False
+                If AlreadyListed = False AndAlso Rec.FullPath.ToLower <> OriginalPath.ToLower Then
+                    Dim HadHits As Boolean = False
                     If DisplayList.Count > 0 Then
-                        LastFlag = True
+                        HadHits = True
                     End If
                     DisplayList.Add(Rec)
                     Dim lvItem As New ListViewItem With {
@@ -434,7 +434,7 @@ Partial Public Class FrmQuickSearch
 
                     ' Only the first hit is auto-selected, which loads its preview. Later hits
                     ' leave the user's selection alone.
-                    If LastFlag = False Then lvResult.Items(0).Selected = True
+                    If HadHits = False Then lvResult.Items(0).Selected = True
                 End If
                 Application.DoEvents()
             End If
@@ -447,10 +447,10 @@ Partial Public Class FrmQuickSearch
         Else
             If DisplayList.Count > 0 Then
                 MessageDisplay = "画像検索が終了しました。"
-                fMain.PlaySound(2)
+                fMain.PlaySound(CEnum.SoundEffect.Fanfare)
             Else
                 MessageDisplay = "画像検索が終了しました。" & vbCrLf & "類似画像を発見できませんでした。"
-                fMain.PlaySound(4)
+                fMain.PlaySound(CEnum.SoundEffect.Ready)
             End If
             If DisplayList.Count > 1 Then
                 DisplayList.Sort(AddressOf fMain.cSort.QuickResultSort)
@@ -498,14 +498,14 @@ Partial Public Class FrmQuickSearch
         If URLFlag = False Then
             CreateDate = System.IO.File.GetCreationTime(GetFileFullPath)
             UpdateDate = System.IO.File.GetLastWriteTime(GetFileFullPath)
-            lblCreate.Text = "作成日：" & CreateDate.ToString(fMain.cCommon.DateFormat(0))
-            lblUpdate.Text = "更新日：" & UpdateDate.ToString(fMain.cCommon.DateFormat(0))
+            lblCreate.Text = "作成日：" & CreateDate.ToString(fMain.cCommon.DateFormat(CEnum.DateTimeFormat.yyyyMMdd_HHmmss))
+            lblUpdate.Text = "更新日：" & UpdateDate.ToString(fMain.cCommon.DateFormat(CEnum.DateTimeFormat.yyyyMMdd_HHmmss))
         End If
 
         SourceImage = fMain.cFileOpe.GetImage(GetFileFullPath)
         If SourceImage Is Nothing Then
             MessageDisplay = "ドロップされたファイルを読み込めません。"
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             Return False
         Else
 
@@ -601,7 +601,7 @@ Partial Public Class FrmQuickSearch
     End Function
 
     Private Sub SetMacthPercent()
-        Select Case fMain.cCompSet.Match_Percent(2)
+        Select Case fMain.cCompSet.Match_Percent(CEnum.CompareMethed.Quick)
             Case 1
                 rad70.Checked = True
             Case 2
@@ -727,8 +727,8 @@ Partial Public Class FrmQuickSearch
         fMain.cImageCompare.NearImageDic(-1) = New ClassImageCompare.CompCacheRecord With {
             .ID = -1, .FullPath = GetFileFullPath, .AHASH = HashRec.AHASH, .PHASH = HashRec.PHASH, .RHASH = HashRec.RHASH,
             .GHASH = HashRec.GHASH, .BHASH = HashRec.BHASH, .CHASH = HashRec.CHASH, .CacheDate = HashRec.CacheDate}
-        fMain.cImageCompare.fromRefer2 = Me
-        fMain.cImageCompare.CompareKind = 2
+        fMain.cImageCompare.fromQuickSearch = Me
+        fMain.cImageCompare.CompareKind = CEnum.CompareMethed.Quick
         fMain.cImageCompare.DeepMatching = chkDeepAnarize.Checked
         ' radPerfect never reaches this point, so it has no threshold.
         If rad70.Checked Then
