@@ -17,7 +17,7 @@ Public Class ClassDirectoryIO
             Return True
         Catch ex As Exception
             ErrorMessage = Path & vbCrLf & "のフォルダを作成できませんでした。" & vbCrLf & ex.Message
-            fMain.cCommon.LogWrite("フォルダの作成に失敗しました。" & Path & " " & ex.Message, 0)
+            fMain.cCommon.LogWrite("フォルダの作成に失敗しました。" & Path & " " & ex.Message, CEnum.LogLvl.Outline)
             Return False
         End Try
     End Function
@@ -31,7 +31,7 @@ Public Class ClassDirectoryIO
             Return True
         Catch ex As Exception
             ErrorMessage = Path & vbCrLf & "のフォルダを削除できませんでした。" & vbCrLf & ex.Message
-            fMain.cCommon.LogWrite("フォルダの削除に失敗しました。" & Path & " " & ex.Message, 0)
+            fMain.cCommon.LogWrite("フォルダの削除に失敗しました。" & Path & " " & ex.Message, CEnum.LogLvl.Outline)
             Return False
         End Try
     End Function

@@ -111,9 +111,9 @@ Public Class ClassFilesystemWatcher
         head = "FileSyatemWatcher " & st & " "
         If _Mode = 2 Then                       '改名時
             tail = _FilePathOld & " → " & _FilePath
-            fMain.cCommon.LogWrite(head & tail, 0)
+            fMain.cCommon.LogWrite(head & tail, CEnum.LogLvl.Outline)
         Else
-            fMain.cCommon.LogWrite(head & _FilePath, 0)
+            fMain.cCommon.LogWrite(head & _FilePath, CEnum.LogLvl.Outline)
         End If
 
         ' Turning the timer off and on restarts its interval, so a burst of events is handled

@@ -56,12 +56,12 @@ Public Class ClassSlidShowConfig
 
   Public Sub Load()
     fMain.cDB.GetSlidShowConfig()
-    fMain.cCommon.LogWrite("SlidshowConfigテーブルからデータを取得", 2)
+    fMain.cCommon.LogWrite("SlidshowConfigテーブルからデータを取得", CEnum.LogLvl.Detail)
   End Sub
 
   Public Sub Save()
     fMain.cDB.SetSlidShowConfig()
-    fMain.cCommon.LogWrite("SlidshowConfigテーブルのデータを更新", 2)
+    fMain.cCommon.LogWrite("SlidshowConfigテーブルのデータを更新", CEnum.LogLvl.Detail)
   End Sub
 
 End Class

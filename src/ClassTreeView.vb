@@ -422,7 +422,7 @@ Public Class ClassTreeView
         If fMain.cDB.UpdateFolderName(FolderList) = False Then
             fMain.PlaySound(3)
             fMain.MessageDisplay("フォルダの改名に失敗しました。", True)
-            fMain.cCommon.LogWrite("フォルダの改名に失敗しました。 DB Update", 0)
+            fMain.cCommon.LogWrite("フォルダの改名に失敗しました。 DB Update", CEnum.LogLvl.Outline)
             System.Windows.Forms.Cursor.Current = Cursors.Default
             e.CancelEdit = True
             Exit Sub
@@ -433,7 +433,7 @@ Public Class ClassTreeView
         Catch ex As Exception
             fMain.PlaySound(3)
             fMain.MessageDisplay("フォルダの改名に失敗しました。", True)
-            fMain.cCommon.LogWrite("フォルダの改名に失敗しました。" & ex.ToString, 0)
+            fMain.cCommon.LogWrite("フォルダの改名に失敗しました。" & ex.ToString, CEnum.LogLvl.Outline)
             fMain.cDB.UpdateFolderName(OldFolderList)                   'DB を元に戻す
             System.Windows.Forms.Cursor.Current = Cursors.Default
             e.CancelEdit = True

@@ -114,7 +114,7 @@ Public Class FrmMakeFolder
         Next
 
         '　ログの書き込み
-        fMain.cCommon.LogWrite("フォルダ(" & pathName & ")を作成", 0)
+        fMain.cCommon.LogWrite("フォルダ(" & pathName & ")を作成", CEnum.LogLvl.Outline)
         fMain.MessageDisplay(pathName & " を作成しました。", False)
 
         ' Close does not leave this method, so the thumbnail state below is still reset after the
