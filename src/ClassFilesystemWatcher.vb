@@ -151,7 +151,7 @@ Public Class ClassFilesystemWatcher
         Do
             ' At the license limit the whole queue is discarded and nothing is imported.
             If fMain.MaxVolumeFlag = True Then
-                fMain.PlaySound(5)
+                fMain.PlaySound(CEnum.SoundEffect.Warning)
                 fMain.MessageDisplay("画像数がライセンスで許諾された枚数に達しました。これ以上、画像を取り込むことは出来ません。", True)
                 FS_Queue.Clear()
                 Exit Sub

@@ -526,12 +526,12 @@ Public Class ClassThumbnail
         Dim fName As String = fMain.cDB.GetImageFullPathByID(SelectedID, 255)           'フルパス名の取得
         If fName Is Nothing Then
             fMain.MessageDisplay("IDが不正です。", True)
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             Exit Sub
         End If
         If Not IO.File.Exists(fName) Then
             fMain.MessageDisplay("ファイルが見つかりません。", True)
-            fMain.PlaySound(5)
+            fMain.PlaySound(CEnum.SoundEffect.Warning)
             Exit Sub
         End If
 
@@ -668,7 +668,7 @@ Public Class ClassThumbnail
         DropSourcePath = Nothing
 
         If fMain.MaxVolumeFlag Then
-            fMain.PlaySound(5)
+            fMain.PlaySound(CEnum.SoundEffect.Warning)
             fMain.MessageDisplay("画像数がライセンスで許諾された枚数に達しました。これ以上、画像を取り込むことは出来ません。", True)
             isDropDisposalFlag = False
             SelfDrag = False
@@ -1039,14 +1039,14 @@ Public Class ClassThumbnail
         Next
         ' End stops the whole application at once if either database step fails.
         If Not (fMain.cDB.ChangSortOrder(True, fMain.cDiscover.FolderNo)) Then
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             fMain.MessageDisplay("データベースの更新に失敗しました。", True)
             End
         End If
         For i As Integer = 0 To fMain.cThbnail.ThumbnailList.Count - 1
             Parts = fMain.cThbnail.ThumbnailList(i)
             If Not fMain.cDB.UpdateImageRecord(Parts) Then
-                fMain.PlaySound(3)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 fMain.MessageDisplay("データベースの更新に失敗しました。", True)
                 End
             End If
@@ -1131,13 +1131,13 @@ Public Class ClassThumbnail
         If OldName.ToUpper <> InputBox.Text.ToUpper Then
             If Not fMain.cCommon.FileNameValidtion(InputBox.Text) Then
                 fMain.MessageDisplay("ファイル名に使えない文字が含まれています。", True)
-                fMain.PlaySound(1)
+                fMain.PlaySound(CEnum.SoundEffect.Cation)
                 InputBox.Focus()
                 Exit Sub
             End If
             If fMain.cCommon.LenB(fMain.CurrentPath & InputBox.Text & Extent) > 260 Then '260バイトより長い場合警告
                 fMain.MessageDisplay("フォルダ名を含めた長さが、制限を超えています。", True)
-                fMain.PlaySound(3)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 InputBox.Focus()
                 Exit Sub
             End If
@@ -1154,7 +1154,7 @@ Public Class ClassThumbnail
         ' An existing file with the new name is never overwritten; the edit just closes.
         If IO.File.Exists(NewPath) Then                                                         '同じ名前のデータがディスク内にあるならそのまま閉じる決め
             fMain.MessageDisplay("新しい名前のファイルが存在します。", False)
-            fMain.PlaySound(1)
+            fMain.PlaySound(CEnum.SoundEffect.Cation)
             InputBox_Normal()
             Exit Sub
         End If
@@ -1182,13 +1182,13 @@ Public Class ClassThumbnail
             If Not ReanameOK Then
                 fMain.cCommon.LogWrite("ファイルの改名に失敗 Old=" & OldPath & " New=" & NewPath & vbCrLf & ErrMsg, CEnum.LogLvl.Outline)
                 fMain.MessageDisplay("ファイル名の改名に失敗しました。", True)
-                fMain.PlaySound(3)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 InputBox_Normal()
                 Exit Sub
             End If
         Else                                                                                    '改名するファイルが存在しない場合
             fMain.MessageDisplay("このファイルは既に存在していません。", True)
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             InputBox_Normal()
             Exit Sub
         End If
@@ -1201,7 +1201,7 @@ Public Class ClassThumbnail
                 ThumbnailList(LabelBox(BoxNo).Tag) = Rec
                 If Not fMain.cDB.UpdateImageRecord(Rec) Then
                     fMain.MessageDisplay("データベースの更新に失敗しました。", True)
-                    fMain.PlaySound(3)
+                    fMain.PlaySound(CEnum.SoundEffect.Error)
                     Exit For
                 Else
                     Dim rc As New ClassImageCompare.CompCacheRecord
@@ -1315,7 +1315,7 @@ Public Class ClassThumbnail
             If ThumbnailList(No).Selected Then ThumbnailList.RemoveAt(No)
         Next
         If Not FileMoveOK Then
-            fMain.PlaySound(5)
+            fMain.PlaySound(CEnum.SoundEffect.Warning)
             fMain.MessageDisplay("いくつかのファイルの移動に失敗しました。", True)
         End If
         ' Releases the drop lock and re-enables the drops that Drag_Drop turned off.

@@ -237,7 +237,7 @@ Public Class ClassTreeView
         ' is expanded.
         If Not Directory.Exists(tmpPath) Then
             fMain.MessageDisplay("既に、このフォルダは存在しません。", True)
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             EventArgs.Cancel = True
             Exit Sub
         End If
@@ -334,13 +334,13 @@ Public Class ClassTreeView
         OldPath = fMain.cCommon.PathDeForming(fMain.CurrentPath)
         If OldPath Is Nothing OrElse OldPath = "" Then
             fMain.MessageDisplay("先にフォルダを選択してください。", True)
-            fMain.PlaySound(1)
+            fMain.PlaySound(CEnum.SoundEffect.Cation)
             Exit Sub
         End If
 
         If OldPath = "PC" Then
             fMain.MessageDisplay("PCは改名できません。", True)
-            fMain.PlaySound(1)
+            fMain.PlaySound(CEnum.SoundEffect.Cation)
             Exit Sub
         End If
 
@@ -353,7 +353,7 @@ Public Class ClassTreeView
         If fMain.TView.SelectedNode.Name = "ミュージック" Then ok = False
         If ok = False Then
             fMain.MessageDisplay(fMain.TView.SelectedNode.Name & " は改名できません。", True)
-            fMain.PlaySound(1)
+            fMain.PlaySound(CEnum.SoundEffect.Cation)
             Exit Sub
         End If
         fMain.TView.SelectedNode.BeginEdit()
@@ -379,7 +379,7 @@ Public Class ClassTreeView
             If (noeditNode IsNot e.Node) AndAlso
                     noeditNode.Text = e.Label Then
                 fMain.MessageDisplay("同名のフォルダが既に存在しています。", True)
-                fMain.PlaySound(5)
+                fMain.PlaySound(CEnum.SoundEffect.Warning)
                 '編集をキャンセルする
                 e.CancelEdit = True
                 Exit Sub
@@ -398,7 +398,7 @@ Public Class ClassTreeView
 
         If Directory.Exists(newPath) Then
             fMain.MessageDisplay("新しいフォルダが既に存在しています。", True)
-            fMain.PlaySound(5)
+            fMain.PlaySound(CEnum.SoundEffect.Warning)
             System.Windows.Forms.Cursor.Current = Cursors.Default
             e.CancelEdit = True
             Exit Sub
@@ -420,7 +420,7 @@ Public Class ClassTreeView
 
 
         If fMain.cDB.UpdateFolderName(FolderList) = False Then
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             fMain.MessageDisplay("フォルダの改名に失敗しました。", True)
             fMain.cCommon.LogWrite("フォルダの改名に失敗しました。 DB Update", CEnum.LogLvl.Outline)
             System.Windows.Forms.Cursor.Current = Cursors.Default
@@ -431,7 +431,7 @@ Public Class ClassTreeView
         Try
             Directory.Move(OldPath, newPath)
         Catch ex As Exception
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             fMain.MessageDisplay("フォルダの改名に失敗しました。", True)
             fMain.cCommon.LogWrite("フォルダの改名に失敗しました。" & ex.ToString, CEnum.LogLvl.Outline)
             fMain.cDB.UpdateFolderName(OldFolderList)                   'DB を元に戻す
@@ -461,7 +461,7 @@ Public Class ClassTreeView
 
         System.Windows.Forms.Cursor.Current = Cursors.Default
         fMain.MessageDisplay("フォルダの改名が終了しました。", False)
-        fMain.PlaySound(2)
+        fMain.PlaySound(CEnum.SoundEffect.Fanfare)
 
     End Sub
 

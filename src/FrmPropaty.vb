@@ -72,7 +72,7 @@ Public Class FrmPropaty
         ' A missing file returns False with the labels left at their captions.
         If IO.File.Exists(strPath) = False Then
             fMain.MessageDisplay("ファイルが削除されています。", True)
-            fMain.PlaySound(5)
+            fMain.PlaySound(CEnum.SoundEffect.Warning)
             ErrorFlag = True
             InfoDisplay = False
             Exit Function
