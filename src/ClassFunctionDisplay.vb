@@ -151,7 +151,7 @@ Public Class ClassFunctionDisplay
 			' A Mode outside 0 to 3 leaves every text unchanged. An empty text marks a key with no
 			' function in that mode.
 			Select Case Mode
-				Case 0
+				Case CEnum.ControlKey.None
 					With fMain
 						.lblF01.Text = "ﾍﾙﾌﾟ"
 						.lblF02.Text = "改名"
@@ -167,7 +167,7 @@ Public Class ClassFunctionDisplay
 						.lblF11.Text = ""
 						.lblF12.Text = "Lﾍﾟｲﾝ"
 					End With
-				Case 1
+				Case CEnum.ControlKey.Shift
 					With fMain
 						.lblF01.Text = "名前A"
 						.lblF02.Text = "高さA"
@@ -182,7 +182,7 @@ Public Class ClassFunctionDisplay
 						.lblF11.Text = ""
 						.lblF12.Text = "Func"
 					End With
-				Case 2
+				Case CEnum.ControlKey.Ctrl
 					With fMain
 						.lblF01.Text = "名前D"
 						.lblF02.Text = "高さD"
@@ -197,7 +197,7 @@ Public Class ClassFunctionDisplay
 						.lblF11.Text = "ﾘｾｯﾄ"
 						.lblF12.Text = "ﾒﾆｭｰ"
 					End With
-				Case 3
+				Case CEnum.ControlKey.Alt
 					With fMain
 						.lblF01.Text = ""
 						.lblF02.Text = ""
@@ -215,7 +215,7 @@ Public Class ClassFunctionDisplay
 			End Select
 		ElseIf Width > 100 Then
 			Select Case Mode
-				Case 0
+				Case CEnum.ControlKey.None
 					With fMain
 						.lblF01.Text = "ヘルプ"
 						.lblF02.Text = "改名"
@@ -230,7 +230,7 @@ Public Class ClassFunctionDisplay
 						.lblF11.Text = ""
 						.lblF12.Text = "左ﾍﾟｲﾝOnOff"
 					End With
-				Case 1
+				Case CEnum.ControlKey.Shift
 					With fMain
 						.lblF01.Text = "名前昇順"
 						.lblF02.Text = "高さ昇順"
@@ -245,7 +245,7 @@ Public Class ClassFunctionDisplay
 						.lblF11.Text = ""
 						.lblF12.Text = "ﾌｧﾝｸｼｮﾝOnOff"
 					End With
-				Case 2
+				Case CEnum.ControlKey.Ctrl
 					With fMain
 						.lblF01.Text = "名前降順"
 						.lblF02.Text = "高さ降順"
@@ -260,7 +260,7 @@ Public Class ClassFunctionDisplay
 						.lblF11.Text = "表示ﾘｾｯﾄ"
 						.lblF12.Text = "ﾒﾆｭｰOnOff"
 					End With
-				Case 3
+				Case CEnum.ControlKey.Alt
 					With fMain
 						.lblF01.Text = ""
 						.lblF02.Text = ""
@@ -278,7 +278,7 @@ Public Class ClassFunctionDisplay
 			End Select
 		Else
 			Select Case Mode
-				Case 0
+				Case CEnum.ControlKey.None
 					With fMain
 						.lblF01.Text = "ヘルプﾟ"
 						.lblF02.Text = "改名"
@@ -293,7 +293,7 @@ Public Class ClassFunctionDisplay
 						.lblF11.Text = ""
 						.lblF12.Text = "左ﾍﾟｲﾝOnOff"
 					End With
-				Case 1
+				Case CEnum.ControlKey.Shift
 					With fMain
 						.lblF01.Text = "名前昇順"
 						.lblF02.Text = "高さ昇順"
@@ -308,7 +308,7 @@ Public Class ClassFunctionDisplay
 						.lblF11.Text = ""
 						.lblF12.Text = "ﾌｧﾝｸｼｮﾝOnOff"
 					End With
-				Case 2
+				Case CEnum.ControlKey.Ctrl
 					With fMain
 						.lblF01.Text = "名前降順"
 						.lblF02.Text = "高さ降順"
@@ -323,7 +323,7 @@ Public Class ClassFunctionDisplay
 						.lblF11.Text = "表示ﾘｾｯﾄ"
 						.lblF12.Text = "ﾒﾆｭｰOnOff"
 					End With
-				Case 3
+				Case CEnum.ControlKey.Alt
 					With fMain
 						.lblF01.Text = ""
 						.lblF02.Text = ""

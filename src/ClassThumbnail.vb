@@ -854,7 +854,7 @@ Public Class ClassThumbnail
         ' ControlKey 1 is Shift and 2 is Control. The range runs between the last clicked list
         ' index (OldSelectImageBoxNo) and this one. Only boxes on screen are marked, so items in
         ' the range that are scrolled out of view stay unselected.
-        If fMain.ControlKey = 1 Then                                                     'Shift＋クリック選択
+        If fMain.ControlKey = CEnum.ControlKey.Shift Then                                'Shift＋クリック選択
             ' After Unselect the anchor is 0, so a Shift-click then selects from the first item.
             If OldSelectImageBoxNo = -1 Then Exit Sub
             If DirectCast(e, MouseEventArgs).Button = MouseButtons.Left Then
@@ -890,7 +890,7 @@ Public Class ClassThumbnail
                 End If
             End If
         Else
-            If fMain.ControlKey = 2 Then                                                     'Control+クリック選択
+            If fMain.ControlKey = CEnum.ControlKey.Ctrl Then                                 'Control+クリック選択
                 If DirectCast(e, MouseEventArgs).Button = MouseButtons.Left Then
                     If CutFlag Then
                         'cut中（選択されているｲﾒｰｼﾞがある）の時は選択処理を行わない。
