@@ -270,11 +270,11 @@ Public Class ClassThumbnail
                 End With
                 ' Selected takes priority over Cut when a record has both.
                 If Parts.Selected Then
-                    SelectBox(CurrentBoxNumber, 1)
+                    SelectBox(CurrentBoxNumber, CEnum.SelectStatus.Select)
                 ElseIf Parts.Cut Then
-                    SelectBox(CurrentBoxNumber, 2)
+                    SelectBox(CurrentBoxNumber, CEnum.SelectStatus.Cut)
                 Else
-                    SelectBox(CurrentBoxNumber, 4)
+                    SelectBox(CurrentBoxNumber, CEnum.SelectStatus.UnSelect)
                 End If
                 AddClickHandle(CurrentBoxNumber)
                 AddWClickHandle(CurrentBoxNumber)
@@ -302,7 +302,7 @@ Public Class ClassThumbnail
         For BoxNo As Integer = 0 To ImageBox.Count - 1
             ImageBox(BoxNo).BackgroundImage = Nothing
             LabelBox(BoxNo).Text = ""
-            SelectBox(BoxNo, 4)
+            SelectBox(BoxNo, CEnum.SelectStatus.UnSelect)
             If HandleFlag Then
                 RemoveClickHandle(BoxNo)
                 RemoveWClickHandle(BoxNo)
@@ -502,7 +502,7 @@ Public Class ClassThumbnail
             Parts = ThumbnailList(No)
             Parts.Selected = False
             Parts.Cut = False
-            If No < ImageBox.Count Then SelectBox(No, 4)
+            If No < ImageBox.Count Then SelectBox(No, CEnum.SelectStatus.UnSelect)
             ThumbnailList(No) = Parts
         Next
         SelectedPoint = 0
@@ -790,7 +790,7 @@ Public Class ClassThumbnail
         ' other value draws orange. The frame is drawn on Image, which sits over the thumbnail in
         ' BackgroundImage, so clearing it leaves the thumbnail in place.
         Dim OldSq As Image = ImageBox(BoxNo).Image                                          '前の枠
-        If SelectFlag = 4 Then                                                              '選択解除の時は枠を消す
+        If SelectFlag = CEnum.SelectStatus.UnSelect Then                                    '選択解除の時は枠を消す
             ImageBox(BoxNo).Image = Nothing
             If OldSq IsNot Nothing Then OldSq.Dispose()
             LabelBox(BoxNo).BackColor = SystemColors.Control
@@ -802,12 +802,12 @@ Public Class ClassThumbnail
         Dim g As Graphics = Graphics.FromImage(selectedSq)
         Dim p As New Pen(Color.Orange, 3)
 
-        If SelectFlag = 1 Then
+        If SelectFlag = CEnum.SelectStatus.Select Then
             p.Color = Color.SkyBlue
             ' The sky-blue label colour is also what _inputBoxLeave looks for to find the label to
             ' retitle after a rename.
             LabelBox(BoxNo).BackColor = Color.SkyBlue                                        '選択状態の記憶
-        ElseIf SelectFlag = 2 Then                                                          '      　選択状態の記憶(Cut処理)
+        ElseIf SelectFlag = CEnum.SelectStatus.Cut Then                                     '      　選択状態の記憶(Cut処理)
             p.Color = Color.Gray
             LabelBox(BoxNo).BackColor = Color.Gray                                          '      　選択状態の記憶(Cut処理)
         End If
@@ -829,7 +829,7 @@ Public Class ClassThumbnail
                 Parts.Selected = False
                 Parts.Cut = False
                 ThumbnailList(BoxNo) = Parts
-                SelectBox(BoxNo, 4)
+                SelectBox(BoxNo, CEnum.SelectStatus.UnSelect)
                 BoxNo += 1
             End If
         Next
@@ -877,7 +877,7 @@ Public Class ClassThumbnail
                             If StartPoint >= StartPointLow And StartPoint <= StartPointHigh Then
                                 Parts = ThumbnailList(StartPoint)
                                 Parts.Selected = True
-                                SelectBox(Box, 1)
+                                SelectBox(Box, CEnum.SelectStatus.Select)
                                 ThumbnailList(StartPoint) = Parts
                             End If
                         Next
@@ -896,7 +896,7 @@ Public Class ClassThumbnail
                         'cut中（選択されているｲﾒｰｼﾞがある）の時は選択処理を行わない。
                     Else
                         Parts.Selected = True
-                        SelectBox(SelectedBoxNo, 1)
+                        SelectBox(SelectedBoxNo, CEnum.SelectStatus.Select)
                         ThumbnailList(SelectedPoint) = Parts
                         OldSelectImageBoxNo = SelectedPoint
                         fMain.contxtRename.Enabled = False
@@ -917,7 +917,7 @@ Public Class ClassThumbnail
                                 Dim BoxNo As Integer = 0
                                 For DispNo As Integer = fMain.VScrollBar.Value * ColumnNum To (fMain.VScrollBar.Value + RowNum) * ColumnNum - 1
                                     If DispNo < ThumbnailList.Count Then
-                                        If ThumbnailList(DispNo).Selected Then SelectBox(BoxNo, 4)
+                                        If ThumbnailList(DispNo).Selected Then SelectBox(BoxNo, CEnum.SelectStatus.UnSelect)
                                     End If
                                     BoxNo += 1
                                 Next
@@ -925,7 +925,7 @@ Public Class ClassThumbnail
                             End If
                         Next
                         Parts.Selected = True
-                        SelectBox(SelectedBoxNo, 1)
+                        SelectBox(SelectedBoxNo, CEnum.SelectStatus.Select)
                         ThumbnailList(SelectedPoint) = Parts
                         OldSelectImageBoxNo = SelectedPoint
                         SelectFlag = True
@@ -989,7 +989,7 @@ Public Class ClassThumbnail
         CurrentBoxNumber = 0
         For No As Integer = fMain.VScrollBar.Value * ColumnNum To (fMain.VScrollBar.Value + RowNum) * ColumnNum - 1
             If No < ThumbnailList.Count Then
-                If ThumbnailList(No).Cut Then SelectBox(CurrentBoxNumber, 2)
+                If ThumbnailList(No).Cut Then SelectBox(CurrentBoxNumber, CEnum.SelectStatus.Cut)
             End If
             CurrentBoxNumber += 1
         Next
