@@ -785,12 +785,12 @@ Public Class ClassThumbnail
     '================================================================================
     '　プライベート関数
     '================================================================================
-    Private Sub SelectBox(ByVal BoxNo As Integer, ByVal SelectFlag As Integer)
+    Private Sub SelectBox(ByVal BoxNo As Integer, ByVal Status As Integer)
         ' Codes: 1 draws a sky-blue frame (selected), 2 a gray frame (cut), and 4 clears it. Any
         ' other value draws orange. The frame is drawn on Image, which sits over the thumbnail in
         ' BackgroundImage, so clearing it leaves the thumbnail in place.
         Dim OldSq As Image = ImageBox(BoxNo).Image                                          '前の枠
-        If SelectFlag = CEnum.SelectStatus.UnSelect Then                                    '選択解除の時は枠を消す
+        If Status = CEnum.SelectStatus.UnSelect Then                                        '選択解除の時は枠を消す
             ImageBox(BoxNo).Image = Nothing
             If OldSq IsNot Nothing Then OldSq.Dispose()
             LabelBox(BoxNo).BackColor = SystemColors.Control
@@ -802,12 +802,12 @@ Public Class ClassThumbnail
         Dim g As Graphics = Graphics.FromImage(selectedSq)
         Dim p As New Pen(Color.Orange, 3)
 
-        If SelectFlag = CEnum.SelectStatus.Select Then
+        If Status = CEnum.SelectStatus.Select Then
             p.Color = Color.SkyBlue
             ' The sky-blue label colour is also what _inputBoxLeave looks for to find the label to
             ' retitle after a rename.
             LabelBox(BoxNo).BackColor = Color.SkyBlue                                        '選択状態の記憶
-        ElseIf SelectFlag = CEnum.SelectStatus.Cut Then                                     '      　選択状態の記憶(Cut処理)
+        ElseIf Status = CEnum.SelectStatus.Cut Then                                         '      　選択状態の記憶(Cut処理)
             p.Color = Color.Gray
             LabelBox(BoxNo).BackColor = Color.Gray                                          '      　選択状態の記憶(Cut処理)
         End If
