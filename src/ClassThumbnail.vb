@@ -68,24 +68,24 @@ Public Class ClassThumbnail
         fMain.pnlImage.Visible = False                          '画面非表示
         fMain.pnlImage.Controls.Clear()                         '既存のサムネールコントロールを削除
         'サムネール・サイズの下限を１
-        If ThumbnailSize = 0 Then ThumbnailSize = 1
+        If ThumbnailSize = 0 Then ThumbnailSize = CEnum.ThumbnailBoxSize.Small
         Dim Size_X As Integer                           'サムネール・サイズ（横）
         Dim Size_Y As Integer                           'サムネール・サイズ（縦）
         Dim Size_LabelX As Integer                      'ファイル名ラベル・サイズ（横）
         Dim Size_LabelY As Integer                      'ファイル名ラベル・サイズ（縦）
         ' Only sizes 1 to 3 are defined; 0 is raised to 1 above.
         Select Case ThumbnailSize                       'サムネール・サイズ
-            Case 1
+            Case CEnum.ThumbnailBoxSize.Small
                 Size_X = 90
                 Size_Y = 68
                 Size_LabelX = 90
                 Size_LabelY = 32
-            Case 2
+            Case CEnum.ThumbnailBoxSize.Medium
                 Size_X = 120
                 Size_Y = 90
                 Size_LabelX = 120
                 Size_LabelY = 32
-            Case 3
+            Case CEnum.ThumbnailBoxSize.Large
                 Size_X = 160
                 Size_Y = 120
                 Size_LabelX = 160

@@ -27,13 +27,13 @@ Public Class FrmDragImage
         Set(ByVal value As Integer)
             ' Values other than 1 to 3 leave the current size unchanged.
             Select Case value
-                Case 1
+                Case CEnum.ThumbnailBoxSize.Small
                     Me.picDrag.Width = 90
                     Me.picDrag.Height = 68
-                Case 2
+                Case CEnum.ThumbnailBoxSize.Medium
                     Me.picDrag.Width = 120
                     Me.picDrag.Height = 90
-                Case 3
+                Case CEnum.ThumbnailBoxSize.Large
                     Me.picDrag.Width = 160
                     Me.picDrag.Height = 120
             End Select
