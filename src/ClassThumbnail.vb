@@ -76,20 +76,20 @@ Public Class ClassThumbnail
         ' Only sizes 1 to 3 are defined; 0 is raised to 1 above.
         Select Case ThumbnailSize                       'サムネール・サイズ
             Case CEnum.ThumbnailBoxSize.Small
-                Size_X = 90
-                Size_Y = 68
-                Size_LabelX = 90
-                Size_LabelY = 32
+                Size_X = CEnum.PictureBoxSize.SmallX
+                Size_Y = CEnum.PictureBoxSize.SmallY
+                Size_LabelX = CEnum.LabelBoxSize.SmallX
+                Size_LabelY = CEnum.LabelBoxSize.SmallY
             Case CEnum.ThumbnailBoxSize.Medium
-                Size_X = 120
-                Size_Y = 90
-                Size_LabelX = 120
-                Size_LabelY = 32
+                Size_X = CEnum.PictureBoxSize.MediumX
+                Size_Y = CEnum.PictureBoxSize.MediumY
+                Size_LabelX = CEnum.LabelBoxSize.MediumX
+                Size_LabelY = CEnum.LabelBoxSize.MediumY
             Case CEnum.ThumbnailBoxSize.Large
-                Size_X = 160
-                Size_Y = 120
-                Size_LabelX = 160
-                Size_LabelY = 32
+                Size_X = CEnum.PictureBoxSize.LargeX
+                Size_Y = CEnum.PictureBoxSize.LargeY
+                Size_LabelX = CEnum.LabelBoxSize.LargeX
+                Size_LabelY = CEnum.LabelBoxSize.LargeY
         End Select
         Dim No As Integer
         ' Handlers must be detached from the old boxes, and the boxes disposed, before ImageBox is

@@ -28,14 +28,14 @@ Public Class FrmDragImage
             ' Values other than 1 to 3 leave the current size unchanged.
             Select Case value
                 Case CEnum.ThumbnailBoxSize.Small
-                    Me.picDrag.Width = 90
-                    Me.picDrag.Height = 68
+                    Me.picDrag.Width = CEnum.PictureBoxSize.SmallX
+                    Me.picDrag.Height = CEnum.PictureBoxSize.SmallY
                 Case CEnum.ThumbnailBoxSize.Medium
-                    Me.picDrag.Width = 120
-                    Me.picDrag.Height = 90
+                    Me.picDrag.Width = CEnum.PictureBoxSize.MediumX
+                    Me.picDrag.Height = CEnum.PictureBoxSize.MediumY
                 Case CEnum.ThumbnailBoxSize.Large
-                    Me.picDrag.Width = 160
-                    Me.picDrag.Height = 120
+                    Me.picDrag.Width = CEnum.PictureBoxSize.LargeX
+                    Me.picDrag.Height = CEnum.PictureBoxSize.LargeY
             End Select
         End Set
     End Property
