@@ -80,7 +80,7 @@ Public Class ClassFilesystemWatcher
         ' A change that follows a create or change of the same path is dropped, because one write
         ' can raise several events. The last event is still recorded.
         If _FilePath = lastPath Then
-            If (lastMode = 0 And _Mode = 1) Or (lastMode = 1 And _Mode = 1) Then
+            If (lastMode = CEnum.FileModMode.Create And _Mode = CEnum.FileModMode.Change) Or (lastMode = CEnum.FileModMode.Change And _Mode = CEnum.FileModMode.Change) Then
                 lastMode = _Mode
                 lastPath = _FilePath
                 Exit Sub
@@ -98,18 +98,18 @@ Public Class ClassFilesystemWatcher
         lastMode = _Mode
         lastPath = _FilePath
 
-        If _Mode = 0 Then
+        If _Mode = CEnum.FileModMode.Create Then
             st = "作成"
-        ElseIf _Mode = 1 Then
+        ElseIf _Mode = CEnum.FileModMode.Change Then
             st = "変更"
-        ElseIf _Mode = 3 Then
+        ElseIf _Mode = CEnum.FileModMode.Delete Then
             st = "削除"
         Else
             st = "改名"
         End If
 
         head = "FileSyatemWatcher " & st & " "
-        If _Mode = 2 Then                       '改名時
+        If _Mode = CEnum.FileModMode.Rename Then '改名時
             tail = _FilePathOld & " → " & _FilePath
             fMain.cCommon.LogWrite(head & tail, CEnum.LogLvl.Outline)
         Else
@@ -125,11 +125,11 @@ Public Class ClassFilesystemWatcher
     Public Sub Watcher_Changed(ByVal source As Object, ByVal e As FileSystemEventArgs)
         Select Case e.ChangeType
             Case WatcherChangeTypes.Created
-                Add(0, e.FullPath, Nothing)
+                Add(CEnum.FileModMode.Create, e.FullPath, Nothing)
             Case WatcherChangeTypes.Changed
-                Add(1, e.FullPath, Nothing)
+                Add(CEnum.FileModMode.Change, e.FullPath, Nothing)
             Case WatcherChangeTypes.Deleted
-                Add(3, e.FullPath, Nothing)
+                Add(CEnum.FileModMode.Delete, e.FullPath, Nothing)
             ' Renames arrive through Watcher_Renamed instead.
             Case Else
                 Exit Sub
@@ -138,7 +138,7 @@ Public Class ClassFilesystemWatcher
 
 
     Public Sub Watcher_Renamed(ByVal source As Object, ByVal e As RenamedEventArgs)
-        Add(2, e.FullPath, e.OldFullPath)
+        Add(CEnum.FileModMode.Rename, e.FullPath, e.OldFullPath)
     End Sub
 
     ''' <summary>
@@ -159,13 +159,13 @@ Public Class ClassFilesystemWatcher
             Dim d As Recode
             d = FS_Queue.Dequeue
             Select Case d.Mode
-                Case 0
+                Case CEnum.FileModMode.Create
                     fMain.cThbnail.TView_Node_Selected()
                     Exit Do
-                Case 1
+                Case CEnum.FileModMode.Change
                     fMain.cThbnail.TView_Node_Selected()
                     Exit Do
-                Case 2
+                Case CEnum.FileModMode.Rename
                     For ii As Integer = 0 To fMain.cThbnail.ThumbnailList.Count - 1
                         Dim aThumbnail As ClassThumbnail.ThumbnailRecord
                         aThumbnail = fMain.cThbnail.ThumbnailList(ii)
@@ -182,7 +182,7 @@ Public Class ClassFilesystemWatcher
                             Exit For
                         End If
                     Next
-                Case 3
+                Case CEnum.FileModMode.Delete
                     fMain.cThbnail.TView_Node_Selected()
                     Exit Do
                 Case Else
