@@ -93,7 +93,7 @@ Public Class ClassSlidshow
     End Sub
 
     Public Sub Init()
-        If SlidTarget = 1 Then
+        If SlidTarget = CEnum.SlidshowTarget.AllImages Then
             ' The config intervals are in seconds and are kept here in milliseconds.
             SlidShowInterbal = fMain.cSSConfig.AllDisplayInterval * 1000
         Else
@@ -125,8 +125,8 @@ Public Class ClassSlidshow
 
         ' For multi-monitor, each form is placed at its own screen's top-left corner. Otherwise
         ' only f(0) opens, at the main form's position.
-        If (SlidTarget = 1 And fMain.cSSConfig.AllMultiMonitor) Or
-            (SlidTarget = 0 And fMain.cSSConfig.SingleMultiMonitor) Then
+        If (SlidTarget = CEnum.SlidshowTarget.AllImages And fMain.cSSConfig.AllMultiMonitor) Or
+            (SlidTarget = CEnum.SlidshowTarget.Current And fMain.cSSConfig.SingleMultiMonitor) Then
             For i = 0 To MultiMonitor.Count - 1
                 With MultiMonitor(i)
                     f(i).Mode = 1
@@ -191,12 +191,12 @@ Public Class ClassSlidshow
 
         ' flg is true when the active target's display method is 2. flg2 is true only for the
         ' thumbnail target.
-        If (SlidTarget = 0) And (fMain.cSSConfig.SingleDisplayMethod = 2) Then
+        If (SlidTarget = CEnum.SlidshowTarget.Current) And (fMain.cSSConfig.SingleDisplayMethod = 2) Then
             flg = True
         Else
             flg = False
         End If
-        If SlidTarget = 1 Then
+        If SlidTarget = CEnum.SlidshowTarget.AllImages Then
             If (fMain.cSSConfig.AllDisplayMethod = 2) Then
                 flg = True
             Else
@@ -206,7 +206,7 @@ Public Class ClassSlidshow
         End If
 
         Dim flg2 As Boolean
-        If SlidTarget = 1 Then
+        If SlidTarget = CEnum.SlidshowTarget.AllImages Then
             flg2 = False
         Else
             flg2 = True
@@ -219,8 +219,8 @@ Public Class ClassSlidshow
     Private Sub ImageDisplay()
         If EndFlag Then Exit Sub
         '画像表示
-        If (SlidTarget = 1 And fMain.cSSConfig.AllMultiMonitor) Or
-            (SlidTarget = 0 And fMain.cSSConfig.SingleMultiMonitor) Then
+        If (SlidTarget = CEnum.SlidshowTarget.AllImages And fMain.cSSConfig.AllMultiMonitor) Or
+            (SlidTarget = CEnum.SlidshowTarget.Current And fMain.cSSConfig.SingleMultiMonitor) Then
             ' Takes images until ImgList holds (monitors - 1) * 4. Once ImageQ is completed and
             ' empty, TryTake returns False and Nothing is enqueued.
             For i = 0 To (MultiMonitor.Count - 1) * 4
@@ -235,7 +235,7 @@ Public Class ClassSlidshow
             ' With different images, each screen dequeues its own. Otherwise every screen shows
             ' the head item from Peek.
             For i = 0 To MultiMonitor.Count - 1
-                If SlidTarget = 1 Then
+                If SlidTarget = CEnum.SlidshowTarget.AllImages Then
                     If fMain.cSSConfig.AllDifferentImage Then
                         f(i).Image = ImgList.Dequeue
                     Else
@@ -251,7 +251,7 @@ Public Class ClassSlidshow
                     End If
                 End If
             Next
-            If (SlidTarget = 1 And Not fMain.cSSConfig.AllDifferentImage) Or (SlidTarget = 0 And Not fMain.cSSConfig.SingleDifferentImage) Then
+            If (SlidTarget = CEnum.SlidshowTarget.AllImages And Not fMain.cSSConfig.AllDifferentImage) Or (SlidTarget = CEnum.SlidshowTarget.Current And Not fMain.cSSConfig.SingleDifferentImage) Then
                 ImgList.Dequeue()
             End If
 
@@ -264,7 +264,7 @@ Public Class ClassSlidshow
             ImageQ.TryTake(imgx, -1)
             ImgList.Enqueue(imgx)
 
-            If SlidTarget = 1 Then
+            If SlidTarget = CEnum.SlidshowTarget.AllImages Then
                 If fMain.cSSConfig.AllDifferentImage Then
                     f(0).Image = ImgList.Dequeue
                 Else
