@@ -191,13 +191,13 @@ Public Class ClassSlidshow
 
         ' flg is true when the active target's display method is 2. flg2 is true only for the
         ' thumbnail target.
-        If (SlidTarget = CEnum.SlidshowTarget.Current) And (fMain.cSSConfig.SingleDisplayMethod = 2) Then
+        If (SlidTarget = CEnum.SlidshowTarget.Current) And (fMain.cSSConfig.SingleDisplayMethod = CEnum.DisplayMethod.Random) Then
             flg = True
         Else
             flg = False
         End If
         If SlidTarget = CEnum.SlidshowTarget.AllImages Then
-            If (fMain.cSSConfig.AllDisplayMethod = 2) Then
+            If (fMain.cSSConfig.AllDisplayMethod = CEnum.DisplayMethod.Random) Then
                 flg = True
             Else
                 flg = False
