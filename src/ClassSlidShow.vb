@@ -187,32 +187,32 @@ Public Class ClassSlidshow
     End Sub
 
     Private Sub GetImageList()
-        Dim flg As Boolean
+        Dim RandomOrder As Boolean
 
-        ' flg is true when the active target's display method is 2. flg2 is true only for the
-        ' thumbnail target.
+        ' RandomOrder is true when the active target's display method is 2. CurrentFolder is true
+        ' only for the thumbnail target.
         If (SlidTarget = CEnum.SlidshowTarget.Current) And (fMain.cSSConfig.SingleDisplayMethod = CEnum.DisplayMethod.Random) Then
-            flg = True
+            RandomOrder = True
         Else
-            flg = False
+            RandomOrder = False
         End If
         If SlidTarget = CEnum.SlidshowTarget.AllImages Then
             If (fMain.cSSConfig.AllDisplayMethod = CEnum.DisplayMethod.Random) Then
-                flg = True
+                RandomOrder = True
             Else
-                flg = False
+                RandomOrder = False
             End If
 
         End If
 
-        Dim flg2 As Boolean
+        Dim CurrentFolder As Boolean
         If SlidTarget = CEnum.SlidshowTarget.AllImages Then
-            flg2 = False
+            CurrentFolder = False
         Else
-            flg2 = True
+            CurrentFolder = True
         End If
 
-        fMain.cDB.GetSlidShowImage(flg, flg2, cts.Token)
+        fMain.cDB.GetSlidShowImage(RandomOrder, CurrentFolder, cts.Token)
 
     End Sub
 
