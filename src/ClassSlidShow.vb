@@ -239,15 +239,13 @@ Public Class ClassSlidshow
                     If fMain.cSSConfig.AllDifferentImage Then
                         f(i).Image = ImgList.Dequeue
                     Else
-                        Dim img2 As Image = ImgList.Peek
-                        f(i).Image = img2
+                        f(i).Image = ImgList.Peek
                     End If
                 Else
                     If fMain.cSSConfig.SingleDifferentImage Then
                         f(i).Image = ImgList.Dequeue
                     Else
-                        Dim img2 As Image = ImgList.Peek
-                        f(i).Image = img2
+                        f(i).Image = ImgList.Peek
                     End If
                 End If
             Next
@@ -268,8 +266,7 @@ Public Class ClassSlidshow
                 If fMain.cSSConfig.AllDifferentImage Then
                     f(0).Image = ImgList.Dequeue
                 Else
-                    Dim imgy As Image = ImgList.Peek
-                    f(0).Image = imgy
+                    f(0).Image = ImgList.Peek
                     imgx = ImgList.Dequeue()
                 End If
             Else

@@ -537,9 +537,7 @@ Public Class ClassThumbnail
 
         Dim DisplayImage As Image
         Using dimg = IO.File.OpenRead(fName)                                            '画像をフルパスで取得
-            Dim fs As System.IO.FileStream = CType(dimg,
-                          System.IO.FileStream)
-            Using src As Image = System.Drawing.Image.FromStream(fs, True, True)
+            Using src As Image = System.Drawing.Image.FromStream(dimg, True, True)
                 DisplayImage = New Bitmap(src)                                          'ストリームを閉じた後も使えるように複製する
             End Using
         End Using

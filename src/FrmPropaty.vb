@@ -161,9 +161,7 @@ Public Class FrmPropaty
         f.TopLevel = True
 
 
-        Dim ds As Screen = fMain.DisplayScreen
-
-        f.Location = ds.Bounds.Location
+        f.Location = fMain.DisplayScreen.Bounds.Location
 
         f.Show(Me)
         f.ShowImage()
