@@ -214,28 +214,28 @@ Public Class ClassTreeView
         End If
 
         Dim currentPath As String = currentNode.FullPath
-        Dim tmpPath As String = Nothing
+        Dim folderPath As String = Nothing
         Dim errMsg As String = ""
-        Dim tmpPath2 As String = fMain.cCommon.GetPathWithTreeView(currentPath)
-        ' tmpPath2 is compared with FullPath minus its leading "PC\". When it still starts with
+        Dim treePath As String = fMain.cCommon.GetPathWithTreeView(currentPath)
+        ' treePath is compared with FullPath minus its leading "PC\". When it still starts with
         ' "PC\", the first two segments are dropped: "PC\X\Y\Z" gives "\Y\Z".
-        If tmpPath2 <> currentPath.Substring(3, Len(currentPath) - 3).Replace("\\", "\") Then
-            If tmpPath2.StartsWith("PC\") Then
-                Dim tmpList As String() = Split(tmpPath2, "\")
+        If treePath <> currentPath.Substring(3, Len(currentPath) - 3).Replace("\\", "\") Then
+            If treePath.StartsWith("PC\") Then
+                Dim tmpList As String() = Split(treePath, "\")
                 Dim i As Integer
                 For i = 2 To UBound(tmpList)
-                    tmpPath = tmpPath & "\" & tmpList(i)
+                    folderPath = folderPath & "\" & tmpList(i)
                 Next i
             Else
-                tmpPath = tmpPath2
+                folderPath = treePath
             End If
         Else
-            tmpPath = tmpPath2
+            folderPath = treePath
         End If
 
         ' The folder may have been removed since the tree was built. The user is told and nothing
         ' is expanded.
-        If Not Directory.Exists(tmpPath) Then
+        If Not Directory.Exists(folderPath) Then
             fMain.MessageDisplay("既に、このフォルダは存在しません。", True)
             fMain.PlaySound(CEnum.SoundEffect.Error)
             EventArgs.Cancel = True
@@ -245,7 +245,7 @@ Public Class ClassTreeView
 
         Dim childDirectoryList() As String = Nothing
         Try
-            childDirectoryList = Directory.GetDirectories(tmpPath, "*", SearchOption.TopDirectoryOnly)
+            childDirectoryList = Directory.GetDirectories(folderPath, "*", SearchOption.TopDirectoryOnly)
         Catch ex As Exception                   '読めないフォルダ
             errMsg = ex.Message
         End Try
