@@ -68,13 +68,13 @@ Public Class ClassFunctionDisplay
 		' starts 1 unit in, so F12 ends at 84 units. Example: 900 px gives a unit of 10, width 60,
 		' leftover 30, F01 at X 25 and F12 at 795, ending at 855.
 		Dim MyInter As Integer = CInt(Int(MyWidth / 87.0))
-		Dim MyWidth2 As Integer = 6 * MyInter
+		Dim LabelWidth As Integer = 6 * MyInter
 		Dim Margin As Integer = MyWidth - MyInter * 87
 
 		If Margin < 0 Then Margin = 0
 		' Above a 30 px unit the width stops at 180, but the pitch keeps growing, so the gaps
 		' widen.
-		If MyWidth2 > 180 Then MyWidth2 = 180
+		If LabelWidth > 180 Then LabelWidth = 180
 
 		' Labels are hidden first and shown again only after every position and width is set, so
 		' none is seen at an old spot.
@@ -106,18 +106,18 @@ Public Class ClassFunctionDisplay
 			MyPointX += 7 * MyInter
 			.lblF12.Location = New Point(MyPointX, MyPointY)
 
-			.lblF01.Width = MyWidth2
-			.lblF02.Width = MyWidth2
-			.lblF03.Width = MyWidth2
-			.lblF04.Width = MyWidth2
-			.lblF05.Width = MyWidth2
-			.lblF06.Width = MyWidth2
-			.lblF07.Width = MyWidth2
-			.lblF08.Width = MyWidth2
-			.lblF09.Width = MyWidth2
-			.lblF10.Width = MyWidth2
-			.lblF11.Width = MyWidth2
-			.lblF12.Width = MyWidth2
+			.lblF01.Width = LabelWidth
+			.lblF02.Width = LabelWidth
+			.lblF03.Width = LabelWidth
+			.lblF04.Width = LabelWidth
+			.lblF05.Width = LabelWidth
+			.lblF06.Width = LabelWidth
+			.lblF07.Width = LabelWidth
+			.lblF08.Width = LabelWidth
+			.lblF09.Width = LabelWidth
+			.lblF10.Width = LabelWidth
+			.lblF11.Width = LabelWidth
+			.lblF12.Width = LabelWidth
 
 			.lblF01.Visible = True
 			.lblF02.Visible = True
