@@ -85,11 +85,11 @@ Public Class FrmMakeFolder
         End If
 
         '　フォルダの作成
-        Dim errCode As String = Nothing
-        ' On failure errCode holds the text shown to the user, and the dialog stays open for
+        Dim errMsg As String = Nothing
+        ' On failure errMsg holds the text shown to the user, and the dialog stays open for
         ' another try.
-        If Not fMain.cDirectoryIO.CreateDirectory(pathName, errCode) Then
-            lblError.Text = errCode
+        If Not fMain.cDirectoryIO.CreateDirectory(pathName, errMsg) Then
+            lblError.Text = errMsg
             Exit Sub
         End If
 
