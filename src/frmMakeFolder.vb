@@ -100,7 +100,7 @@ Public Class FrmMakeFolder
         ' The node key is the full path; 5 and 6 are the normal and selected image indices. The
         ' node goes under the tree's current selection, which should be the folder named in
         ' ParentFolder.
-        pNode.Nodes.Add(pathName, cNode.Text, 5, 6)
+        pNode.Nodes.Add(pathName, cNode.Text, CInt(ClassTreeView.TreeViewIcon.Folder), CInt(ClassTreeView.TreeViewIcon.SelectedFolder))
         pNode.Expand()
 
         ' Folder names on Windows ignore case, so the new node is found by an upper-cased text
