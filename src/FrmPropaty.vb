@@ -103,7 +103,7 @@ Public Class FrmPropaty
 
         Dim File_Size As Integer = Img.FileSize
         ' Int floors: 1,536,000 bytes gives 1,500 KB; 1,023 gives 0.
-        Dim File_SizeK As Integer = Int(File_Size / 1024)
+        Dim File_SizeK As Integer = Int(File_Size / FrmMain.KB)
         lblFileSize.Text += File_Size.ToString("#,##0 バイト (") + File_SizeK.ToString("#,##0 キロバイト)")
 
         lblFileCreate.Text += Img.Create
