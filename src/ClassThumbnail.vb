@@ -471,7 +471,7 @@ Public Class ClassThumbnail
     '================================================================================
     '　選択設定のクリア
     '================================================================================
-    Private OldSelectImageBoxNo As Integer = -1
+    Private LastSelectedPoint As Integer = -1
     Private SelectFlag As Boolean = False
     Private CutFlag As Boolean = False
     Private SelectedName As String
@@ -506,7 +506,7 @@ Public Class ClassThumbnail
             ThumbnailList(No) = Parts
         Next
         SelectedPoint = 0
-        OldSelectImageBoxNo = 0
+        LastSelectedPoint = 0
         SelectFlag = False
         CutFlag = False
         MultiSelectFlag = False
@@ -850,11 +850,11 @@ Public Class ClassThumbnail
         If Parts.Cut Then Exit Sub
         ImageBox(SelectedBoxNo).Focus()
         ' ControlKey 1 is Shift and 2 is Control. The range runs between the last clicked list
-        ' index (OldSelectImageBoxNo) and this one. Only boxes on screen are marked, so items in
+        ' index (LastSelectedPoint) and this one. Only boxes on screen are marked, so items in
         ' the range that are scrolled out of view stay unselected.
         If fMain.ControlKey = CEnum.ControlKey.Shift Then                                'Shift＋クリック選択
             ' After Unselect the anchor is 0, so a Shift-click then selects from the first item.
-            If OldSelectImageBoxNo = -1 Then Exit Sub
+            If LastSelectedPoint = -1 Then Exit Sub
             If DirectCast(e, MouseEventArgs).Button = MouseButtons.Left Then
                 ' While items are cut, Shift-click and Control-click change nothing. A plain click
                 ' is blocked only on a cut item itself.
@@ -862,25 +862,25 @@ Public Class ClassThumbnail
                     'cut中（選択されているｲﾒｰｼﾞがある）の時は選択処理を行わない。
                 Else
                     Dim StartPointHigh, StartPointLow As Integer
-                    If SelectedPoint > OldSelectImageBoxNo Then
+                    If SelectedPoint > LastSelectedPoint Then
                         StartPointHigh = SelectedPoint
-                        StartPointLow = OldSelectImageBoxNo
+                        StartPointLow = LastSelectedPoint
                     Else
-                        StartPointHigh = OldSelectImageBoxNo
+                        StartPointHigh = LastSelectedPoint
                         StartPointLow = SelectedPoint
                     End If
                     For No As Integer = StartPointLow To StartPointHigh
                         For Box As Integer = 0 To LabelBox.Count - 1
-                            Dim StartPoint As Integer = CType(LabelBox(Box).Tag, Integer)
-                            If StartPoint >= StartPointLow And StartPoint <= StartPointHigh Then
-                                Parts = ThumbnailList(StartPoint)
+                            Dim BoxPoint As Integer = CType(LabelBox(Box).Tag, Integer)
+                            If BoxPoint >= StartPointLow And BoxPoint <= StartPointHigh Then
+                                Parts = ThumbnailList(BoxPoint)
                                 Parts.Selected = True
                                 SelectBox(Box, CEnum.SelectStatus.Select)
-                                ThumbnailList(StartPoint) = Parts
+                                ThumbnailList(BoxPoint) = Parts
                             End If
                         Next
                     Next
-                    OldSelectImageBoxNo = SelectedPoint
+                    LastSelectedPoint = SelectedPoint
                     SelectFlag = True
                     fMain.RenameMenu = False
                     fMain.PropertyMenu = False
@@ -896,7 +896,7 @@ Public Class ClassThumbnail
                         Parts.Selected = True
                         SelectBox(SelectedBoxNo, CEnum.SelectStatus.Select)
                         ThumbnailList(SelectedPoint) = Parts
-                        OldSelectImageBoxNo = SelectedPoint
+                        LastSelectedPoint = SelectedPoint
                         fMain.contxtRename.Enabled = False
                         SelectFlag = True
                         MultiSelectFlag = True
@@ -925,7 +925,7 @@ Public Class ClassThumbnail
                         Parts.Selected = True
                         SelectBox(SelectedBoxNo, CEnum.SelectStatus.Select)
                         ThumbnailList(SelectedPoint) = Parts
-                        OldSelectImageBoxNo = SelectedPoint
+                        LastSelectedPoint = SelectedPoint
                         SelectFlag = True
                         MultiSelectFlag = False                                                     '単一選択に戻す
                         CurrentBoxNumber = SelectedBoxNo
