@@ -68,13 +68,13 @@ Public Class ClassFunctionDisplay
 		' starts 1 unit in, so F12 ends at 84 units. Example: 900 px gives a unit of 10, width 60,
 		' leftover 30, F01 at X 25 and F12 at 795, ending at 855.
 		Dim MyInter As Integer = CInt(Int(MyWidth / 87.0))
-		Dim MyWidth2 As Integer = 6 * MyInter
+		Dim LabelWidth As Integer = 6 * MyInter
 		Dim Margin As Integer = MyWidth - MyInter * 87
 
 		If Margin < 0 Then Margin = 0
 		' Above a 30 px unit the width stops at 180, but the pitch keeps growing, so the gaps
 		' widen.
-		If MyWidth2 > 180 Then MyWidth2 = 180
+		If LabelWidth > 180 Then LabelWidth = 180
 
 		' Labels are hidden first and shown again only after every position and width is set, so
 		' none is seen at an old spot.
@@ -106,18 +106,18 @@ Public Class ClassFunctionDisplay
 			MyPointX += 7 * MyInter
 			.lblF12.Location = New Point(MyPointX, MyPointY)
 
-			.lblF01.Width = MyWidth2
-			.lblF02.Width = MyWidth2
-			.lblF03.Width = MyWidth2
-			.lblF04.Width = MyWidth2
-			.lblF05.Width = MyWidth2
-			.lblF06.Width = MyWidth2
-			.lblF07.Width = MyWidth2
-			.lblF08.Width = MyWidth2
-			.lblF09.Width = MyWidth2
-			.lblF10.Width = MyWidth2
-			.lblF11.Width = MyWidth2
-			.lblF12.Width = MyWidth2
+			.lblF01.Width = LabelWidth
+			.lblF02.Width = LabelWidth
+			.lblF03.Width = LabelWidth
+			.lblF04.Width = LabelWidth
+			.lblF05.Width = LabelWidth
+			.lblF06.Width = LabelWidth
+			.lblF07.Width = LabelWidth
+			.lblF08.Width = LabelWidth
+			.lblF09.Width = LabelWidth
+			.lblF10.Width = LabelWidth
+			.lblF11.Width = LabelWidth
+			.lblF12.Width = LabelWidth
 
 			.lblF01.Visible = True
 			.lblF02.Visible = True
@@ -151,7 +151,7 @@ Public Class ClassFunctionDisplay
 			' A Mode outside 0 to 3 leaves every text unchanged. An empty text marks a key with no
 			' function in that mode.
 			Select Case Mode
-				Case 0
+				Case CEnum.ControlKey.None
 					With fMain
 						.lblF01.Text = "ﾍﾙﾌﾟ"
 						.lblF02.Text = "改名"
@@ -167,7 +167,7 @@ Public Class ClassFunctionDisplay
 						.lblF11.Text = ""
 						.lblF12.Text = "Lﾍﾟｲﾝ"
 					End With
-				Case 1
+				Case CEnum.ControlKey.Shift
 					With fMain
 						.lblF01.Text = "名前A"
 						.lblF02.Text = "高さA"
@@ -182,7 +182,7 @@ Public Class ClassFunctionDisplay
 						.lblF11.Text = ""
 						.lblF12.Text = "Func"
 					End With
-				Case 2
+				Case CEnum.ControlKey.Ctrl
 					With fMain
 						.lblF01.Text = "名前D"
 						.lblF02.Text = "高さD"
@@ -197,7 +197,7 @@ Public Class ClassFunctionDisplay
 						.lblF11.Text = "ﾘｾｯﾄ"
 						.lblF12.Text = "ﾒﾆｭｰ"
 					End With
-				Case 3
+				Case CEnum.ControlKey.Alt
 					With fMain
 						.lblF01.Text = ""
 						.lblF02.Text = ""
@@ -215,7 +215,7 @@ Public Class ClassFunctionDisplay
 			End Select
 		ElseIf Width > 100 Then
 			Select Case Mode
-				Case 0
+				Case CEnum.ControlKey.None
 					With fMain
 						.lblF01.Text = "ヘルプ"
 						.lblF02.Text = "改名"
@@ -230,7 +230,7 @@ Public Class ClassFunctionDisplay
 						.lblF11.Text = ""
 						.lblF12.Text = "左ﾍﾟｲﾝOnOff"
 					End With
-				Case 1
+				Case CEnum.ControlKey.Shift
 					With fMain
 						.lblF01.Text = "名前昇順"
 						.lblF02.Text = "高さ昇順"
@@ -245,7 +245,7 @@ Public Class ClassFunctionDisplay
 						.lblF11.Text = ""
 						.lblF12.Text = "ﾌｧﾝｸｼｮﾝOnOff"
 					End With
-				Case 2
+				Case CEnum.ControlKey.Ctrl
 					With fMain
 						.lblF01.Text = "名前降順"
 						.lblF02.Text = "高さ降順"
@@ -260,7 +260,7 @@ Public Class ClassFunctionDisplay
 						.lblF11.Text = "表示ﾘｾｯﾄ"
 						.lblF12.Text = "ﾒﾆｭｰOnOff"
 					End With
-				Case 3
+				Case CEnum.ControlKey.Alt
 					With fMain
 						.lblF01.Text = ""
 						.lblF02.Text = ""
@@ -278,7 +278,7 @@ Public Class ClassFunctionDisplay
 			End Select
 		Else
 			Select Case Mode
-				Case 0
+				Case CEnum.ControlKey.None
 					With fMain
 						.lblF01.Text = "ヘルプﾟ"
 						.lblF02.Text = "改名"
@@ -293,7 +293,7 @@ Public Class ClassFunctionDisplay
 						.lblF11.Text = ""
 						.lblF12.Text = "左ﾍﾟｲﾝOnOff"
 					End With
-				Case 1
+				Case CEnum.ControlKey.Shift
 					With fMain
 						.lblF01.Text = "名前昇順"
 						.lblF02.Text = "高さ昇順"
@@ -308,7 +308,7 @@ Public Class ClassFunctionDisplay
 						.lblF11.Text = ""
 						.lblF12.Text = "ﾌｧﾝｸｼｮﾝOnOff"
 					End With
-				Case 2
+				Case CEnum.ControlKey.Ctrl
 					With fMain
 						.lblF01.Text = "名前降順"
 						.lblF02.Text = "高さ降順"
@@ -323,7 +323,7 @@ Public Class ClassFunctionDisplay
 						.lblF11.Text = "表示ﾘｾｯﾄ"
 						.lblF12.Text = "ﾒﾆｭｰOnOff"
 					End With
-				Case 3
+				Case CEnum.ControlKey.Alt
 					With fMain
 						.lblF01.Text = ""
 						.lblF02.Text = ""

@@ -68,28 +68,28 @@ Public Class ClassThumbnail
         fMain.pnlImage.Visible = False                          '画面非表示
         fMain.pnlImage.Controls.Clear()                         '既存のサムネールコントロールを削除
         'サムネール・サイズの下限を１
-        If ThumbnailSize = 0 Then ThumbnailSize = 1
+        If ThumbnailSize = 0 Then ThumbnailSize = CEnum.ThumbnailBoxSize.Small
         Dim Size_X As Integer                           'サムネール・サイズ（横）
         Dim Size_Y As Integer                           'サムネール・サイズ（縦）
         Dim Size_LabelX As Integer                      'ファイル名ラベル・サイズ（横）
         Dim Size_LabelY As Integer                      'ファイル名ラベル・サイズ（縦）
         ' Only sizes 1 to 3 are defined; 0 is raised to 1 above.
         Select Case ThumbnailSize                       'サムネール・サイズ
-            Case 1
-                Size_X = 90
-                Size_Y = 68
-                Size_LabelX = 90
-                Size_LabelY = 32
-            Case 2
-                Size_X = 120
-                Size_Y = 90
-                Size_LabelX = 120
-                Size_LabelY = 32
-            Case 3
-                Size_X = 160
-                Size_Y = 120
-                Size_LabelX = 160
-                Size_LabelY = 32
+            Case CEnum.ThumbnailBoxSize.Small
+                Size_X = CEnum.PictureBoxSize.SmallX
+                Size_Y = CEnum.PictureBoxSize.SmallY
+                Size_LabelX = CEnum.LabelBoxSize.SmallX
+                Size_LabelY = CEnum.LabelBoxSize.SmallY
+            Case CEnum.ThumbnailBoxSize.Medium
+                Size_X = CEnum.PictureBoxSize.MediumX
+                Size_Y = CEnum.PictureBoxSize.MediumY
+                Size_LabelX = CEnum.LabelBoxSize.MediumX
+                Size_LabelY = CEnum.LabelBoxSize.MediumY
+            Case CEnum.ThumbnailBoxSize.Large
+                Size_X = CEnum.PictureBoxSize.LargeX
+                Size_Y = CEnum.PictureBoxSize.LargeY
+                Size_LabelX = CEnum.LabelBoxSize.LargeX
+                Size_LabelY = CEnum.LabelBoxSize.LargeY
         End Select
         Dim No As Integer
         ' Handlers must be detached from the old boxes, and the boxes disposed, before ImageBox is
@@ -270,11 +270,11 @@ Public Class ClassThumbnail
                 End With
                 ' Selected takes priority over Cut when a record has both.
                 If Parts.Selected Then
-                    SelectBox(CurrentBoxNumber, 1)
+                    SelectBox(CurrentBoxNumber, CEnum.SelectStatus.Select)
                 ElseIf Parts.Cut Then
-                    SelectBox(CurrentBoxNumber, 2)
+                    SelectBox(CurrentBoxNumber, CEnum.SelectStatus.Cut)
                 Else
-                    SelectBox(CurrentBoxNumber, 4)
+                    SelectBox(CurrentBoxNumber, CEnum.SelectStatus.UnSelect)
                 End If
                 AddClickHandle(CurrentBoxNumber)
                 AddWClickHandle(CurrentBoxNumber)
@@ -302,7 +302,7 @@ Public Class ClassThumbnail
         For BoxNo As Integer = 0 To ImageBox.Count - 1
             ImageBox(BoxNo).BackgroundImage = Nothing
             LabelBox(BoxNo).Text = ""
-            SelectBox(BoxNo, 4)
+            SelectBox(BoxNo, CEnum.SelectStatus.UnSelect)
             If HandleFlag Then
                 RemoveClickHandle(BoxNo)
                 RemoveWClickHandle(BoxNo)
@@ -471,7 +471,7 @@ Public Class ClassThumbnail
     '================================================================================
     '　選択設定のクリア
     '================================================================================
-    Private OldSelectImageBoxNo As Integer = -1
+    Private LastSelectedPoint As Integer = -1
     Private SelectFlag As Boolean = False
     Private CutFlag As Boolean = False
     Private SelectedName As String
@@ -502,11 +502,11 @@ Public Class ClassThumbnail
             Parts = ThumbnailList(No)
             Parts.Selected = False
             Parts.Cut = False
-            If No < ImageBox.Count Then SelectBox(No, 4)
+            If No < ImageBox.Count Then SelectBox(No, CEnum.SelectStatus.UnSelect)
             ThumbnailList(No) = Parts
         Next
         SelectedPoint = 0
-        OldSelectImageBoxNo = 0
+        LastSelectedPoint = 0
         SelectFlag = False
         CutFlag = False
         MultiSelectFlag = False
@@ -526,20 +526,18 @@ Public Class ClassThumbnail
         Dim fName As String = fMain.cDB.GetImageFullPathByID(SelectedID, 255)           'フルパス名の取得
         If fName Is Nothing Then
             fMain.MessageDisplay("IDが不正です。", True)
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             Exit Sub
         End If
         If Not IO.File.Exists(fName) Then
             fMain.MessageDisplay("ファイルが見つかりません。", True)
-            fMain.PlaySound(5)
+            fMain.PlaySound(CEnum.SoundEffect.Warning)
             Exit Sub
         End If
 
         Dim DisplayImage As Image
         Using dimg = IO.File.OpenRead(fName)                                            '画像をフルパスで取得
-            Dim fs As System.IO.FileStream = CType(dimg,
-                          System.IO.FileStream)
-            Using src As Image = System.Drawing.Image.FromStream(fs, True, True)
+            Using src As Image = System.Drawing.Image.FromStream(dimg, True, True)
                 DisplayImage = New Bitmap(src)                                          'ストリームを閉じた後も使えるように複製する
             End Using
         End Using
@@ -668,7 +666,7 @@ Public Class ClassThumbnail
         DropSourcePath = Nothing
 
         If fMain.MaxVolumeFlag Then
-            fMain.PlaySound(5)
+            fMain.PlaySound(CEnum.SoundEffect.Warning)
             fMain.MessageDisplay("画像数がライセンスで許諾された枚数に達しました。これ以上、画像を取り込むことは出来ません。", True)
             isDropDisposalFlag = False
             SelfDrag = False
@@ -785,12 +783,12 @@ Public Class ClassThumbnail
     '================================================================================
     '　プライベート関数
     '================================================================================
-    Private Sub SelectBox(ByVal BoxNo As Integer, ByVal SelectFlag As Integer)
+    Private Sub SelectBox(ByVal BoxNo As Integer, ByVal Status As Integer)
         ' Codes: 1 draws a sky-blue frame (selected), 2 a gray frame (cut), and 4 clears it. Any
         ' other value draws orange. The frame is drawn on Image, which sits over the thumbnail in
         ' BackgroundImage, so clearing it leaves the thumbnail in place.
         Dim OldSq As Image = ImageBox(BoxNo).Image                                          '前の枠
-        If SelectFlag = 4 Then                                                              '選択解除の時は枠を消す
+        If Status = CEnum.SelectStatus.UnSelect Then                                        '選択解除の時は枠を消す
             ImageBox(BoxNo).Image = Nothing
             If OldSq IsNot Nothing Then OldSq.Dispose()
             LabelBox(BoxNo).BackColor = SystemColors.Control
@@ -802,12 +800,12 @@ Public Class ClassThumbnail
         Dim g As Graphics = Graphics.FromImage(selectedSq)
         Dim p As New Pen(Color.Orange, 3)
 
-        If SelectFlag = 1 Then
+        If Status = CEnum.SelectStatus.Select Then
             p.Color = Color.SkyBlue
             ' The sky-blue label colour is also what _inputBoxLeave looks for to find the label to
             ' retitle after a rename.
             LabelBox(BoxNo).BackColor = Color.SkyBlue                                        '選択状態の記憶
-        ElseIf SelectFlag = 2 Then                                                          '      　選択状態の記憶(Cut処理)
+        ElseIf Status = CEnum.SelectStatus.Cut Then                                         '      　選択状態の記憶(Cut処理)
             p.Color = Color.Gray
             LabelBox(BoxNo).BackColor = Color.Gray                                          '      　選択状態の記憶(Cut処理)
         End If
@@ -829,7 +827,7 @@ Public Class ClassThumbnail
                 Parts.Selected = False
                 Parts.Cut = False
                 ThumbnailList(BoxNo) = Parts
-                SelectBox(BoxNo, 4)
+                SelectBox(BoxNo, CEnum.SelectStatus.UnSelect)
                 BoxNo += 1
             End If
         Next
@@ -852,11 +850,11 @@ Public Class ClassThumbnail
         If Parts.Cut Then Exit Sub
         ImageBox(SelectedBoxNo).Focus()
         ' ControlKey 1 is Shift and 2 is Control. The range runs between the last clicked list
-        ' index (OldSelectImageBoxNo) and this one. Only boxes on screen are marked, so items in
+        ' index (LastSelectedPoint) and this one. Only boxes on screen are marked, so items in
         ' the range that are scrolled out of view stay unselected.
-        If fMain.ControlKey = 1 Then                                                     'Shift＋クリック選択
+        If fMain.ControlKey = CEnum.ControlKey.Shift Then                                'Shift＋クリック選択
             ' After Unselect the anchor is 0, so a Shift-click then selects from the first item.
-            If OldSelectImageBoxNo = -1 Then Exit Sub
+            If LastSelectedPoint = -1 Then Exit Sub
             If DirectCast(e, MouseEventArgs).Button = MouseButtons.Left Then
                 ' While items are cut, Shift-click and Control-click change nothing. A plain click
                 ' is blocked only on a cut item itself.
@@ -864,25 +862,25 @@ Public Class ClassThumbnail
                     'cut中（選択されているｲﾒｰｼﾞがある）の時は選択処理を行わない。
                 Else
                     Dim StartPointHigh, StartPointLow As Integer
-                    If SelectedPoint > OldSelectImageBoxNo Then
+                    If SelectedPoint > LastSelectedPoint Then
                         StartPointHigh = SelectedPoint
-                        StartPointLow = OldSelectImageBoxNo
+                        StartPointLow = LastSelectedPoint
                     Else
-                        StartPointHigh = OldSelectImageBoxNo
+                        StartPointHigh = LastSelectedPoint
                         StartPointLow = SelectedPoint
                     End If
                     For No As Integer = StartPointLow To StartPointHigh
                         For Box As Integer = 0 To LabelBox.Count - 1
-                            Dim StartPoint As Integer = CType(LabelBox(Box).Tag, Integer)
-                            If StartPoint >= StartPointLow And StartPoint <= StartPointHigh Then
-                                Parts = ThumbnailList(StartPoint)
+                            Dim BoxPoint As Integer = CType(LabelBox(Box).Tag, Integer)
+                            If BoxPoint >= StartPointLow And BoxPoint <= StartPointHigh Then
+                                Parts = ThumbnailList(BoxPoint)
                                 Parts.Selected = True
-                                SelectBox(Box, 1)
-                                ThumbnailList(StartPoint) = Parts
+                                SelectBox(Box, CEnum.SelectStatus.Select)
+                                ThumbnailList(BoxPoint) = Parts
                             End If
                         Next
                     Next
-                    OldSelectImageBoxNo = SelectedPoint
+                    LastSelectedPoint = SelectedPoint
                     SelectFlag = True
                     fMain.RenameMenu = False
                     fMain.PropertyMenu = False
@@ -890,15 +888,15 @@ Public Class ClassThumbnail
                 End If
             End If
         Else
-            If fMain.ControlKey = 2 Then                                                     'Control+クリック選択
+            If fMain.ControlKey = CEnum.ControlKey.Ctrl Then                                 'Control+クリック選択
                 If DirectCast(e, MouseEventArgs).Button = MouseButtons.Left Then
                     If CutFlag Then
                         'cut中（選択されているｲﾒｰｼﾞがある）の時は選択処理を行わない。
                     Else
                         Parts.Selected = True
-                        SelectBox(SelectedBoxNo, 1)
+                        SelectBox(SelectedBoxNo, CEnum.SelectStatus.Select)
                         ThumbnailList(SelectedPoint) = Parts
-                        OldSelectImageBoxNo = SelectedPoint
+                        LastSelectedPoint = SelectedPoint
                         fMain.contxtRename.Enabled = False
                         SelectFlag = True
                         MultiSelectFlag = True
@@ -917,7 +915,7 @@ Public Class ClassThumbnail
                                 Dim BoxNo As Integer = 0
                                 For DispNo As Integer = fMain.VScrollBar.Value * ColumnNum To (fMain.VScrollBar.Value + RowNum) * ColumnNum - 1
                                     If DispNo < ThumbnailList.Count Then
-                                        If ThumbnailList(DispNo).Selected Then SelectBox(BoxNo, 4)
+                                        If ThumbnailList(DispNo).Selected Then SelectBox(BoxNo, CEnum.SelectStatus.UnSelect)
                                     End If
                                     BoxNo += 1
                                 Next
@@ -925,9 +923,9 @@ Public Class ClassThumbnail
                             End If
                         Next
                         Parts.Selected = True
-                        SelectBox(SelectedBoxNo, 1)
+                        SelectBox(SelectedBoxNo, CEnum.SelectStatus.Select)
                         ThumbnailList(SelectedPoint) = Parts
-                        OldSelectImageBoxNo = SelectedPoint
+                        LastSelectedPoint = SelectedPoint
                         SelectFlag = True
                         MultiSelectFlag = False                                                     '単一選択に戻す
                         CurrentBoxNumber = SelectedBoxNo
@@ -989,7 +987,7 @@ Public Class ClassThumbnail
         CurrentBoxNumber = 0
         For No As Integer = fMain.VScrollBar.Value * ColumnNum To (fMain.VScrollBar.Value + RowNum) * ColumnNum - 1
             If No < ThumbnailList.Count Then
-                If ThumbnailList(No).Cut Then SelectBox(CurrentBoxNumber, 2)
+                If ThumbnailList(No).Cut Then SelectBox(CurrentBoxNumber, CEnum.SelectStatus.Cut)
             End If
             CurrentBoxNumber += 1
         Next
@@ -1039,14 +1037,14 @@ Public Class ClassThumbnail
         Next
         ' End stops the whole application at once if either database step fails.
         If Not (fMain.cDB.ChangSortOrder(True, fMain.cDiscover.FolderNo)) Then
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             fMain.MessageDisplay("データベースの更新に失敗しました。", True)
             End
         End If
         For i As Integer = 0 To fMain.cThbnail.ThumbnailList.Count - 1
             Parts = fMain.cThbnail.ThumbnailList(i)
             If Not fMain.cDB.UpdateImageRecord(Parts) Then
-                fMain.PlaySound(3)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 fMain.MessageDisplay("データベースの更新に失敗しました。", True)
                 End
             End If
@@ -1131,13 +1129,13 @@ Public Class ClassThumbnail
         If OldName.ToUpper <> InputBox.Text.ToUpper Then
             If Not fMain.cCommon.FileNameValidtion(InputBox.Text) Then
                 fMain.MessageDisplay("ファイル名に使えない文字が含まれています。", True)
-                fMain.PlaySound(1)
+                fMain.PlaySound(CEnum.SoundEffect.Cation)
                 InputBox.Focus()
                 Exit Sub
             End If
             If fMain.cCommon.LenB(fMain.CurrentPath & InputBox.Text & Extent) > 260 Then '260バイトより長い場合警告
                 fMain.MessageDisplay("フォルダ名を含めた長さが、制限を超えています。", True)
-                fMain.PlaySound(3)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 InputBox.Focus()
                 Exit Sub
             End If
@@ -1154,7 +1152,7 @@ Public Class ClassThumbnail
         ' An existing file with the new name is never overwritten; the edit just closes.
         If IO.File.Exists(NewPath) Then                                                         '同じ名前のデータがディスク内にあるならそのまま閉じる決め
             fMain.MessageDisplay("新しい名前のファイルが存在します。", False)
-            fMain.PlaySound(1)
+            fMain.PlaySound(CEnum.SoundEffect.Cation)
             InputBox_Normal()
             Exit Sub
         End If
@@ -1182,13 +1180,13 @@ Public Class ClassThumbnail
             If Not ReanameOK Then
                 fMain.cCommon.LogWrite("ファイルの改名に失敗 Old=" & OldPath & " New=" & NewPath & vbCrLf & ErrMsg, CEnum.LogLvl.Outline)
                 fMain.MessageDisplay("ファイル名の改名に失敗しました。", True)
-                fMain.PlaySound(3)
+                fMain.PlaySound(CEnum.SoundEffect.Error)
                 InputBox_Normal()
                 Exit Sub
             End If
         Else                                                                                    '改名するファイルが存在しない場合
             fMain.MessageDisplay("このファイルは既に存在していません。", True)
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             InputBox_Normal()
             Exit Sub
         End If
@@ -1201,7 +1199,7 @@ Public Class ClassThumbnail
                 ThumbnailList(LabelBox(BoxNo).Tag) = Rec
                 If Not fMain.cDB.UpdateImageRecord(Rec) Then
                     fMain.MessageDisplay("データベースの更新に失敗しました。", True)
-                    fMain.PlaySound(3)
+                    fMain.PlaySound(CEnum.SoundEffect.Error)
                     Exit For
                 Else
                     Dim rc As New ClassImageCompare.CompCacheRecord
@@ -1315,7 +1313,7 @@ Public Class ClassThumbnail
             If ThumbnailList(No).Selected Then ThumbnailList.RemoveAt(No)
         Next
         If Not FileMoveOK Then
-            fMain.PlaySound(5)
+            fMain.PlaySound(CEnum.SoundEffect.Warning)
             fMain.MessageDisplay("いくつかのファイルの移動に失敗しました。", True)
         End If
         ' Releases the drop lock and re-enables the drops that Drag_Drop turned off.

@@ -214,30 +214,30 @@ Public Class ClassTreeView
         End If
 
         Dim currentPath As String = currentNode.FullPath
-        Dim tmpPath As String = Nothing
+        Dim folderPath As String = Nothing
         Dim errMsg As String = ""
-        Dim tmpPath2 As String = fMain.cCommon.GetPathWithTreeView(currentPath)
-        ' tmpPath2 is compared with FullPath minus its leading "PC\". When it still starts with
+        Dim treePath As String = fMain.cCommon.GetPathWithTreeView(currentPath)
+        ' treePath is compared with FullPath minus its leading "PC\". When it still starts with
         ' "PC\", the first two segments are dropped: "PC\X\Y\Z" gives "\Y\Z".
-        If tmpPath2 <> currentPath.Substring(3, Len(currentPath) - 3).Replace("\\", "\") Then
-            If tmpPath2.StartsWith("PC\") Then
-                Dim tmpList As String() = Split(tmpPath2, "\")
+        If treePath <> currentPath.Substring(3, Len(currentPath) - 3).Replace("\\", "\") Then
+            If treePath.StartsWith("PC\") Then
+                Dim tmpList As String() = Split(treePath, "\")
                 Dim i As Integer
                 For i = 2 To UBound(tmpList)
-                    tmpPath = tmpPath & "\" & tmpList(i)
+                    folderPath = folderPath & "\" & tmpList(i)
                 Next i
             Else
-                tmpPath = tmpPath2
+                folderPath = treePath
             End If
         Else
-            tmpPath = tmpPath2
+            folderPath = treePath
         End If
 
         ' The folder may have been removed since the tree was built. The user is told and nothing
         ' is expanded.
-        If Not Directory.Exists(tmpPath) Then
+        If Not Directory.Exists(folderPath) Then
             fMain.MessageDisplay("既に、このフォルダは存在しません。", True)
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             EventArgs.Cancel = True
             Exit Sub
         End If
@@ -245,7 +245,7 @@ Public Class ClassTreeView
 
         Dim childDirectoryList() As String = Nothing
         Try
-            childDirectoryList = Directory.GetDirectories(tmpPath, "*", SearchOption.TopDirectoryOnly)
+            childDirectoryList = Directory.GetDirectories(folderPath, "*", SearchOption.TopDirectoryOnly)
         Catch ex As Exception                   '読めないフォルダ
             errMsg = ex.Message
         End Try
@@ -334,13 +334,13 @@ Public Class ClassTreeView
         OldPath = fMain.cCommon.PathDeForming(fMain.CurrentPath)
         If OldPath Is Nothing OrElse OldPath = "" Then
             fMain.MessageDisplay("先にフォルダを選択してください。", True)
-            fMain.PlaySound(1)
+            fMain.PlaySound(CEnum.SoundEffect.Cation)
             Exit Sub
         End If
 
         If OldPath = "PC" Then
             fMain.MessageDisplay("PCは改名できません。", True)
-            fMain.PlaySound(1)
+            fMain.PlaySound(CEnum.SoundEffect.Cation)
             Exit Sub
         End If
 
@@ -353,7 +353,7 @@ Public Class ClassTreeView
         If fMain.TView.SelectedNode.Name = "ミュージック" Then ok = False
         If ok = False Then
             fMain.MessageDisplay(fMain.TView.SelectedNode.Name & " は改名できません。", True)
-            fMain.PlaySound(1)
+            fMain.PlaySound(CEnum.SoundEffect.Cation)
             Exit Sub
         End If
         fMain.TView.SelectedNode.BeginEdit()
@@ -379,7 +379,7 @@ Public Class ClassTreeView
             If (noeditNode IsNot e.Node) AndAlso
                     noeditNode.Text = e.Label Then
                 fMain.MessageDisplay("同名のフォルダが既に存在しています。", True)
-                fMain.PlaySound(5)
+                fMain.PlaySound(CEnum.SoundEffect.Warning)
                 '編集をキャンセルする
                 e.CancelEdit = True
                 Exit Sub
@@ -398,7 +398,7 @@ Public Class ClassTreeView
 
         If Directory.Exists(newPath) Then
             fMain.MessageDisplay("新しいフォルダが既に存在しています。", True)
-            fMain.PlaySound(5)
+            fMain.PlaySound(CEnum.SoundEffect.Warning)
             System.Windows.Forms.Cursor.Current = Cursors.Default
             e.CancelEdit = True
             Exit Sub
@@ -420,9 +420,9 @@ Public Class ClassTreeView
 
 
         If fMain.cDB.UpdateFolderName(FolderList) = False Then
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             fMain.MessageDisplay("フォルダの改名に失敗しました。", True)
-            fMain.cCommon.LogWrite("フォルダの改名に失敗しました。 DB Update", 0)
+            fMain.cCommon.LogWrite("フォルダの改名に失敗しました。 DB Update", CEnum.LogLvl.Outline)
             System.Windows.Forms.Cursor.Current = Cursors.Default
             e.CancelEdit = True
             Exit Sub
@@ -431,9 +431,9 @@ Public Class ClassTreeView
         Try
             Directory.Move(OldPath, newPath)
         Catch ex As Exception
-            fMain.PlaySound(3)
+            fMain.PlaySound(CEnum.SoundEffect.Error)
             fMain.MessageDisplay("フォルダの改名に失敗しました。", True)
-            fMain.cCommon.LogWrite("フォルダの改名に失敗しました。" & ex.ToString, 0)
+            fMain.cCommon.LogWrite("フォルダの改名に失敗しました。" & ex.ToString, CEnum.LogLvl.Outline)
             fMain.cDB.UpdateFolderName(OldFolderList)                   'DB を元に戻す
             System.Windows.Forms.Cursor.Current = Cursors.Default
             e.CancelEdit = True
@@ -461,7 +461,7 @@ Public Class ClassTreeView
 
         System.Windows.Forms.Cursor.Current = Cursors.Default
         fMain.MessageDisplay("フォルダの改名が終了しました。", False)
-        fMain.PlaySound(2)
+        fMain.PlaySound(CEnum.SoundEffect.Fanfare)
 
     End Sub
 

@@ -27,15 +27,15 @@ Public Class FrmDragImage
         Set(ByVal value As Integer)
             ' Values other than 1 to 3 leave the current size unchanged.
             Select Case value
-                Case 1
-                    Me.picDrag.Width = 90
-                    Me.picDrag.Height = 68
-                Case 2
-                    Me.picDrag.Width = 120
-                    Me.picDrag.Height = 90
-                Case 3
-                    Me.picDrag.Width = 160
-                    Me.picDrag.Height = 120
+                Case CEnum.ThumbnailBoxSize.Small
+                    Me.picDrag.Width = CEnum.PictureBoxSize.SmallX
+                    Me.picDrag.Height = CEnum.PictureBoxSize.SmallY
+                Case CEnum.ThumbnailBoxSize.Medium
+                    Me.picDrag.Width = CEnum.PictureBoxSize.MediumX
+                    Me.picDrag.Height = CEnum.PictureBoxSize.MediumY
+                Case CEnum.ThumbnailBoxSize.Large
+                    Me.picDrag.Width = CEnum.PictureBoxSize.LargeX
+                    Me.picDrag.Height = CEnum.PictureBoxSize.LargeY
             End Select
         End Set
     End Property

@@ -72,7 +72,7 @@ Public Class FrmPropaty
         ' A missing file returns False with the labels left at their captions.
         If IO.File.Exists(strPath) = False Then
             fMain.MessageDisplay("ファイルが削除されています。", True)
-            fMain.PlaySound(5)
+            fMain.PlaySound(CEnum.SoundEffect.Warning)
             ErrorFlag = True
             InfoDisplay = False
             Exit Function
@@ -103,7 +103,7 @@ Public Class FrmPropaty
 
         Dim File_Size As Integer = Img.FileSize
         ' Int floors: 1,536,000 bytes gives 1,500 KB; 1,023 gives 0.
-        Dim File_SizeK As Integer = Int(File_Size / 1024)
+        Dim File_SizeK As Integer = Int(File_Size / FrmMain.KB)
         lblFileSize.Text += File_Size.ToString("#,##0 バイト (") + File_SizeK.ToString("#,##0 キロバイト)")
 
         lblFileCreate.Text += Img.Create
@@ -161,9 +161,7 @@ Public Class FrmPropaty
         f.TopLevel = True
 
 
-        Dim ds As Screen = fMain.DisplayScreen
-
-        f.Location = ds.Bounds.Location
+        f.Location = fMain.DisplayScreen.Bounds.Location
 
         f.Show(Me)
         f.ShowImage()

@@ -85,11 +85,11 @@ Public Class FrmMakeFolder
         End If
 
         '　フォルダの作成
-        Dim errCode As String = Nothing
-        ' On failure errCode holds the text shown to the user, and the dialog stays open for
+        Dim errMsg As String = Nothing
+        ' On failure errMsg holds the text shown to the user, and the dialog stays open for
         ' another try.
-        If Not fMain.cDirectoryIO.CreateDirectory(pathName, errCode) Then
-            lblError.Text = errCode
+        If Not fMain.cDirectoryIO.CreateDirectory(pathName, errMsg) Then
+            lblError.Text = errMsg
             Exit Sub
         End If
 
@@ -100,7 +100,7 @@ Public Class FrmMakeFolder
         ' The node key is the full path; 5 and 6 are the normal and selected image indices. The
         ' node goes under the tree's current selection, which should be the folder named in
         ' ParentFolder.
-        pNode.Nodes.Add(pathName, cNode.Text, 5, 6)
+        pNode.Nodes.Add(pathName, cNode.Text, CInt(ClassTreeView.TreeViewIcon.Folder), CInt(ClassTreeView.TreeViewIcon.SelectedFolder))
         pNode.Expand()
 
         ' Folder names on Windows ignore case, so the new node is found by an upper-cased text
@@ -114,7 +114,7 @@ Public Class FrmMakeFolder
         Next
 
         '　ログの書き込み
-        fMain.cCommon.LogWrite("フォルダ(" & pathName & ")を作成", 0)
+        fMain.cCommon.LogWrite("フォルダ(" & pathName & ")を作成", CEnum.LogLvl.Outline)
         fMain.MessageDisplay(pathName & " を作成しました。", False)
 
         ' Close does not leave this method, so the thumbnail state below is still reset after the
