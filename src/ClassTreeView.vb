@@ -216,21 +216,21 @@ Public Class ClassTreeView
         Dim currentPath As String = currentNode.FullPath
         Dim folderPath As String = Nothing
         Dim errMsg As String = ""
-        Dim treePath As String = fMain.cCommon.GetPathWithTreeView(currentPath)
-        ' treePath is compared with FullPath minus its leading "PC\". When it still starts with
+        Dim convertedPath As String = fMain.cCommon.GetPathWithTreeView(currentPath)
+        ' convertedPath is compared with FullPath minus its leading "PC\". When it still starts with
         ' "PC\", the first two segments are dropped: "PC\X\Y\Z" gives "\Y\Z".
-        If treePath <> currentPath.Substring(3, Len(currentPath) - 3).Replace("\\", "\") Then
-            If treePath.StartsWith("PC\") Then
-                Dim tmpList As String() = Split(treePath, "\")
+        If convertedPath <> currentPath.Substring(3, Len(currentPath) - 3).Replace("\\", "\") Then
+            If convertedPath.StartsWith("PC\") Then
+                Dim tmpList As String() = Split(convertedPath, "\")
                 Dim i As Integer
                 For i = 2 To UBound(tmpList)
                     folderPath = folderPath & "\" & tmpList(i)
                 Next i
             Else
-                folderPath = treePath
+                folderPath = convertedPath
             End If
         Else
-            folderPath = treePath
+            folderPath = convertedPath
         End If
 
         ' The folder may have been removed since the tree was built. The user is told and nothing
