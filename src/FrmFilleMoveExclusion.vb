@@ -74,7 +74,7 @@ Public Class FrmFilleMoveExclusion
         End If
 
         '同じ拡張子はエラー
-        If CheckAlreadryRgisteredExtension(txtExtension.Text) = False Then
+        If CheckNotRegisteredExtension(txtExtension.Text) = False Then
             EProv.SetError(txtExtension, "*")
             MessageBox.Show("この拡張子は既に登録済みです", "ァイル移動除外", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
             Exit Sub
@@ -224,16 +224,16 @@ Public Class FrmFilleMoveExclusion
 
     ''' <summary>
     ''' Returns True only when the extension is in neither grid, the lists as edited, saved or not.
-    ''' False means it is already registered, so the name reads the opposite way.
+    ''' False means it is already registered.
     ''' </summary>
-    Private Function CheckAlreadryRgisteredExtension(Extension As String) As Boolean
+    Private Function CheckNotRegisteredExtension(Extension As String) As Boolean
 
         '選択候補にある
         For Each row As DataGridViewRow In dgSource.Rows
             ' ToUpper makes the match case-insensitive, so ".JPG" and ".jpg" count as the same
             ' extension.
             If CStr(row.Cells("colExtensionS").Value).ToUpper = Extension.ToUpper Then
-                CheckAlreadryRgisteredExtension = False
+                CheckNotRegisteredExtension = False
                 Exit Function
             End If
         Next
@@ -241,13 +241,13 @@ Public Class FrmFilleMoveExclusion
         '除外指定のリストにある
         For Each row As DataGridViewRow In dgTarget.Rows
             If CStr(row.Cells("colExtensionT").Value).ToUpper = Extension.ToUpper Then
-                CheckAlreadryRgisteredExtension = False
+                CheckNotRegisteredExtension = False
                 Exit Function
             End If
         Next
 
         '未登録
-        CheckAlreadryRgisteredExtension = True
+        CheckNotRegisteredExtension = True
     End Function
 
     Private Sub dgridSource_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles dgSource.DataError
