@@ -1149,8 +1149,8 @@ Public Class FrmCompare
     End Sub
 
     Private Sub btnRightRepl_Click(sender As Object, e As EventArgs) Handles btnRightRepl.Click
-        Dim TargetSouce As TargetCompareData
-        Dim TargetDestination As SoureceCompareData
+        Dim TargetRec As TargetCompareData
+        Dim SourceRec As SoureceCompareData
         Dim TargetIndex As Integer
         Dim DeleteID As Long
         Dim NearImg As ClassImageCompare.CompCacheRecord
@@ -1178,10 +1178,10 @@ Public Class FrmCompare
 
         ' This mirrors left replace. The target's record is deleted, the source file is moved onto
         ' the target's folder and name, and the source's record is repointed there.
-        TargetDestination = SRec
-        TargetSouce = TargetList(TargetIndex)
+        SourceRec = SRec
+        TargetRec = TargetList(TargetIndex)
 
-        DeleteID = TargetSouce.ID
+        DeleteID = TargetRec.ID
 
         If fMain.cDB.ImageDeleteByID(DeleteID, 255) = 0 Then
             fMain.MessageDisplay("画像データの削除に失敗しました。", True)
@@ -1194,17 +1194,17 @@ Public Class FrmCompare
         fMain.cCommon.LogWrite("画像比較 右置換によりデータベースから削除(ID=" & DeleteID.ToString & ")", CEnum.LogLvl.Outline)
         fMain.cImageCompare.NearImageGetCache(DeleteID, NearImg, True)
 
-        Dim SourceFullPath As String = TargetDestination.FullPath
-        Dim SouceFolderPath As String = fMain.cCommon.PathForming(TargetSouce.FolderPath)
-        Dim SouceFileName As String = TargetSouce.Filename
+        Dim SourceFullPath As String = SourceRec.FullPath
+        Dim TargetFolderPath As String = fMain.cCommon.PathForming(TargetRec.FolderPath)
+        Dim TargetFileName As String = TargetRec.Filename
 
-        Dim DelT As String = SouceFolderPath & SouceFileName
+        Dim DelT As String = TargetFolderPath & TargetFileName
         fMain.cFileOpe.FileDelete(CEnum.MoveKind.Duplex, DelT)
 
-        If fMain.cFileOpe.FileMove(SourceFullPath, SouceFolderPath, SouceFileName) Then
+        If fMain.cFileOpe.FileMove(SourceFullPath, TargetFolderPath, TargetFileName) Then
             fMain.cCommon.LogWrite(SourceFullPath & "を、" & DelT & "に置換ました。", CEnum.LogLvl.Outline)
 
-            If fMain.cDB.ImageMoveFile(TargetDestination.ID, TargetSouce.FolderNumber, SouceFileName) Then
+            If fMain.cDB.ImageMoveFile(SourceRec.ID, TargetRec.FolderNumber, TargetFileName) Then
                 fMain.MessageDisplay(SourceFullPath & "を、" & DelT & "で置換ました。", False)
                 fMain.cCommon.LogWrite("DB上の" & SourceFullPath & "を、" & DelT & "で置換ました。", CEnum.LogLvl.Outline)
             Else
