@@ -234,12 +234,14 @@ Public Class ClassThumbnail
     End Sub
     ''' <summary>
     ''' Order matters: the old controls are cleared, the grid is rebuilt for the current panel and
-    ''' size, and then it is filled from the top, because Initialize resets the scroll bar.
+    ''' size, and then it is filled from the top, because Initialize resets and hides the scroll
+    ''' bar; the bar is then set up again for the new grid, as the size handlers do.
     ''' </summary>
     Public Sub ReDisplay()
         EraseImagebox()
         Initialize()
         Display()
+        VScroolDisplay()
         fMain.pnlImage.Visible = True                                       '画面表示
     End Sub
     Public Sub Display()

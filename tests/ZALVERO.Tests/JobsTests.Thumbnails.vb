@@ -1,8 +1,9 @@
 Partial Public Class JobsTests
 
     ''' <summary>
-    ''' On a folder of two pages (the page is the grid's columns × rows), PgDn shows the next
-    ''' page from its first thumbnail and Home goes back to the first.
+    ''' On a folder of two pages (the page is the grid's columns × rows), after the grid is laid
+    ''' out again (F12 hides and shows the left pane), PgDn shows the next page from its first
+    ''' thumbnail and Home goes back to the first.
     ''' </summary>
     <Fact>
     Public Sub PageDownShowsTheNextPageAndHomeTheFirst()
@@ -18,6 +19,8 @@ Partial Public Class JobsTests
         Dim Shown = GetType(Control).GetField("is_visible", Flags)
         Shown.SetValue(f, True)                                     ' shown as the program shows it: the keys page only while the scroll bar is visible
         Try
+            Key(Keys.F12)
+            Key(Keys.F12)
             Key(Keys.PageDown)
             Assert.Equal(Path.GetFileNameWithoutExtension(f.cThbnail.ThumbnailList(Page).FileName), Find(Of Label)(f, "Label000").Text)
             Key(Keys.Home)
