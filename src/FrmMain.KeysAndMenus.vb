@@ -797,8 +797,10 @@ Partial Public Class FrmMain
 
         menuBar.Visible = Not menuBar.Visible
         cSetting.MenuDisplay = menuBar.Visible
-        ' The layout is recomputed because showing or hiding the menu bar changes the space left
-        ' for thumbnails, and refilled (Initialize alone leaves the grid empty).
+        ' The function-key row and the grid are laid out again because showing or hiding the menu
+        ' bar changes the space left for them, and the grid is refilled (Initialize alone leaves it
+        ' empty).
+        cFunDisp.Display()
         cThbnail.ReDisplay()
 
     End Sub
