@@ -581,6 +581,9 @@ Public Class ClassDiscover
         DatabaseWriteListQ = New BlockingCollection(Of DatabaseWriteList)(New ConcurrentQueue(Of DatabaseWriteList), fMain.cSysConfig.Write_Buffer)
         DisplayQ = New BlockingCollection(Of DisplayData)(New ConcurrentQueue(Of DisplayData), fMain.cSysConfig.Read_Buffer)
         fMain.cThbnail.ThumbnailList.Clear()
+        ' The folder starts with nothing selected: an index or menu left from the last list would
+        ' act on a record of this one.
+        fMain.cThbnail.Unselect()
         ReadFileCount = 0
         ReadFileByes = 0
 
@@ -640,8 +643,8 @@ Public Class ClassDiscover
                 fMain.menuDisplaySort.Enabled = False
                 fMain.menuDisplay_Propaty.Enabled = False
             Else
+                ' プロパティ waits for a click on an image (Selected enables it).
                 fMain.menuDisplaySort.Enabled = True
-                fMain.menuDisplay_Propaty.Enabled = True
             End If
             If NotReadFlag = False Then
                 fMain.MessageDisplay(statRtn.Replace("|", ""), False)

@@ -42,7 +42,8 @@ Partial Public Class JobsTests
 
     ''' <summary>
     ''' Ctrl+R on the selected b shows its file size and dimensions; a double-click on
-    ''' it opens the full-screen view of the file with its path, and a click closes it.
+    ''' it opens the full-screen view of the file with its path, and a click closes it. Another
+    ''' folder opens with nothing selected: プロパティ and 名前の変更 are off.
     ''' </summary>
     <Fact>
     Public Sub PropertiesShowSizeAndDimensionsAndDoubleClickShowsFullScreen()
@@ -72,6 +73,13 @@ Partial Public Class JobsTests
         Assert.NotNull(Find(Of PictureBox)(fs, "PictureBox1").Image)
         GetType(Control).GetMethod("OnClick", Flags).Invoke(Find(Of PictureBox)(fs, "PictureBox1"), {EventArgs.Empty})
         Assert.Empty(Application.OpenForms.OfType(Of FrmFullScreen))
+
+        Dim Other As String = Path.Combine(Root, "other")
+        Directory.CreateDirectory(Other)
+        MakeImage(Path.Combine(Other, "c.jpg"), 3)
+        OpenFolder(Other)
+        Assert.False(f.PropertyMenu)
+        Assert.False(f.RenameMenu)
     End Sub
 
     ''' <summary>
