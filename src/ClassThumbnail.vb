@@ -608,7 +608,9 @@ Public Class ClassThumbnail
             fMain.FileSystemWatcher_Stop()                                  'Watcher停止
             fMain.MouseTimer_Enable(True, 20)                               'マウス追跡開始
             fMain.TView.AllowDrop = True                                    'Tree Viewをドロップ可能にする
-            Dim data As DataObject = New DataObject(DataFormats.FileDrop, DragList)
+            ' Another program is handed full paths of this system; DragList keeps the program's
+            ' own path form, which FileMove2TView compares.
+            Dim data As DataObject = New DataObject(DataFormats.FileDrop, Array.ConvertAll(DragList, AddressOf IO.Path.GetFullPath))
             ' DoDragDrop does not return until the drop or cancel has finished.
             ImageBox(SelectedBoxNo).DoDragDrop(data, DragDropEffects.Move)
         End If
