@@ -90,6 +90,9 @@ Partial Public Class FrmQuickSearch
 
     Private Sub btnReScarch_Click(sender As Object, e As EventArgs) Handles btnReScarch.Click
 
+        ' Only a search whose image was read is run again: after a refused or unreadable drop
+        ' SourceImage is Nothing.
+        If SourceImage Is Nothing Then Exit Sub
         RetryFlag = True
         DisplayList.Clear()
         ResultQ.Clear()
@@ -114,6 +117,7 @@ Partial Public Class FrmQuickSearch
         RetryFlag = False
         GetFileFullPath = ""
         picDrop.Image = Nothing
+        SourceImage = Nothing
         lblLocation.Text = "場　所："
         lblCreate.Text = "作成日："
         lblUpdate.Text = "更新日："

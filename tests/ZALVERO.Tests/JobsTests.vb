@@ -128,6 +128,8 @@ Public Class JobsTests
                     Next
                     GetType(FrmQuickSearch).GetMethod("_DragDrop", Flags).Invoke(q, {Find(Of PictureBox)(q, "picDrop"), New DragEventArgs(New DataObject(DataFormats.FileDrop, {Root}), 0, 0, 0, DragDropEffects.All, DragDropEffects.Copy)})
                     Assert.Equal({"クイック検索:ドロップされたファイルは画像ファイルではありません。"}, a.Seen)
+                    Find(Of Button)(q, "btnReScarch").PerformClick()        ' no image read: no search starts
+                    Assert.False(q.isScarching)
                     Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, {Path.Combine(Root, "drop.jpg")}), 0, 0, 0, DragDropEffects.All, DragDropEffects.Copy)
                     GetType(FrmQuickSearch).GetMethod("_DragDrop", Flags).Invoke(q, {Find(Of PictureBox)(q, "picDrop"), e})
                     Assert.True(Find(Of CheckBox)(q, "chkDeepAnarize").Checked)
